@@ -1,0 +1,12 @@
+Namespace DigitalPro
+''' <summary>
+''' Neither radio button starts checked, so OK can return with no choice made.
+''' </summary>
+Public Class dpConfirmDelete
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+End Class
+End Namespace

@@ -1,0 +1,6 @@
+Namespace DigitalPro
+Partial Friend Class frmMain
+    Inherits DevExpress.XtraEditors.XtraForm
+
+End Class
+End Namespace

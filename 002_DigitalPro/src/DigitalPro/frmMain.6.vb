@@ -1,0 +1,12 @@
+Option Strict Off
+Option Explicit On 
+
+Namespace DigitalPro
+Partial Friend Class frmMain
+	Inherits DevExpress.XtraEditors.XtraForm
+
+#Region " Fields "
+#End Region
+
+End Class
+End Namespace
