@@ -1,7 +1,7 @@
 Option Explicit On 
 Option Strict On
 
-Imports DP.SPLicense
+Imports DigitalPro.DP.SPLicense
 Imports DigitalPro.imageDB
 Imports Atalasoft.Imaging
 

@@ -3,7 +3,7 @@ Imports DevExpress.XtraEditors
 Imports DevExpress.Xpo
 
 Namespace DigitalPro
-Public Class cSmartTree
+Partial Public Class cSmartTree
     Inherits DevExpress.XtraEditors.XtraUserControl
 
     Dim mType As String

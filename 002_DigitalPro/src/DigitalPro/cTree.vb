@@ -8,7 +8,7 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
 Imports System.ComponentModel
 
 Namespace DigitalPro
-Friend Class cTree
+Partial Friend Class cTree
     Inherits DevExpress.XtraTreeList.TreeList
     Private mType As String
     Private mTitle As String

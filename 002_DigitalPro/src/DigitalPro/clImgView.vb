@@ -12,6 +12,7 @@ Imports Atalasoft.Imaging.WinControls
 Imports Atalasoft.Imaging.ImageProcessing
 Imports Atalasoft.Imaging.Codec
 Imports Atalasoft.Imaging.ImageProcessing.Transforms
+Imports DigitalPro.dpImaging
 
 Namespace DigitalPro
 Friend Class clImgView

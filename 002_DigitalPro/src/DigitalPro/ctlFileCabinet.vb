@@ -13,7 +13,7 @@ Imports DevExpress.LookAndFeel
 
 
 Namespace DigitalPro
-Friend Class ctlFileCabinet
+Partial Friend Class ctlFileCabinet
 
     Private Customizing As Boolean = False
     Private ShowCustomOnly As Boolean = False

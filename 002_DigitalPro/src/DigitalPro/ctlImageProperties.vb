@@ -5,7 +5,7 @@ Namespace DigitalPro
 ''' Read-only property grid for one ImageMetaData. Rows bind by FieldName, but most shown text is
 ''' replaced in the CustomDrawRowValueCell handler below.
 ''' </summary>
-Public Class ctlImageProperties
+Partial Public Class ctlImageProperties
 
     Private lengthMask As New DevExpress.XtraEditors.Mask.MaskProperties
 

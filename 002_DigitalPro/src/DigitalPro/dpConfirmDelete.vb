@@ -2,7 +2,7 @@ Namespace DigitalPro
 ''' <summary>
 ''' Neither radio button starts checked, so OK can return with no choice made.
 ''' </summary>
-Public Class dpConfirmDelete
+Partial Public Class dpConfirmDelete
 
     Public Sub New()
         InitializeComponent()

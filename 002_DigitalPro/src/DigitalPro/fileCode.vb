@@ -3,6 +3,7 @@ Imports System.Management
 Imports Atalasoft.Imaging
 Imports DigitalPro.imageDB
 Imports DigitalPro.dpUtil
+Imports DigitalPro.dpImaging
 
 Namespace DigitalPro
 Module fileCode

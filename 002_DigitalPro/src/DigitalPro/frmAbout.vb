@@ -4,7 +4,7 @@ Imports Microsoft.VisualBasic.Compatibility
 Imports System
 Imports Microsoft.Win32
 Namespace DigitalPro
-    Friend Class frmAbout
+    Partial Friend Class frmAbout
         Inherits DevExpress.XtraEditors.XtraForm
 
         Private Shared m_vb6FormDefInstance As frmAbout

@@ -3,7 +3,7 @@ Option Explicit On
 Imports System.ComponentModel
 
 Namespace DigitalPro
-Friend Class frmBatchCaption
+Partial Friend Class frmBatchCaption
     Inherits DevExpress.XtraEditors.XtraForm
 
     Private mvar_BatchCollection As New SortedList

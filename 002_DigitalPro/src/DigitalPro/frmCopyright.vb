@@ -3,7 +3,7 @@ Option Explicit On
 Imports DevExpress.Xpo
 Imports DataFiltering = DevExpress.Data.Filtering
 Namespace DigitalPro
-Public Class frmCopyright
+Partial Public Class frmCopyright
 	Inherits DevExpress.XtraEditors.XtraForm
 #Region "Windows Form Designer generated code "
 	Public Sub New()

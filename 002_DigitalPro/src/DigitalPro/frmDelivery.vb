@@ -8,7 +8,7 @@ Imports DevExpress.Xpo.DB
 Imports DevExpress.Xpo.Metadata
 Imports DevExpress.Xpo.DB.Exceptions
 Namespace DigitalPro
-Friend Class frmDelivery
+Partial Friend Class frmDelivery
 	Inherits DevExpress.XtraEditors.XtraForm
 
     Private curCustomer As New imageDB.Customer(DigitalPro.DP.DPDB.dbSession)

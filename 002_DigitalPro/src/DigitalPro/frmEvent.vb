@@ -1,5 +1,5 @@
 Namespace DigitalPro
-Friend Class frmEvent
+Partial Friend Class frmEvent
 
     Dim pEvent As imageDB.DPEvent
 

@@ -7,7 +7,7 @@ Namespace DigitalPro
 ''' Dialog that moves or copies images into a chosen folder and can rename them. Choices are kept
 ''' between sessions through GetSetting and SaveSetting.
 ''' </summary>
-Friend Class frmFileDialog
+Partial Friend Class frmFileDialog
     Inherits DevExpress.XtraEditors.XtraForm
     Private sToDir As String
     Private sPrefix As String

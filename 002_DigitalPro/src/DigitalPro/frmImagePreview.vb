@@ -12,7 +12,7 @@ Imports Atalasoft.Imaging.ImageProcessing.Adjustments
 Imports Atalasoft.Imaging.ImageProcessing.Transforms
 
 Namespace DigitalPro
-Friend Class frmImagePreview
+Partial Friend Class frmImagePreview
     Inherits DevExpress.XtraEditors.XtraForm
 
     ''' <summary>

@@ -8,7 +8,7 @@ Namespace DigitalPro
 ''' Collects caption data once and writes it to every image in the batch, or saves it to files or a
 ''' card.
 ''' </summary>
-Friend Class frmLoadCaption
+Partial Friend Class frmLoadCaption
     Inherits DevExpress.XtraEditors.XtraForm
 
     Private mvar_BatchCollection As New SortedList

@@ -3,7 +3,6 @@ Option Explicit On
 Imports System.IO
 Imports DevExpress.XtraEditors
 Imports DigitalPro.dpUtil
-Imports DigitalPro.dpDB
 
 Namespace DigitalPro
 Partial Friend Class frmMain
@@ -104,7 +103,7 @@ Partial Friend Class frmMain
             bNoExif = False
         End If
 
-        pubImages.DeleteSelected(DP.dpSettings.bUseRecycleBin, bNoExif)
+        pubImages.DeleteSelected(DP.dpSettings_Renamed.bUseRecycleBin, bNoExif)
     End Sub
 
     Private Sub btnImageBatchCaption_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnImagePropertiesBatch.ItemClick
@@ -149,7 +148,7 @@ Partial Friend Class frmMain
     End Sub
 
     Private Sub btnHelpReadMe_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
-        Dim s As String = "write.exe """ & DP.dpSettings.sWorkingDir & "\docs\readme.rtf"""
+        Dim s As String = "write.exe """ & DP.dpSettings_Renamed.sWorkingDir & "\docs\readme.rtf"""
         Shell(s, AppWinStyle.NormalFocus)
     End Sub
 
@@ -204,10 +203,10 @@ Partial Friend Class frmMain
         DP.bBackgroundDisplay = False
         Try
 
-            Dim clearCacheAnswer As DialogResult = DevExpress.XtraEditors.XtraMessageBox.Show("Are you sure you want to clear all the previews that DigitalPro has created? This will erase all files in: " & DP.dpSettings.sCacheDir, "DigitalPro Cache Clear", MessageBoxButtons.YesNo)
+            Dim clearCacheAnswer As DialogResult = DevExpress.XtraEditors.XtraMessageBox.Show("Are you sure you want to clear all the previews that DigitalPro has created? This will erase all files in: " & DP.dpSettings_Renamed.sCacheDir, "DigitalPro Cache Clear", MessageBoxButtons.YesNo)
             If clearCacheAnswer = System.Windows.Forms.DialogResult.Yes Then
 
-                Dim diCacheFolder As DirectoryInfo = New DirectoryInfo(DP.dpSettings.sCacheDir)
+                Dim diCacheFolder As DirectoryInfo = New DirectoryInfo(DP.dpSettings_Renamed.sCacheDir)
                 Cursor.Current = Cursors.WaitCursor
                 Me.Cursor = Cursors.WaitCursor
                 ' The wait cursor is set both on the form and as the current cursor while the
@@ -216,7 +215,7 @@ Partial Friend Class frmMain
                 Me.Cursor = Cursors.Default
                 Cursor.Current = Cursors.Default
 
-                Dim diPreview As DirectoryInfo = New DirectoryInfo(DP.dpSettings.sPreviewDir)
+                Dim diPreview As DirectoryInfo = New DirectoryInfo(DP.dpSettings_Renamed.sPreviewDir)
 
                 Dim di As DirectoryInfo
                 ' Each subfolder of the preview folder stands for one drive or network host. Every
@@ -482,7 +481,7 @@ Partial Friend Class frmMain
         Try
 
             Dim sDefaultFile As String = Nothing
-            Dim sLayoutDir As String = IO.Path.Combine(DP.dpSettings.sWorkingDir, "layouts")
+            Dim sLayoutDir As String = IO.Path.Combine(DP.dpSettings_Renamed.sWorkingDir, "layouts")
             If Not IO.Directory.Exists(sLayoutDir) Then
                 DP.dpLog("Didn't find layout folder: ", sLayoutDir, False)
                 XtraMessageBox.Show("Can not find the default layout folder: " & sLayoutDir & " to restore your default layout.")
@@ -534,7 +533,7 @@ Partial Friend Class frmMain
 
 
         Dim SaveLayout As New SaveFileDialog
-        Dim sLayoutDir As String = IO.Path.Combine(DP.dpSettings.sWorkingDir, "layouts")
+        Dim sLayoutDir As String = IO.Path.Combine(DP.dpSettings_Renamed.sWorkingDir, "layouts")
 
         If Directory.Exists(sLayoutDir) Then
             SaveLayout.InitialDirectory = sLayoutDir
@@ -562,7 +561,7 @@ Partial Friend Class frmMain
         Dim RestoreLayout As New OpenFileDialog
         RestoreLayout.Filter = "DP Layout files (*.layout)|*.layout"
         RestoreLayout.Title = "Restore Layout"
-        Dim sLayoutDir As String = IO.Path.Combine(DP.dpSettings.sWorkingDir, "layouts")
+        Dim sLayoutDir As String = IO.Path.Combine(DP.dpSettings_Renamed.sWorkingDir, "layouts")
         If Directory.Exists(sLayoutDir) Then
             RestoreLayout.InitialDirectory = sLayoutDir
         End If

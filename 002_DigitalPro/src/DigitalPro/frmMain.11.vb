@@ -15,7 +15,6 @@ Imports System.Timers
 Imports DigitalPro.resCode
 Imports DigitalPro.imageDB
 Imports DigitalPro.dpThreads
-Imports DigitalPro.dpSettings_Renamed
 Imports Lannerel.Win32.Registration.LicenseInColor
 
 Imports IPTC = DigitalPro.metaIPTC

@@ -72,10 +72,10 @@ Partial Class frmMain
     ''' <summary>
     ''' A WorkspaceViewer hosted in dockImagePreview through DockPanel4_Container.
     ''' </summary>
-    Private WithEvents comImagePreview As Atalasoft.Imaging.WinControls.WorkspaceViewer
+    Friend WithEvents comImagePreview As Atalasoft.Imaging.WinControls.WorkspaceViewer
     Private WithEvents mnuDBStats As DevExpress.XtraBars.BarButtonItem
 
-    Private WithEvents lstGlyphs As System.Windows.Forms.ImageList
+    Friend WithEvents lstGlyphs As System.Windows.Forms.ImageList
 
 
     ''' <summary>

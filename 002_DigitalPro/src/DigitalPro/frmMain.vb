@@ -297,7 +297,7 @@ Namespace DigitalPro
         Private WithEvents btnDeleteLarge As DevExpress.XtraBars.BarLargeButtonItem
         Private WithEvents btnFindLarge As DevExpress.XtraBars.BarLargeButtonItem
         Private WithEvents btnEXIFInfo As DevExpress.XtraBars.BarLargeButtonItem
-        Private WithEvents listRecentFolders As DevExpress.XtraBars.BarListItem
+        Friend WithEvents listRecentFolders As DevExpress.XtraBars.BarListItem
         Private WithEvents btnWindowSaveAsDefault As DevExpress.XtraBars.BarLargeButtonItem
         Private WithEvents subWindowList As DevExpress.XtraBars.BarSubItem
         Private WithEvents listWindowLayouts As DevExpress.XtraBars.BarListItem

@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Namespace DigitalPro
-Friend Class frmOffline
+Partial Friend Class frmOffline
     Inherits DevExpress.XtraEditors.XtraForm
     Private pOfflineMediaDir As String
     '-------------- EVENT PROCEDURES --------------------------------------------

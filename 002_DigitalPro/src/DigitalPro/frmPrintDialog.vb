@@ -9,7 +9,7 @@ Imports DigitalPro.dpImaging
 #End Region
 
 Namespace DigitalPro
-Friend Class frmPrintDialog
+Partial Friend Class frmPrintDialog
 
 #Region " Declarations "
 

@@ -1,5 +1,5 @@
 Namespace DigitalPro
-Friend Class frmPrintReport
+Partial Friend Class frmPrintReport
 
     Public Sub New()
         MyBase.New()

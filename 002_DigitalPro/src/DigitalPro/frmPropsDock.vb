@@ -2,7 +2,7 @@ Namespace DigitalPro
 ''' <summary>
 ''' Empty dockable properties window; its designer part sets only the caption.
 ''' </summary>
-Friend Class frmPropsDock
+Partial Friend Class frmPropsDock
 
 	Public Sub New()
 		MyBase.New()

@@ -3,7 +3,7 @@ Imports System.IO
 Imports DevExpress.XtraEditors
 
 Namespace DigitalPro
-Friend Class frmSetup
+Partial Friend Class frmSetup
 
     Public Sub New()
         MyBase.New()

@@ -4,7 +4,7 @@ Option Explicit On
 Imports Microsoft.Win32
 
 Namespace DigitalPro
-Friend Class frmSplash
+Partial Friend Class frmSplash
 	Inherits DevExpress.XtraEditors.XtraForm
 	
     Private bOkaytoClose As Boolean = False

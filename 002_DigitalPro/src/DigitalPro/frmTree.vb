@@ -1,5 +1,5 @@
 Namespace DigitalPro
-Friend Class frmTree
+Partial Friend Class frmTree
 
     Friend IsDialog As Boolean = False
 

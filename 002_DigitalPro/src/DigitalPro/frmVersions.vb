@@ -1,5 +1,5 @@
 Namespace DigitalPro
-Public Class frmVersions
+Partial Public Class frmVersions
 
     ''' <summary>
     ''' Builds each ActiveX control from its saved OcxState; the fields stay Nothing until this

@@ -1,5 +1,5 @@
 Namespace DigitalPro
-Friend Class frmWarning
+Partial Friend Class frmWarning
     Private Shared warnings As DevExpress.Xpo.XPCollection
     Private pName As String
     Private pMessage As String

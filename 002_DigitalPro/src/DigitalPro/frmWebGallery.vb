@@ -1,5 +1,5 @@
 Namespace DigitalPro
-Friend Class frmWebGallery
+Partial Friend Class frmWebGallery
     Inherits DevExpress.XtraEditors.XtraForm
 
     Public Structure WebGalleryOptions

@@ -57,12 +57,12 @@ Public Module iniCode
                     dpLog("Set working dir of: " & sPath, "", True)
                 End If
             End If
-            dpSettings.sWorkingDir = sPath
-            If Not System.IO.Directory.Exists(dpSettings.sWorkingDir) Then
-                MsgBox("Serious error: Working folder: " & dpSettings.sWorkingDir & " does not exist. Unable to continue.", MsgBoxStyle.Critical)
+            dpSettings_Renamed.sWorkingDir = sPath
+            If Not System.IO.Directory.Exists(dpSettings_Renamed.sWorkingDir) Then
+                MsgBox("Serious error: Working folder: " & dpSettings_Renamed.sWorkingDir & " does not exist. Unable to continue.", MsgBoxStyle.Critical)
                 End
             End If
-            dpLog("After setting working directory to: ", dpSettings.sWorkingDir, True)
+            dpLog("After setting working directory to: ", dpSettings_Renamed.sWorkingDir, True)
 
             dpImaging.SetMemoryMap(False)
             dpLog("After setting Memory Map False", "", True)
@@ -76,10 +76,10 @@ Public Module iniCode
                 dpEx(ex, "Error creating database class", True)
             End Try
             dpLog("After creating DPDB", "", True)
-            If Not System.IO.Directory.Exists(System.IO.Path.Combine(dpSettings.sWorkingDir, "layouts")) Then
-                DevExpress.XtraEditors.XtraMessageBox.Show("No layouts found using current working directory of: " & dpSettings.sWorkingDir & " resetting to: " & dpSettings.sWorkingDir)
+            If Not System.IO.Directory.Exists(System.IO.Path.Combine(dpSettings_Renamed.sWorkingDir, "layouts")) Then
+                DevExpress.XtraEditors.XtraMessageBox.Show("No layouts found using current working directory of: " & dpSettings_Renamed.sWorkingDir & " resetting to: " & dpSettings_Renamed.sWorkingDir)
             End If
-            dpLog("Before initializing help, working dir set to: ", dpSettings.sWorkingDir, True)
+            dpLog("Before initializing help, working dir set to: ", dpSettings_Renamed.sWorkingDir, True)
             Dim sDir As String
 
             ' if there is a path found in ini use it otherwise use the defaults
@@ -87,38 +87,38 @@ Public Module iniCode
             ' A shoot folder equal to the working folder, compared case-insensitively, is
             ' rejected, so shoots never go into the program folder. The folder is not created
             ' here.
-            If Not sDir Is Nothing AndAlso sDir <> "" AndAlso System.IO.Directory.Exists(sDir) AndAlso LCase(sDir) <> LCase(dpSettings.sWorkingDir) Then
-                dpSettings.sShootDir = sDir
+            If Not sDir Is Nothing AndAlso sDir <> "" AndAlso System.IO.Directory.Exists(sDir) AndAlso LCase(sDir) <> LCase(dpSettings_Renamed.sWorkingDir) Then
+                dpSettings_Renamed.sShootDir = sDir
             Else
-                dpSettings.sShootDir = System.IO.Path.Combine(dpSettings.sWorkingDir, "shoots")
+                dpSettings_Renamed.sShootDir = System.IO.Path.Combine(dpSettings_Renamed.sWorkingDir, "shoots")
             End If
 
             sDir = GetSetting(SPLicense.RegName, "Options", "submission_dir", "")
             If sDir <> "" AndAlso System.IO.Directory.Exists(sDir) Then
-                dpSettings.sSubmissionDir = sDir
+                dpSettings_Renamed.sSubmissionDir = sDir
             Else
-                dpSettings.sSubmissionDir = System.IO.Path.Combine(dpSettings.sWorkingDir, "submissions")
+                dpSettings_Renamed.sSubmissionDir = System.IO.Path.Combine(dpSettings_Renamed.sWorkingDir, "submissions")
             End If
             Dim sArr() As String = ConfigurationSettings.AppSettings.GetValues("image_previews")
 
             ' A missing setting, "DEFAULT" or a folder that does not exist all select
             ' working\image_previews.
             If sArr Is Nothing OrElse sArr(0) Is Nothing OrElse sArr(0) = "DEFAULT" OrElse Not System.IO.Directory.Exists(sArr(0)) Then
-                dpSettings.sPreviewDir = System.IO.Path.Combine(dpSettings.sWorkingDir, "image_previews")
+                dpSettings_Renamed.sPreviewDir = System.IO.Path.Combine(dpSettings_Renamed.sWorkingDir, "image_previews")
             Else
-                dpSettings.sPreviewDir = sArr(0)
+                dpSettings_Renamed.sPreviewDir = sArr(0)
             End If
-            If Not System.IO.Directory.Exists(dpSettings.sPreviewDir) Then
+            If Not System.IO.Directory.Exists(dpSettings_Renamed.sPreviewDir) Then
                 ' A failure here throws to the outer Catch and skips every setting after it.
-                System.IO.Directory.CreateDirectory(dpSettings.sPreviewDir)
-                dpLog("Created preview folder: " & dpSettings.sPreviewDir, "", True)
+                System.IO.Directory.CreateDirectory(dpSettings_Renamed.sPreviewDir)
+                dpLog("Created preview folder: " & dpSettings_Renamed.sPreviewDir, "", True)
             Else
-                dpLog("Using existing preview folder: " & dpSettings.sPreviewDir, "", True)
+                dpLog("Using existing preview folder: " & dpSettings_Renamed.sPreviewDir, "", True)
             End If
             ' The cache follows the preview folder wherever that is placed.
-            dpSettings.sCacheDir = System.IO.Path.Combine(dpSettings.sPreviewDir, "image_cache")
-            dpSettings.sTemplateDir = System.IO.Path.Combine(dpSettings.sWorkingDir, "templates")
-            dpSettings.sProfileDir = System.IO.Path.Combine(dpSettings.sWorkingDir, "profiles")
+            dpSettings_Renamed.sCacheDir = System.IO.Path.Combine(dpSettings_Renamed.sPreviewDir, "image_cache")
+            dpSettings_Renamed.sTemplateDir = System.IO.Path.Combine(dpSettings_Renamed.sWorkingDir, "templates")
+            dpSettings_Renamed.sProfileDir = System.IO.Path.Combine(dpSettings_Renamed.sWorkingDir, "profiles")
             ' SEE IF GOT FONT
             Dim sFontName As String
             Dim iFontSize As Integer
@@ -126,7 +126,7 @@ Public Module iniCode
             ' Val returns 0 for text that is not a number. A zero font size makes New Font throw,
             ' which skips the file cabinet, JPEG and dialog defaults.
             iFontSize = Val(GetSetting(SPLicense.RegName, "Display", "LTFontSize", "10"))
-            dpSettings.LTFont = New Font(sFontName, iFontSize)
+            dpSettings_Renamed.LTFont = New Font(sFontName, iFontSize)
             resCode.tracePrint("After setting folders")
 
             Dim sFileCabinetDir As String
@@ -151,13 +151,13 @@ Public Module iniCode
                 Catch ex As Exception
                 End Try
             End If
-            dpSettings.sFileCabinetDir = sFileCabinetDir
+            dpSettings_Renamed.sFileCabinetDir = sFileCabinetDir
 
-            dpSettings.sFileCabinetMulti = GetSetting(SPLicense.RegName, "Options", "file_cabinet_multi_drives", "True")
+            dpSettings_Renamed.sFileCabinetMulti = GetSetting(SPLicense.RegName, "Options", "file_cabinet_multi_drives", "True")
 
             ' get jpeg qty also
-            dpSettings.JPEGQuality = Val(GetSetting(SPLicense.RegName, "Performance", "JPEGQuality", "80"))
-            dpSettings.JPEGQualityWeb = Val(GetSetting(SPLicense.RegName, "Performance", "JPEGQuality", "40"))
+            dpSettings_Renamed.JPEGQuality = Val(GetSetting(SPLicense.RegName, "Performance", "JPEGQuality", "80"))
+            dpSettings_Renamed.JPEGQualityWeb = Val(GetSetting(SPLicense.RegName, "Performance", "JPEGQuality", "40"))
 
             FormState.stFileDialog.iRenameOption = -1
             FormState.stFileDialog.iMoveCopyOption = -1

@@ -2,7 +2,7 @@ Imports DevExpress.XtraReports.UI
 Imports DevExpress.Xpo
 
 Namespace DigitalPro
-Friend Class rptEventList
+Partial Friend Class rptEventList
     Friend Function SetCollection(ByVal tCollection As XPCollection) As Integer
         xCollection = tCollection
         Return xCollection.Count

@@ -4,9 +4,9 @@ Option Explicit On
 Imports System.Runtime.InteropServices
 Imports System.IO
 
-Imports dpImaging
+Imports DigitalPro.dpImaging
 
-Namespace RalroMex
+Namespace DigitalPro
 Module ICC
 
 #Region "Variables and Constants"
@@ -71,40 +71,40 @@ Module ICC
         Dim sDefaultFile As String
 
         sDefaultFile = iccDefaultProfile("ICC_D1X_MODE1")
-        dpSettings.sICC_D1X_MODE1 = GetSetting(SPLicense.RegName, "Profiles", "ICC_D1X_MODE1", sDefaultFile)
+        dpSettings_Renamed.sICC_D1X_MODE1 = GetSetting(SPLicense.RegName, "Profiles", "ICC_D1X_MODE1", sDefaultFile)
 
         sDefaultFile = iccDefaultProfile("ICC_D1X_MODE2")
-        dpSettings.sICC_D1X_MODE2 = GetSetting(SPLicense.RegName, "Profiles", "ICC_D1X_MODE2", sDefaultFile)
+        dpSettings_Renamed.sICC_D1X_MODE2 = GetSetting(SPLicense.RegName, "Profiles", "ICC_D1X_MODE2", sDefaultFile)
 
         sDefaultFile = iccDefaultProfile("ICC_D1")
-        dpSettings.sICC_D1 = GetSetting(SPLicense.RegName, "Profiles", "ICC_D1", sDefaultFile)
+        dpSettings_Renamed.sICC_D1 = GetSetting(SPLicense.RegName, "Profiles", "ICC_D1", sDefaultFile)
 
         sDefaultFile = iccDefaultProfile("ICC_1D")
-        dpSettings.sICC_1D = GetSetting(SPLicense.RegName, "Profiles", "ICC_1D", sDefaultFile)
+        dpSettings_Renamed.sICC_1D = GetSetting(SPLicense.RegName, "Profiles", "ICC_1D", sDefaultFile)
 
         sDefaultFile = iccDefaultProfile("ICC_D1_RAW")
-        dpSettings.sICC_D1_RAW = GetSetting(SPLicense.RegName, "Profiles", "ICC_D1_RAW", sDefaultFile)
+        dpSettings_Renamed.sICC_D1_RAW = GetSetting(SPLicense.RegName, "Profiles", "ICC_D1_RAW", sDefaultFile)
 
         sDefaultFile = iccDefaultProfile("ICC_D1X_RAW")
-        dpSettings.sICC_D1X_RAW = GetSetting(SPLicense.RegName, "Profiles", "ICC_D1X_RAW", sDefaultFile)
+        dpSettings_Renamed.sICC_D1X_RAW = GetSetting(SPLicense.RegName, "Profiles", "ICC_D1X_RAW", sDefaultFile)
 
         sDefaultFile = iccDefaultProfile("ICC_D1H_RAW")
-        dpSettings.sICC_D1H_RAW = GetSetting(SPLicense.RegName, "Profiles", "ICC_D1H_RAW", sDefaultFile)
+        dpSettings_Renamed.sICC_D1H_RAW = GetSetting(SPLicense.RegName, "Profiles", "ICC_D1H_RAW", sDefaultFile)
 
         sDefaultFile = iccDefaultProfile("ICC_OTHER")
-        dpSettings.sICC_Other = GetSetting(SPLicense.RegName, "Profiles", "ICC_OTHER", sDefaultFile)
+        dpSettings_Renamed.sICC_Other = GetSetting(SPLicense.RegName, "Profiles", "ICC_OTHER", sDefaultFile)
 
         sDefaultFile = iccDefaultProfile("ICC_MONITOR")
-        dpSettings.sICC_MONITOR = GetSetting(SPLicense.RegName, "Profiles", "ICC_MONITOR", sDefaultFile)
+        dpSettings_Renamed.sICC_MONITOR = GetSetting(SPLicense.RegName, "Profiles", "ICC_MONITOR", sDefaultFile)
 
         sDefaultFile = iccDefaultProfile("ICC_PRINTER")
-        dpSettings.sICC_PRINTER = GetSetting(SPLicense.RegName, "Profiles", "ICC_PRINTER", sDefaultFile)
+        dpSettings_Renamed.sICC_PRINTER = GetSetting(SPLicense.RegName, "Profiles", "ICC_PRINTER", sDefaultFile)
 
         sDefaultFile = iccDefaultProfile("ICC_WEB")
-        dpSettings.sICC_WEB = GetSetting(SPLicense.RegName, "Profiles", "ICC_WEB", sDefaultFile)
+        dpSettings_Renamed.sICC_WEB = GetSetting(SPLicense.RegName, "Profiles", "ICC_WEB", sDefaultFile)
 
         sDefaultFile = iccDefaultProfile("ICC_WORKING")
-        dpSettings.sICC_WORKING = GetSetting(SPLicense.RegName, "Profiles", "ICC_WORKING", sDefaultFile)
+        dpSettings_Renamed.sICC_WORKING = GetSetting(SPLicense.RegName, "Profiles", "ICC_WORKING", sDefaultFile)
 
         ' This fills the module-level iccStruct, which later ICCAddProfile calls are given to tag
         ' images.
@@ -256,16 +256,16 @@ Module ICC
     End Function
 
     Public Function ICCLoadProfiles(ByRef iccStruct As eICCStruct) As Boolean
-        ICCReadProfileString(iccStruct.cD1X_Mode1_Profile, dpSettings.sICC_D1X_MODE1)
-        ICCReadProfileString(iccStruct.cD1X_Mode2_Profile, dpSettings.sICC_D1X_MODE2)
+        ICCReadProfileString(iccStruct.cD1X_Mode1_Profile, dpSettings_Renamed.sICC_D1X_MODE1)
+        ICCReadProfileString(iccStruct.cD1X_Mode2_Profile, dpSettings_Renamed.sICC_D1X_MODE2)
         ' D1H mode profiles are read from the same setting paths as D1X, so both models always
         ' share profile files.
-        ICCReadProfileString(iccStruct.cD1H_Mode1_Profile, dpSettings.sICC_D1X_MODE1)
-        ICCReadProfileString(iccStruct.cD1H_Mode2_Profile, dpSettings.sICC_D1X_MODE2)
-        ICCReadProfileString(iccStruct.cD1Profile, dpSettings.sICC_D1)
-        ICCReadProfileString(iccStruct.c1D_Profile, dpSettings.sICC_1D)
-        ICCReadProfileString(iccStruct.cOtherProfile, dpSettings.sICC_Other)
-        ICCReadProfileString(iccStruct.cWorkingProfile, dpSettings.sICC_WORKING)
+        ICCReadProfileString(iccStruct.cD1H_Mode1_Profile, dpSettings_Renamed.sICC_D1X_MODE1)
+        ICCReadProfileString(iccStruct.cD1H_Mode2_Profile, dpSettings_Renamed.sICC_D1X_MODE2)
+        ICCReadProfileString(iccStruct.cD1Profile, dpSettings_Renamed.sICC_D1)
+        ICCReadProfileString(iccStruct.c1D_Profile, dpSettings_Renamed.sICC_1D)
+        ICCReadProfileString(iccStruct.cOtherProfile, dpSettings_Renamed.sICC_Other)
+        ICCReadProfileString(iccStruct.cWorkingProfile, dpSettings_Renamed.sICC_WORKING)
     End Function
 
     ' Purpose   : ICC Profile Routines
@@ -392,7 +392,7 @@ Error_Handler:
     End Function
 
     ''' <summary>
-    ''' All file defaults sit in dpSettings.sProfileDir. ICC_PRINTER and unknown keys return "",
+    ''' All file defaults sit in dpSettings_Renamed.sProfileDir. ICC_PRINTER and unknown keys return "",
     ''' meaning no default profile.
     ''' </summary>
     Public Function iccDefaultProfile(ByRef sIndex As String) As String
@@ -402,32 +402,32 @@ Error_Handler:
             ' Grab name - get the scheme
             Select Case sIndex
                 Case "ICC_D1X_MODE1"
-                    sPPtr = Path.Combine(dpSettings.sProfileDir, "sRGB Color Space Profile.icm")
+                    sPPtr = Path.Combine(dpSettings_Renamed.sProfileDir, "sRGB Color Space Profile.icm")
                 Case "ICC_D1X_MODE2"
-                    sPPtr = Path.Combine(dpSettings.sProfileDir, "AdobeRGB1998.icc")
+                    sPPtr = Path.Combine(dpSettings_Renamed.sProfileDir, "AdobeRGB1998.icc")
                 Case "ICC_D1"
                     ' NTSC (1953) profile for the D1
-                    sPPtr = Path.Combine(dpSettings.sProfileDir, "NTSC1953.icc")
+                    sPPtr = Path.Combine(dpSettings_Renamed.sProfileDir, "NTSC1953.icc")
                 Case "ICC_D1_RAW"
-                    sPPtr = Path.Combine(dpSettings.sProfileDir, "d1.dat")
+                    sPPtr = Path.Combine(dpSettings_Renamed.sProfileDir, "d1.dat")
                 Case "ICC_D1X_RAW"
-                    sPPtr = Path.Combine(dpSettings.sProfileDir, "none.icm")
+                    sPPtr = Path.Combine(dpSettings_Renamed.sProfileDir, "none.icm")
                 Case "ICC_D1H_RAW"
-                    sPPtr = Path.Combine(dpSettings.sProfileDir, "none.icm")
+                    sPPtr = Path.Combine(dpSettings_Renamed.sProfileDir, "none.icm")
                 Case "ICC_1D"
-                    sPPtr = Path.Combine(dpSettings.sProfileDir, "AdobeRGB1998.icc")
+                    sPPtr = Path.Combine(dpSettings_Renamed.sProfileDir, "AdobeRGB1998.icc")
                 Case "ICC_OTHER"
-                    sPPtr = Path.Combine(dpSettings.sProfileDir, "sRGB Color Space Profile.icm")
+                    sPPtr = Path.Combine(dpSettings_Renamed.sProfileDir, "sRGB Color Space Profile.icm")
                 Case "ICC_MONITOR"
                     ' Get the monitor profile
                     sPPtr = iccGetMonitorProfile()
                 Case "ICC_WEB"
                     ' Web output uses sRGB
-                    sPPtr = Path.Combine(dpSettings.sProfileDir, "sRGB Color Space Profile.icm")
+                    sPPtr = Path.Combine(dpSettings_Renamed.sProfileDir, "sRGB Color Space Profile.icm")
                 Case "ICC_PRINTER"
                     sPPtr = ""
                 Case "ICC_WORKING"
-                    sPPtr = Path.Combine(dpSettings.sProfileDir, "AdobeRGB1998.icc")
+                    sPPtr = Path.Combine(dpSettings_Renamed.sProfileDir, "AdobeRGB1998.icc")
                 Case Else
                     sPPtr = ""
             End Select
@@ -466,8 +466,8 @@ Error_Handler:
                 If useProfiles.outputProfile <> "" Then
                     sOutputProfile = useProfiles.outputProfile
                 Else
-                    If File.Exists(dpSettings.sICC_WEB) Then
-                        sOutputProfile = dpSettings.sICC_WEB
+                    If File.Exists(dpSettings_Renamed.sICC_WEB) Then
+                        sOutputProfile = dpSettings_Renamed.sICC_WEB
                     End If
                 End If
             Case "Printer"
@@ -482,12 +482,12 @@ Error_Handler:
             ' Working and File do not check that the file exists here; the ICC and Proof branches
             ' below do.
             Case "Working" ' Working
-                sOutputProfile = dpSettings.sICC_WORKING
+                sOutputProfile = dpSettings_Renamed.sICC_WORKING
             Case "File"
-                sOutputProfile = dpSettings.sICC_WORKING
+                sOutputProfile = dpSettings_Renamed.sICC_WORKING
             Case "Monitor"
-                If File.Exists(dpSettings.sICC_MONITOR) Then
-                    sOutputProfile = dpSettings.sICC_MONITOR
+                If File.Exists(dpSettings_Renamed.sICC_MONITOR) Then
+                    sOutputProfile = dpSettings_Renamed.sICC_MONITOR
                 End If
             Case Else
         End Select
@@ -496,7 +496,7 @@ Error_Handler:
         ' INPUT PROFILE - Always does the same
         ''''''''''''''''''''''''''''''''''''''
         ' First figure out what color management we're supposed to be using
-        Select Case dpSettings.sColorCorrect
+        Select Case dpSettings_Renamed.sColorCorrect
             ' With colour correction off, this returns before any input profile is chosen, so
             ' inputProfile stays empty.
             Case "Off"
@@ -514,8 +514,8 @@ Error_Handler:
                 ' In Proof mode only screen output gets a proof (printer) profile. Other output
                 ' types keep whatever outputProfile already holds.
                 If (useProfiles.outputType = "Monitor") Then
-                    If File.Exists(dpSettings.sICC_PRINTER) Then
-                        useProfiles.proofProfile = dpSettings.sICC_PRINTER
+                    If File.Exists(dpSettings_Renamed.sICC_PRINTER) Then
+                        useProfiles.proofProfile = dpSettings_Renamed.sICC_PRINTER
                     Else
                         useProfiles.proofProfile = ""
                     End If
@@ -549,28 +549,28 @@ Error_Handler:
                     Select Case sColorSpace
                         ' Do MODE2 (Adobe RGB 1998)
                         Case "MODE2"
-                            If File.Exists(dpSettings.sICC_D1X_MODE2) Then
-                                useProfiles.inputProfile = dpSettings.sICC_D1X_MODE2
+                            If File.Exists(dpSettings_Renamed.sICC_D1X_MODE2) Then
+                                useProfiles.inputProfile = dpSettings_Renamed.sICC_D1X_MODE2
                             Else
-                                useProfiles.inputProfile = dpSettings.sICC_WORKING
+                                useProfiles.inputProfile = dpSettings_Renamed.sICC_WORKING
                             End If
                         Case "MODE1", "MODE3"
 
                             ' Do MODE1 or 3 (Nikon Multi-sRGB)
-                            If File.Exists(dpSettings.sICC_D1X_MODE1) Then
-                                useProfiles.inputProfile = dpSettings.sICC_D1X_MODE1
+                            If File.Exists(dpSettings_Renamed.sICC_D1X_MODE1) Then
+                                useProfiles.inputProfile = dpSettings_Renamed.sICC_D1X_MODE1
                             Else
                                 ' When the MODE1 profile file is missing, the web profile (sRGB by
                                 ' default) stands in.
-                                useProfiles.inputProfile = dpSettings.sICC_WEB ' use sRGB here since the serial output is sRGB
+                                useProfiles.inputProfile = dpSettings_Renamed.sICC_WEB ' use sRGB here since the serial output is sRGB
                             End If
                         Case Else
                             sModel = eStruct.EXIF.Model
                             Select Case sModel
                                 Case "NIKON D1"
-                                    useProfiles.inputProfile = dpSettings.sICC_D1 ' Only attach profile if the sCamera is a D1
+                                    useProfiles.inputProfile = dpSettings_Renamed.sICC_D1 ' Only attach profile if the sCamera is a D1
                                 Case "CANON EOS-1D", "CANON EOS D30", "CANON EOS D60"
-                                    useProfiles.inputProfile = dpSettings.sICC_1D ' default AdobeRGB1998.icc
+                                    useProfiles.inputProfile = dpSettings_Renamed.sICC_1D ' default AdobeRGB1998.icc
                                 Case Else
                                     ' Keep profile from getting tagged into our system if it's not a Nikon D1 or EOS-1D camera
                                     useProfiles.inputProfile = ""
@@ -580,7 +580,7 @@ Error_Handler:
 
             Case imageFileType.dp_image_file_1DRaw
                 ' Canon profile (default AdobeRGB1998)
-                useProfiles.inputProfile = dpSettings.sICC_1D
+                useProfiles.inputProfile = dpSettings_Renamed.sICC_1D
 
             Case imageFileType.dp_image_file_CanonJPEG
 
@@ -590,41 +590,41 @@ Error_Handler:
                     useProfiles.inputProfile = sArrayPtr
                     useProfiles.bDeleteInputProfile = True
                 Else
-                    useProfiles.inputProfile = dpSettings.sICC_1D
+                    useProfiles.inputProfile = dpSettings_Renamed.sICC_1D
                 End If
             Case imageFileType.dp_image_file_d1raw
-                If File.Exists(dpSettings.sICC_D1_RAW) Then
-                    useProfiles.inputProfile = dpSettings.sICC_D1_RAW
+                If File.Exists(dpSettings_Renamed.sICC_D1_RAW) Then
+                    useProfiles.inputProfile = dpSettings_Renamed.sICC_D1_RAW
                     ' useStructProfile is set only when the model's RAW profile file exists, and
                     ' it is what makes the result -1.
                     useStructProfile = True
                 Else
-                    useProfiles.inputProfile = dpSettings.sICC_WORKING
+                    useProfiles.inputProfile = dpSettings_Renamed.sICC_WORKING
                 End If
             Case imageFileType.dp_image_file_d1xraw
-                If File.Exists(dpSettings.sICC_D1X_RAW) Then
-                    useProfiles.inputProfile = dpSettings.sICC_D1X_RAW
+                If File.Exists(dpSettings_Renamed.sICC_D1X_RAW) Then
+                    useProfiles.inputProfile = dpSettings_Renamed.sICC_D1X_RAW
                     useStructProfile = True
                 Else
                     ' Default MODE2 (Adobe RGB)
-                    If File.Exists(dpSettings.sICC_D1X_MODE2) Then
-                        useProfiles.inputProfile = dpSettings.sICC_D1X_MODE2
+                    If File.Exists(dpSettings_Renamed.sICC_D1X_MODE2) Then
+                        useProfiles.inputProfile = dpSettings_Renamed.sICC_D1X_MODE2
                     Else
                         ' Final resort - use the working profile
-                        useProfiles.inputProfile = dpSettings.sICC_WORKING
+                        useProfiles.inputProfile = dpSettings_Renamed.sICC_WORKING
                     End If
                 End If
             Case imageFileType.dp_image_file_d1hraw, imageFileType.dp_image_file_d100raw
-                If File.Exists(dpSettings.sICC_D1H_RAW) Then
-                    useProfiles.inputProfile = dpSettings.sICC_D1H_RAW
+                If File.Exists(dpSettings_Renamed.sICC_D1H_RAW) Then
+                    useProfiles.inputProfile = dpSettings_Renamed.sICC_D1H_RAW
                     useStructProfile = True
                 Else
                     ' Default MODE2 (Adobe RGB)
-                    If File.Exists(dpSettings.sICC_D1X_MODE2) Then
-                        useProfiles.inputProfile = dpSettings.sICC_D1X_MODE2
+                    If File.Exists(dpSettings_Renamed.sICC_D1X_MODE2) Then
+                        useProfiles.inputProfile = dpSettings_Renamed.sICC_D1X_MODE2
                     Else
                         ' Final resort - use the working profile
-                        useProfiles.inputProfile = dpSettings.sICC_WORKING
+                        useProfiles.inputProfile = dpSettings_Renamed.sICC_WORKING
                     End If
                 End If
             Case imageFileType.dp_image_file_JPEG, imageFileType.dp_image_file_TIF
@@ -636,7 +636,7 @@ Error_Handler:
                     useProfiles.inputProfile = "" ' unprofiled images are not profiled
                 End If
             Case imageFileType.dp_image_file_Cache
-                useProfiles.inputProfile = dpSettings.sICC_WORKING
+                useProfiles.inputProfile = dpSettings_Renamed.sICC_WORKING
                 useProfiles.bDeleteInputProfile = False
         End Select
 
@@ -740,10 +740,10 @@ Error_Handler:
 
         ' The buffer is filled with MAX_PATH null characters; GetColorDirectory writes into it,
         ' and trailing nulls are cut off below.
-        cPath = New [String](vbNullChar, winCode.MAX_PATH)
+        cPath = New [String](vbNullChar, device.MAX_PATH)
 
         sDir = ""
-        iSize = winCode.MAX_PATH
+        iSize = device.MAX_PATH
         iSize = winCode.GetColorDirectory(sDir, cPath, iSize)
 
         ' GetColorDirectory returns nonzero on success; on failure an empty string means no colour

@@ -4,9 +4,9 @@ Option Explicit On
 Imports Microsoft.VisualBasic.Compatibility
 Imports System.Runtime.InteropServices
 Imports DevExpress
-Imports RalroMex.exifCode
+Imports DigitalPro.exifCode
 
-Namespace RalroMex
+Namespace DigitalPro
 Friend Class clCanon
 	'==============================================================================================================
 	' Module:       clCanon
@@ -64,7 +64,7 @@ Friend Class clCanon
 
     End Function
 
-    Friend Shared Function LoadMeta(ByVal sFileName As String, ByVal pMeta As RalroMex.imageDB.ImageMetaData) As Boolean
+    Friend Shared Function LoadMeta(ByVal sFileName As String, ByVal pMeta As DigitalPro.imageDB.ImageMetaData) As Boolean
         Dim lhImage, hImage, lRetVal As Integer
         Dim structCDImgPropItem As CDTYPES.cdBaseImagePropertyStruct
         Dim pStgMedium As CDTYPES.cdStgMedium
@@ -444,7 +444,7 @@ Friend Class clCanon
     ''' </summary>
     Friend Shared Function ParseCanonBaseProperty(ByVal PropStruct As CDTYPES.cdBaseImagePropertyStruct, _
                                               ByVal cBuf() As Byte, _
-                                              ByVal pMeta As RalroMex.imageDB.ImageMetaData) As Boolean
+                                              ByVal pMeta As DigitalPro.imageDB.ImageMetaData) As Boolean
         ' Purpose: Parse a property int meta data.
 
         With PropStruct
@@ -468,7 +468,7 @@ Friend Class clCanon
 	
     Friend Shared Function ParseCanonProperty(ByVal PropStruct As CDTYPES.cdImagePropertyStruct, _
                                               ByVal cBuf() As Byte, _
-                                              ByVal pMeta As RalroMex.imageDB.ImageMetaData) As Boolean
+                                              ByVal pMeta As DigitalPro.imageDB.ImageMetaData) As Boolean
         ' Purpose: Parse a property int meta data.
 
         Try

@@ -1,5 +1,5 @@
 Imports DevExpress.XtraEditors.Repository
-Namespace RalroMex
+Namespace DigitalPro
 Partial Class ctlIPTCEditor
     Inherits DevExpress.XtraEditors.XtraUserControl
 

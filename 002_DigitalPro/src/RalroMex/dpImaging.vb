@@ -15,10 +15,10 @@ Imports Atalasoft.Imaging.ColorManagement
 
 Imports System.Threading.Thread
 Imports DevExpress.XtraEditors
-Imports RalroMex.imageDB
+Imports DigitalPro.imageDB
 Imports DevExpress.Xpo
 
-Namespace RalroMex
+Namespace DigitalPro
 Friend Class dpImaging
     Friend Shared TIFFReadRegion As Boolean
     Friend Shared TIFFReadFast As Boolean
@@ -1730,7 +1730,7 @@ HandleErr:
         Static xpPriority As XPCollection
 
         If xpPriority Is Nothing Then
-            xpPriority = New XPCollection(GetType(RalroMex.imageDB.Priority))
+            xpPriority = New XPCollection(GetType(DigitalPro.imageDB.Priority))
         End If
 
         ' Priority is ByRef, so a caller's 10 is changed to 0 here.
@@ -1738,7 +1738,7 @@ HandleErr:
 
         ' The lookup runs before the range check, so the collection needs an entry at every index
         ' passed in, including 0. The Static collection is loaded once and reused.
-        Dim tmpPriority As RalroMex.imageDB.Priority = CType(xpPriority.Object(CInt(Val(Priority.ToString))), RalroMex.imageDB.Priority)
+        Dim tmpPriority As DigitalPro.imageDB.Priority = CType(xpPriority.Object(CInt(Val(Priority.ToString))), DigitalPro.imageDB.Priority)
 
 
         Select Case CDbl(Val(Priority))
@@ -1958,7 +1958,7 @@ HandleErr:
 
 #End Region
 
-    Public Shared Function BalanceCRW(ByRef ctlEXIF As DPEXIFLib.DPEXIFCtrl, ByRef eStruct As RalroMex.imageDB.ImageMetaData, Optional ByVal Balance As Boolean = True) As Boolean
+    Public Shared Function BalanceCRW(ByRef ctlEXIF As DPEXIFLib.DPEXIFCtrl, ByRef eStruct As DigitalPro.imageDB.ImageMetaData, Optional ByVal Balance As Boolean = True) As Boolean
         ' With Balance the matrix is left enabled; without it the matrix is switched off and no
         ' values change. The function always returns False.
         If Balance Then

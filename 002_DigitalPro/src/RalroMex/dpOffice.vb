@@ -4,7 +4,7 @@ Imports System.IO
 Imports System.Reflection
 Imports DevExpress.XtraEditors
 
-Namespace RalroMex
+Namespace DigitalPro
 Module dpOffice
     Public Const DP_COLUMN_SEQUENCE_NUMBER As Short = 0
     Public Const DP_COLUMN_IMAGE_NAME As Short = 1 'C

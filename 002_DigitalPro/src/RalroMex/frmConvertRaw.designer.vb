@@ -1,4 +1,4 @@
-Namespace RalroMex
+Namespace DigitalPro
 Partial Class frmConvertRaw
     Inherits DevExpress.XtraEditors.XtraForm
 

@@ -1,9 +1,9 @@
 Option Explicit On 
 
 Imports DevExpress.XtraEditors
-Imports RalroMex.dpUtil
+Imports DigitalPro.dpUtil
 
-Namespace RalroMex
+Namespace DigitalPro
 Partial Friend Class frmConvertRaw
     Inherits DevExpress.XtraEditors.XtraForm
 

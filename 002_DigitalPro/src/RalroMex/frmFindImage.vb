@@ -1,38 +1,21 @@
 Imports DevExpress.XtraGrid
 Imports DevExpress.Utils.Drawing
 Imports DevExpress.Utils
-Imports RalroMex.dpImaging
+Imports DigitalPro.dpImaging
 Imports Atalasoft.Imaging
-Imports RalroMex.dpWorkSpace
+Imports DigitalPro.dpWorkSpace
 Imports DevExpress.XtraEditors
-Imports RalroMex.imageDB
+Imports DigitalPro.imageDB
 Imports DevExpress.XtraGrid.Views.Base
 Imports DevExpress.XtraReports.UI
 Imports System.ComponentModel
 Imports System.Collections
 
 
-Namespace RalroMex
+Namespace DigitalPro
 Partial Friend Class frmFindImage
     Inherits DevExpress.XtraEditors.XtraForm
 
-    Friend keywords As DevExpress.Xpo.XPCollection
-    Friend categories As DevExpress.Xpo.XPCollection
-    Private cImages As DevExpress.Xpo.XPCollection
-    ''' <summary>
-    ''' When Nothing, the display caption reads "Found All Images".
-    ''' </summary>
-    Private criteriaSearch As DevExpress.Data.Filtering.CriteriaOperator
-    Private m_CurRow As Integer
-    ''' <summary>
-    ''' Fixed top of the results grid, in client pixels. The resize handler pins the grid here.
-    ''' </summary>
-    Private Const GRID_VERTICAL As Integer = 370
-
-    Friend WithEvents gridImagesControl As DevExpress.XtraGrid.GridControl
-    Friend WithEvents boxPreview As Atalasoft.Imaging.WinControls.WorkspaceViewer
-    Friend WithEvents lblStatus As DevExpress.XtraBars.BarStaticItem
-    Friend WithEvents gridImages As DevExpress.XtraGrid.Views.BandedGrid.AdvBandedGridView
 
 #Region "Draw Thumbnail Cell"
 

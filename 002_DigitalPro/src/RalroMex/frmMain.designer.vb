@@ -1,4 +1,4 @@
-Namespace RalroMex
+Namespace DigitalPro
 Partial Class frmMain
     Inherits DevExpress.XtraEditors.XtraForm
 

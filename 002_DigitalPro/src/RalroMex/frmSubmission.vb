@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Imports RalroMex.dpUtil
+Imports DigitalPro.dpUtil
 Imports System.IO
 Imports ICSharpCode.SharpZipLib.Zip
 Imports System.Text
@@ -10,28 +10,10 @@ Imports Atalasoft.Imaging.Codec
 Imports Atalasoft.Imaging.WinControls
 Imports DevExpress.XtraEditors
 
-Namespace RalroMex
+Namespace DigitalPro
 Partial Friend Class frmSubmission
 	Inherits DevExpress.XtraEditors.XtraForm
 
-    Private pWebOptions As frmWebGallery.WebGalleryOptions 'class to store settings for the web gallery
-	Private mvarCollection As SortedList
-	Private bCancel As Boolean
-	Private bRunning As Boolean
-
-    Public WithEvents btnStop As DevExpress.XtraEditors.SimpleButton
-    Public WithEvents lblProgress As System.Windows.Forms.Label
-    Public WithEvents lstWebTemplates As System.Windows.Forms.ComboBox
-    Public WithEvents txtColumns As System.Windows.Forms.TextBox
-    Public WithEvents txtRows As System.Windows.Forms.TextBox
-    Public WithEvents chkPreview As DevExpress.XtraEditors.CheckEdit
-    Public WithEvents txtThumbnailSize As System.Windows.Forms.TextBox
-    Public WithEvents chkWebPages As DevExpress.XtraEditors.CheckEdit
-    Public WithEvents ctlWeb As AxDPWEBLib.AxDPWeb
-    Friend WithEvents ctlImagePreview As Atalasoft.Imaging.WinControls.WorkspaceViewer
-    Friend WithEvents txtPassword As DevExpress.XtraEditors.TextEdit
-    Public WithEvents chkRemoveWhenZipped As DevExpress.XtraEditors.CheckEdit
-    Public WithEvents chkZIPEmail As DevExpress.XtraEditors.CheckEdit
 
     Private Sub OKButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles OKButton.Click
         Dim iRet As Integer

@@ -1,12 +1,12 @@
 Imports System.IO
-Imports RalroMex.rcError
-Imports RalroMex.DP
+Imports DigitalPro.rcError
+Imports DigitalPro.DP
 Imports Atalasoft.Imaging.Codec
 Imports Atalasoft.Imaging
 Imports System.Collections
 Imports DevExpress.XtraEditors
 
-Namespace RalroMex
+Namespace DigitalPro
 ''' <summary>
 ''' Catalogs image folders into an archive folder of low quality JPEG proxies. Each proxy is tagged
 ''' with the source volume's serial number, its volume name and its path without the drive letter.
@@ -135,8 +135,8 @@ Public Module offlineCode
                         sNewImageFile = IO.Path.Combine(sDir, DP.dpSafeName(fInfo.Name, DP_OFFLINE_EXTENSION))
                         lResult = cImage.LoadFile(cw, 0, dpImaging.imageType.Save, NewInfo, True, False, Nothing, False)
                         If lResult = 0 Then
-                            dpImaging.lWidth = RalroMex.dpImaging.PreviewWidth
-                            dpImaging.lHeight = RalroMex.dpImaging.PreviewHeight
+                            dpImaging.lWidth = DigitalPro.dpImaging.PreviewWidth
+                            dpImaging.lHeight = DigitalPro.dpImaging.PreviewHeight
                             ' An image of exactly 570 x 375 keeps its size. Other images shrink
                             ' only when they are larger than the preview in both width and height.
                             If cw.Image.Width = 570 And cw.Image.Height = 375 Then

@@ -1,5 +1,5 @@
 Option Explicit On
-Namespace RalroMex
+Namespace DigitalPro
 ''' <summary>
 ''' A full error code is a component base plus an error id in the low 16 bits. For example,
 ''' cdERROR_SDK_COMPONENTID + cdFIE_NOT_FOUND is &amp;H2000022, and &amp;H2000022 And

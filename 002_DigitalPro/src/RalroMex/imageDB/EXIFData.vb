@@ -1,6 +1,6 @@
 Imports DevExpress.Xpo
 
-Namespace RalroMex.imageDB
+Namespace DigitalPro.imageDB
     ''' <summary>
     ''' Maps to table Image_EXIF_Data. Each rational value is stored as two integer columns, _N and
     ''' _D, and exposed through a NonPersistent eRational property that XPO does not store. Unlike

@@ -1,6 +1,6 @@
 Imports DevExpress.Xpo
 
-Namespace RalroMex.imageDB
+Namespace DigitalPro.imageDB
     ''' <summary>
     ''' Maps to table Image_IPTC_Data. Every text field starts as "", so a new record never holds
     ''' Nothing here; the Size values are the column lengths that TrimData cuts to before saving.

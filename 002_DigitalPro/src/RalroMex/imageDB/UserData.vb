@@ -1,6 +1,6 @@
 Imports DevExpress.Xpo
 
-Namespace RalroMex.imageDB
+Namespace DigitalPro.imageDB
     ''' <summary>
     ''' Ten free-text fields of up to 32 characters each. XPObject supplies its own integer key, so
     ''' no OID is declared.

@@ -2,7 +2,7 @@ Imports DevExpress.Xpo.Metadata
 Imports DevExpress.Xpo
 Imports DevExpress.Xpo.DB
 
-Namespace RalroMex.imageDB
+Namespace DigitalPro.imageDB
 
     ''' <summary>
     ''' Keyed by its name (up to 32 characters), so a second scene with the same name collides on

@@ -1,7 +1,7 @@
 Imports DevExpress.Xpo.DB
 Imports DevExpress.Xpo.Metadata
 
-Namespace RalroMex.imageDB
+Namespace DigitalPro.imageDB
     Friend Class dbUtilities
 
         ''' <summary>

@@ -14,7 +14,7 @@ Imports DevExpress.Xpo
 Imports DevExpress.Xpo.Helpers
 Imports DevExpress.Xpo.Metadata
 
-Namespace RalroMex.imageDB
+Namespace DigitalPro.imageDB
 <Persistent("Images")> _
 Friend Class ImageMetaData
     Inherits DPBaseObject
@@ -777,7 +777,7 @@ Friend Class ImageMetaData
     Public Overrides Sub AfterConstruction()
         ' XPO calls AfterConstruction only for newly created objects, so the machine name records
         ' where the record was created, not where it was loaded.
-        MachineName = RalroMex.dpUtil.WNet.MachineName
+        MachineName = DigitalPro.dpUtil.WNet.MachineName
     End Sub
 
     Friend Function ReloadVolatileData() As Boolean
