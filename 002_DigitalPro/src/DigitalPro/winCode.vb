@@ -401,7 +401,7 @@ Public Module winCode
     'Messaging API
     '**************************************************************************
     Declare Function GetLastError Lib "kernel32" () As Integer
-    Declare Function DeleteObject Lib "gdi32" (ByVal hObject As Integer) As Integer
+    Declare Function DeleteObject Lib "gdi32" (ByVal hObject As Long) As Integer
     ''' <summary>
     ''' Milliseconds since boot in a signed Integer. It turns negative after 2^31 ms, about 24.8
     ''' days, so compare differences, not raw values.
@@ -431,7 +431,7 @@ Public Module winCode
     Declare Function CreateColorSpace Lib "gdi32" Alias "CreateColorSpaceA" (ByRef lplogcolorspace As LOGCOLORSPACE) As Integer
     Declare Function GetColorSpace Lib "gdi32" (ByVal hdc As Integer) As Integer
     Declare Function SetColorSpace Lib "gdi32" (ByVal hdc As Integer, ByVal hColor As Integer) As Integer
-    Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As Integer, ByVal lpOperation As String, ByVal lpFile As String, ByVal lpParameters As String, ByVal lpDirectory As String, ByVal nShowCmd As Integer) As Integer
+    Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteA" (ByVal hwnd As Integer, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpOperation As String, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpFile As String, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpParameters As String, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpDirectory As String, ByVal nShowCmd As Integer) As Integer
 
     '*************************************************************************************************************
     'Windows API Call for time zone information
