@@ -1,0 +1,109 @@
+// Stand-in for Atalasoft DotImage: image encoders on System.Drawing. JPEG is written with the given
+// quality and, when the image carries an ICC profile with data, the profile in APP2 segments.
+// TIFF is written single-page (GDI+ under Mono cannot add pages).
+using System;
+using System.Drawing;
+using System.Drawing.Imaging;
+using System.IO;
+using System.Linq;
+using Atalasoft.Imaging.Metadata;
+
+namespace Atalasoft.Imaging.Codec
+{
+    public abstract class ImageEncoder
+    {
+        public abstract void Save(Stream stream, AtalaImage image, ProgressEventHandler progress);
+
+        internal static ImageCodecInfo Codec(ImageFormat format)
+        {
+            return ImageCodecInfo.GetImageEncoders().First(c => c.FormatID == format.Guid);
+        }
+
+        internal static Bitmap Opaque(AtalaImage image)
+        {
+            image.CheckAlive();
+            return image.Bitmap.PixelFormat == System.Drawing.Imaging.PixelFormat.Format24bppRgb
+                ? image.Bitmap : BitmapUtil.Convert(image.Bitmap, System.Drawing.Imaging.PixelFormat.Format24bppRgb);
+        }
+    }
+
+    public class JpegEncoder : ImageEncoder
+    {
+        public JpegEncoder() : this(80) { }
+        public JpegEncoder(int quality) { Quality = quality; }
+
+        /// <summary>0 to 100.</summary>
+        public int Quality { get; set; }
+
+        public override void Save(Stream stream, AtalaImage image, ProgressEventHandler progress)
+        {
+            var bmp = Opaque(image);
+            var ms = new MemoryStream();
+            try
+            {
+                using (var ep = new EncoderParameters(1))
+                {
+                    ep.Param[0] = new EncoderParameter(Encoder.Quality, (long)Math.Max(0, Math.Min(100, Quality)));
+                    bmp.Save(ms, Codec(ImageFormat.Jpeg), ep);
+                }
+            }
+            finally { if (!ReferenceEquals(bmp, image.Bitmap)) bmp.Dispose(); }
+            var bytes = ms.ToArray();
+            var icc = image.ColorProfile == null ? null : image.ColorProfile.Data;
+            if (icc != null && icc.Length > 0) bytes = InsertIcc(bytes, icc);
+            stream.Write(bytes, 0, bytes.Length);
+            if (progress != null) progress(this, new ProgressEventArgs(1, 1));
+        }
+
+        /// <summary>Puts ICC_PROFILE APP2 segments after SOI and any APP0/APP1 segments.</summary>
+        internal static byte[] InsertIcc(byte[] jpeg, byte[] icc)
+        {
+            int at = 2;
+            while (at + 4 < jpeg.Length && jpeg[at] == 0xFF && (jpeg[at + 1] == 0xE0 || jpeg[at + 1] == 0xE1))
+                at += 2 + ((jpeg[at + 2] << 8) | jpeg[at + 3]);
+            var outp = new MemoryStream();
+            outp.Write(jpeg, 0, at);
+            const int chunk = 65519;
+            int n = (icc.Length + chunk - 1) / chunk;
+            for (int i = 0; i < n; i++)
+            {
+                int len = Math.Min(chunk, icc.Length - i * chunk);
+                int seg = len + 16;
+                outp.WriteByte(0xFF); outp.WriteByte(0xE2); outp.WriteByte((byte)(seg >> 8)); outp.WriteByte((byte)seg);
+                var sig = System.Text.Encoding.ASCII.GetBytes("ICC_PROFILE\0");
+                outp.Write(sig, 0, sig.Length);
+                outp.WriteByte((byte)(i + 1)); outp.WriteByte((byte)n);
+                outp.Write(icc, i * chunk, len);
+            }
+            outp.Write(jpeg, at, jpeg.Length - at);
+            return outp.ToArray();
+        }
+    }
+
+    public class BmpEncoder : ImageEncoder
+    {
+        public override void Save(Stream stream, AtalaImage image, ProgressEventHandler progress)
+        {
+            image.CheckAlive();
+            image.Bitmap.Save(stream, ImageFormat.Bmp);
+        }
+    }
+
+    public class PngEncoder : ImageEncoder
+    {
+        public override void Save(Stream stream, AtalaImage image, ProgressEventHandler progress)
+        {
+            image.CheckAlive();
+            image.Bitmap.Save(stream, ImageFormat.Png);
+        }
+    }
+
+    public class TiffEncoder : ImageEncoder
+    {
+        public override void Save(Stream stream, AtalaImage image, ProgressEventHandler progress)
+        {
+            image.CheckAlive();
+            image.Bitmap.Save(stream, ImageFormat.Tiff);
+        }
+    }
+}
