@@ -656,7 +656,7 @@ proc_exit:
 
     End Sub
 
-    Private Function WriteBag(ByVal xmldoc As XmlDocument, ByVal ToNode As XmlNode, ByVal DataValues) As Boolean
+    Private Function WriteBag(ByVal xmldoc As XmlDocument, ByVal ToNode As XmlNode, ByVal DataValues As Object) As Boolean
         Dim sElement As String
         Try
             ' DataValues is untyped, so Count is resolved at run time: a value without Count

@@ -1,7 +1,6 @@
 Imports DigitalPro.DPCONSTANTS
 Imports System.IO
 Imports System.Data.SqlClient
-Imports Scripting = Microsoft.Vbe.Interop
 Imports vb = Microsoft.VisualBasic
 Imports System.Xml
 Imports DigitalPro.DP
