@@ -143,10 +143,10 @@ Public Module iniCode
                     If System.IO.Directory.Exists(System.IO.Path.GetPathRoot(sFileCabinetDir)) Then
                         System.IO.Directory.CreateDirectory(sFileCabinetDir)
                         If Not System.IO.Directory.Exists(sFileCabinetDir) Then
-                            sFileCabinetDir = "C:\Photos"
+                            sFileCabinetDir = If(Environment.OSVersion.Platform = PlatformID.Unix, System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "Photos"), "C:\Photos")
                         End If
                     Else
-                        sFileCabinetDir = "C:\Photos"
+                        sFileCabinetDir = If(Environment.OSVersion.Platform = PlatformID.Unix, System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "Photos"), "C:\Photos")
                     End If
                 Catch ex As Exception
                 End Try

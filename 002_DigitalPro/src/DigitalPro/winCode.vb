@@ -615,7 +615,7 @@ SetWallPaperErr:
                     Try
                         ' The shell is not asked for this folder. The setup dialog is shown, and
                         ' "C:\Photos" is then returned whatever the dialog did.
-                        vPath = "C:\Photos"
+                        vPath = If(Environment.OSVersion.Platform = PlatformID.Unix, System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "Photos"), "C:\Photos")
                         Dim frm As New frmSetup
                         frm.WindowState = FormWindowState.Normal
                         frm.ShowDialog()
