@@ -24,6 +24,8 @@ Partial Friend Class frmMain
 	#Region " Windows Form Designer generated code "
 
     Friend WithEvents btnZalbeZaLLC As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnWildlifeResearchPhotography As DevExpress.XtraBars.BarLargeButtonItem
+    Friend WithEvents btnObviDex As DevExpress.XtraBars.BarLargeButtonItem
 
 	#End Region
 

@@ -238,6 +238,9 @@ Partial Class frmMain
         Me.subWebSites = New DevExpress.XtraBars.BarSubItem
         Me.btnDigitalProProductPage = New DevExpress.XtraBars.BarLargeButtonItem
         Me.btnDigitalProSupportResources = New DevExpress.XtraBars.BarLargeButtonItem
+        Me.btnWildlifeResearchPhotography = New DevExpress.XtraBars.BarLargeButtonItem
+        Me.btnZalbeZaLLC = New DevExpress.XtraBars.BarLargeButtonItem
+        Me.btnObviDex = New DevExpress.XtraBars.BarLargeButtonItem
         Me.btnTorsaBex = New DevExpress.XtraBars.BarLargeButtonItem
         Me.btnPrivoZa = New DevExpress.XtraBars.BarLargeButtonItem
         Me.btnCardinalPhoto = New DevExpress.XtraBars.BarLargeButtonItem

@@ -44,7 +44,7 @@ Namespace DigitalPro
         Private WithEvents dockManager As DevExpress.XtraBars.Docking.DockManager
         Private WithEvents dockLightTable As DevExpress.XtraBars.Docking.DockPanel
         Private WithEvents DockPanel1_Container As DevExpress.XtraBars.Docking.ControlContainer
-        Private WithEvents dockFileCabinet As DevExpress.XtraBars.Docking.DockPanel
+        Friend WithEvents dockFileCabinet As DevExpress.XtraBars.Docking.DockPanel
         Private WithEvents DockPanel2_Container As DevExpress.XtraBars.Docking.ControlContainer
         Private WithEvents dockProjects As DevExpress.XtraBars.Docking.DockPanel
         Private WithEvents DockPanel3_Container As DevExpress.XtraBars.Docking.ControlContainer
@@ -59,7 +59,7 @@ Namespace DigitalPro
         Public WithEvents dockCollections2 As DevExpress.XtraBars.Docking.DockPanel
         Private WithEvents menuCatRefresh As System.Windows.Forms.MenuItem
         Private WithEvents dockImageInfo As DevExpress.XtraBars.Docking.DockPanel
-        Private WithEvents dockHistogram As DevExpress.XtraBars.Docking.DockPanel
+        Friend WithEvents dockHistogram As DevExpress.XtraBars.Docking.DockPanel
         Private WithEvents Panel1 As DevExpress.XtraEditors.PanelControl
         Private WithEvents gBrowser As DevExpress.XtraNavBar.NavBarGroup
         Private WithEvents RepositoryItemTextEdit3 As RepositoryItemTextEdit
@@ -82,11 +82,11 @@ Namespace DigitalPro
         Private WithEvents btnReportImageDesign As DevExpress.XtraBars.BarLargeButtonItem
         Private WithEvents subLaunchApplication As DevExpress.XtraBars.BarSubItem
         Private WithEvents menuDeleteCategory As System.Windows.Forms.MenuItem
-        Private WithEvents btnLaunchEditor1 As DevExpress.XtraBars.BarLargeButtonItem
-        Private WithEvents btnLaunchEditor3 As DevExpress.XtraBars.BarLargeButtonItem
-        Private WithEvents btnLaunchEditor4 As DevExpress.XtraBars.BarLargeButtonItem
-        Private WithEvents btnLaunchEditor2 As DevExpress.XtraBars.BarLargeButtonItem
-        Private WithEvents treeKeywords As cSmartTree
+        Friend WithEvents btnLaunchEditor1 As DevExpress.XtraBars.BarLargeButtonItem
+        Friend WithEvents btnLaunchEditor3 As DevExpress.XtraBars.BarLargeButtonItem
+        Friend WithEvents btnLaunchEditor4 As DevExpress.XtraBars.BarLargeButtonItem
+        Friend WithEvents btnLaunchEditor2 As DevExpress.XtraBars.BarLargeButtonItem
+        Friend WithEvents treeKeywords As cSmartTree
         Private WithEvents panelContainer1 As DevExpress.XtraBars.Docking.DockPanel
         Private WithEvents btnWindowImageInfo As DevExpress.XtraBars.BarLargeButtonItem
         Private WithEvents btnWindowCategories As DevExpress.XtraBars.BarLargeButtonItem
@@ -108,7 +108,7 @@ Namespace DigitalPro
         ''' A DefaultLookAndFeel component sets the look and feel for every DevExpress control that
         ''' keeps the default setting, across the application, not just on this form.
         ''' </summary>
-        Private WithEvents lafDefault As DevExpress.LookAndFeel.DefaultLookAndFeel
+        Friend WithEvents lafDefault As DevExpress.LookAndFeel.DefaultLookAndFeel
         Private WithEvents btnLightTableCaption4 As DevExpress.XtraBars.BarLargeButtonItem
         Private WithEvents btnLightTableCaption5 As DevExpress.XtraBars.BarLargeButtonItem
         Private WithEvents menuCatContext As System.Windows.Forms.ContextMenu
@@ -120,7 +120,7 @@ Namespace DigitalPro
         ''' State and handlers on one do not affect the other.
         ''' </summary>
         Private WithEvents ctlBrowseImages As ctlFileCabinet
-        Private WithEvents ctlFileImages As ctlFileCabinet
+        Friend WithEvents ctlFileImages As ctlFileCabinet
         Private WithEvents barVideoMenu As DevExpress.XtraBars.BarSubItem
         Private WithEvents RepositoryItemTextEdit5 As RepositoryItemTextEdit
         Private WithEvents btnVideosEditingImages As DevExpress.XtraBars.BarLargeButtonItem
@@ -132,7 +132,7 @@ Namespace DigitalPro
         Private WithEvents BarDockControl2 As DevExpress.XtraBars.BarDockControl
         Private WithEvents BarDockControl3 As DevExpress.XtraBars.BarDockControl
         Private WithEvents BarDockControl4 As DevExpress.XtraBars.BarDockControl
-        Private WithEvents subPriority As DevExpress.XtraBars.BarSubItem
+        Friend WithEvents subPriority As DevExpress.XtraBars.BarSubItem
         Public WithEvents btnRecordEvent As DevExpress.XtraBars.BarLargeButtonItem
         Private WithEvents btnSortPriority As DevExpress.XtraBars.BarLargeButtonItem
         Private WithEvents RepositoryItemTextEdit1 As RepositoryItemTextEdit
@@ -180,8 +180,8 @@ Namespace DigitalPro
         Private WithEvents btnDigitalLoupe As DevExpress.XtraBars.BarLargeButtonItem
         Private WithEvents btnUndo As DevExpress.XtraBars.BarLargeButtonItem
         Private WithEvents subView As DevExpress.XtraBars.BarSubItem
-        Private WithEvents btnShowMarked As DevExpress.XtraBars.BarLargeButtonItem
-        Private WithEvents btnStatisticsWindow As DevExpress.XtraBars.BarLargeButtonItem
+        Friend WithEvents btnShowMarked As DevExpress.XtraBars.BarLargeButtonItem
+        Friend WithEvents btnStatisticsWindow As DevExpress.XtraBars.BarLargeButtonItem
         Private WithEvents btnToolbar As DevExpress.XtraBars.BarLargeButtonItem
         Private WithEvents subSortedby As DevExpress.XtraBars.BarSubItem
         Private WithEvents btnDateOldestFirst As DevExpress.XtraBars.BarLargeButtonItem

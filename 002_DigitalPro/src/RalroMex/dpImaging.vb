@@ -456,7 +456,7 @@ Friend Class dpImaging
     ''' image is still returned. The GDI handle from GetHbitmap belongs to the caller, who frees it
     ''' with DeleteObject.
     ''' </summary>
-    Friend Shared Function HBitmap(ByVal tWorkspace As dpWorkspace) As Integer
+    Friend Shared Function HBitmap(ByVal tWorkspace As dpWorkspace) As Long
         ' Draw the image to the workspace
         ' take the tWorkspace image, convert it, and pass it back to the lighttable
         ' CODE ADDITION FOR MONITOR COLOR CORRECTION ON DISPLAY
@@ -477,7 +477,7 @@ Friend Class dpImaging
         Catch exp As Exception
             dpEx(exp, "Error color managing light table", False)
         End Try
-        Return tWorkspace.Image.ToBitmap().GetHbitmap().ToInt32
+        Return tWorkspace.Image.ToBitmap().GetHbitmap().ToInt64
 
     End Function ' HBitmap
 
@@ -1334,6 +1334,12 @@ Friend Class dpImaging
         dp_image_thumb_large
         dp_image_thumb_any
         dp_image_actual
+        dp_image_web
+        dp_proof
+        dp_true
+        dp_sample
+        it_ALL
+        Save
     End Enum
 
     Public Enum imageFileType
