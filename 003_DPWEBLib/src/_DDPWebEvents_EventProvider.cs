@@ -35,7 +35,7 @@ namespace DPWEBLib
         {
             // Runs finalization cleanup now, then suppresses the finalizer so the cleanup does not
             // repeat.
-            Finalize();
+            typeof(object).GetMethod("Finalize", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(this, null);
             GC.SuppressFinalize(this);
         }
     }

@@ -8,13 +8,13 @@ namespace AxDPSYNCLib {
     [System.Windows.Forms.AxHost.ClsidAttribute("{4a937e46-ad1b-11d5-a856-0010b500717d}")]
     [System.ComponentModel.DefaultEventAttribute("Notify")]
     [System.ComponentModel.DesignTimeVisibleAttribute(true)]
-    public class AxDPSync : System.Windows.Forms.AxHost {
+    public class AxDPSync : AxHosting.AxHost {
         
         private DPSYNCLib._DDPSync ocx;
         
         private AxDPSyncEventMulticaster eventMulticaster;
         
-        private System.Windows.Forms.AxHost.ConnectionPointCookie cookie;
+        private AxHosting.AxHost.ConnectionPointCookie cookie;
         
         public AxDPSync() : 
                 base("4a937e46-ad1b-11d5-a856-0010b500717d") {
@@ -91,7 +91,7 @@ namespace AxDPSYNCLib {
                 // Subscribes the multicaster to the control's event interface; the cookie kept
                 // here is what DetachSink later disconnects. Any failure is swallowed, so Notify
                 // then simply never fires.
-                this.cookie = new System.Windows.Forms.AxHost.ConnectionPointCookie(this.ocx, this.eventMulticaster, typeof(DPSYNCLib._DDPSyncEvents));
+                this.cookie = new AxHosting.AxHost.ConnectionPointCookie(this.ocx, this.eventMulticaster, typeof(DPSYNCLib._DDPSyncEvents));
             }
             catch (System.Exception ) {
             }

@@ -8,7 +8,6 @@ namespace DPSYNCLib {
     /// This signature mirrors _DDPSyncEvents.Notify, and the BSTR arguments arrive as managed
     /// strings.
     /// </summary>
-    [TypeLibType(TypeLibTypeFlags.FHidden)]
     [ComVisible(false)]
     public delegate void _DDPSyncEvents_NotifyEventHandler(short type, [MarshalAs(UnmanagedType.BStr)] string pSrc, [MarshalAs(UnmanagedType.BStr)] string pDest);
     

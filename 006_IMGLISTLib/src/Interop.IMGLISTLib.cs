@@ -1153,7 +1153,7 @@ namespace IMGLISTLib
         {
             // Dispose runs the finalizer's cleanup directly. SuppressFinalize then stops the
             // garbage collector from running that cleanup a second time.
-            Finalize();
+            typeof(object).GetMethod("Finalize", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).Invoke(this, null);
             System.GC.SuppressFinalize(this);
         }
     }

@@ -498,8 +498,8 @@ LCreateLT1:
     Private Sub backgroundSetCell(ByVal iCell As Integer, ByVal myGeneration As Integer, ByVal tmpImage As clImage, Optional ByVal PreviewWorkspace As dpWorkspace = Nothing, Optional ByVal NeedPaint As Boolean = False, Optional ByVal OverrideExisting As Boolean = False)
         Dim tmpi As Integer
         Dim tmpStatusImage As dpWorkspace
-        Dim hmybmp As Integer = Nothing
-        Dim hmyOldbmp As Integer = Nothing
+        Dim hmybmp As Long = Nothing
+        Dim hmyOldbmp As Long = Nothing
         Dim LTCode As AxIMGLISTLib.AxImgList
         If tmpImage Is Nothing Then Exit Sub
         ' Stale requests are dropped before any control lookup, so a refilled table never gets
@@ -755,7 +755,7 @@ LCreateLT1:
         bBusy = True
         Dim wkThumb As New dpWorkspace
         wkThumb.Asynchronous = False
-        Dim iResult, hmybmp, hmyOldbmp, i As Integer
+        Dim iResult As Integer, hmybmp As Long, hmyOldbmp As Long, i As Integer
         Dim iCell As Short = 0
         Dim lIndex, myGeneration As Integer
         Dim oCellTotal As Object

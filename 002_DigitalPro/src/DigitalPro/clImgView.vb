@@ -345,7 +345,7 @@ Friend Class clImgView
     Friend Function SetBitmap(ByRef cell As Integer, ByRef ctlImage As Atalasoft.Imaging.AtalaImage) As Boolean
         Dim liData As Integer
         Dim ptrBM As System.IntPtr
-        Dim lBM As Integer
+        Dim lBM As Long
         Dim sCaption As String
         Dim tmpImage As clImage
         Dim pImageBM As System.Drawing.Bitmap
@@ -358,7 +358,7 @@ Friend Class clImgView
             pImageBM = ctlImage.ToBitmap
 
             ptrBM = pImageBM.GetHbitmap
-            lBM = ptrBM.ToInt32
+            lBM = ptrBM.ToInt64
 
             dpLog("==SetBitmap #: " & cell.ToString & " to: " & lBM.ToString, "", False)
             SafeSetCell(CShort(cell), lBM, sCaption, liData, "")
@@ -374,7 +374,7 @@ Friend Class clImgView
     ''' find cells by it. It is read before SetCell and written back after. An empty UserString
     ''' therefore keeps the current path.
     ''' </summary>
-    Friend Sub SafeSetCell(ByVal Cell As Integer, ByVal hBitmap As Integer, ByVal Caption As String, ByVal UserData As Integer, Optional ByVal UserString As String = "")
+    Friend Sub SafeSetCell(ByVal Cell As Integer, ByVal hBitmap As Long, ByVal Caption As String, ByVal UserData As Integer, Optional ByVal UserString As String = "")
         Dim sOldUserString As String
 
         If UserString = "" Then
@@ -420,7 +420,7 @@ Friend Class clImgView
         Dim gotImage As Boolean = False
         Dim sPreview As String
         Dim bNoImage As Boolean
-        Dim hBmp As Integer
+        Dim hBmp As Long
         Dim pImageBM As System.Drawing.Bitmap
         Dim bResized As Boolean
         Dim iHeight As Integer
@@ -676,7 +676,7 @@ Friend Class clImgView
     ''' </summary>
     Friend Sub PaintCaption(ByVal cell As Integer, ByVal tImage As clImage)
         Dim sCaption As String
-        Dim bmHandle As Integer
+        Dim bmHandle As Long
         Dim iData As Integer
 
         Try
@@ -1878,8 +1878,8 @@ Friend Class clImgView
         Dim tmpCollection As New SortedList
 
         Dim errCode As Integer
-        Dim hBmp As Integer
-        Dim newHBitmap As Integer
+        Dim hBmp As Long
+        Dim newHBitmap As Long
 
         Dim tmpImage As dpWorkspace
 
@@ -2483,7 +2483,7 @@ Friend Class clImgView
     ''' </summary>
     Friend Sub RotateAllDisplayed(ByVal targetImage As clImage, ByVal sKey As String, ByVal lAmount As Integer)
         Dim cellNum As Integer
-        Dim newBitmap As Integer
+        Dim newBitmap As Long
         Dim tImage As dpWorkspace
         Dim liData As Integer
         Dim bItem As clImage
@@ -2651,7 +2651,7 @@ errHandler:
     ''' ClearCell resets all glyphs before the repaint. The cell's user string is set to the full
     ''' path, and glyphs are painted only when there is a bitmap.
     ''' </summary>
-    Friend Sub PaintCell(ByVal iCell As Short, ByVal hBitmap As Integer, ByRef tmpImage As clImage, ByVal lKey As Integer, Optional ByVal ClearCell As Boolean = True)
+    Friend Sub PaintCell(ByVal iCell As Short, ByVal hBitmap As Long, ByRef tmpImage As clImage, ByVal lKey As Integer, Optional ByVal ClearCell As Boolean = True)
 
         Try
 
@@ -2702,7 +2702,7 @@ errHandler:
             For iColQty = 0 To fMain.lstGlyphs.Images.Count - 1
                 LiImage = fMain.lstGlyphs.Images(iColQty)
 
-                ImgList.SetGlyph(iColQty, LiImage.GetHbitmap.ToInt32, "ToolTip", CShort(iColQty))
+                ImgList.SetGlyph(iColQty, LiImage.GetHbitmap.ToInt64, "ToolTip", CShort(iColQty))
             Next
 
         Catch ex As Exception

@@ -24,7 +24,7 @@ Friend Class dpWorkspace
     Public Sub New()
         MyBase.New()
     End Sub
-    Sub New(ByVal lBitmap As Integer)
+    Sub New(ByVal lBitmap As Long)
         MyBase.New()
         Try
             LoadNEFBitmap(lBitmap)
@@ -92,7 +92,7 @@ Friend Class dpWorkspace
         End Try
     End Function
 
-    Friend Sub LoadNEFBitmap(ByVal lBitmap As Integer)
+    Friend Sub LoadNEFBitmap(ByVal lBitmap As Long)
         Dim Y As New AtalaImage
         Try
 
