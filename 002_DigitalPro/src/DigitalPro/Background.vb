@@ -2073,7 +2073,7 @@ LCreateLT1:
     Public Delegate Sub foreSetStatusDelegate(ByVal l As String, ByVal m As String, ByVal r As String)
 
     ' this procedure sets the main window status bar, switching to the UI thread when needed
-    Public Sub backSetStatus(ByVal sLeft As String, ByVal sMiddle As String, ByVal sRight As String, ByVal bBackground As Boolean, Optional ByVal bRefresh As Boolean = False)
+    Public Sub backSetStatus(ByVal sLeft As String, ByVal sMiddle As String, Optional ByVal sRight As String = "", Optional ByVal bBackground As Boolean = False, Optional ByVal bRefresh As Boolean = False)
         ' This static flag is shared by all threads. A status call that arrives while another is
         ' still running is dropped, not queued.
         Static bReset As Boolean

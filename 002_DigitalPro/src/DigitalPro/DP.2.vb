@@ -24,5 +24,25 @@ Partial Module DP
         DevExpress.XtraEditors.XtraMessageBox.Show(sMessage, SPLicense.AppName, MessageBoxButtons.OK, MessageBoxIcon.Warning)
     End Sub
 
+    ''' <summary>
+    ''' True in a release build, False where the DEBUG constant is set.
+    ''' </summary>
+    Public Function IsRelease() As Boolean
+#If DEBUG Then
+        Return False
+#Else
+        Return True
+#End If
+    End Function
+
+    ''' <summary>
+    ''' The character's code as a signed byte (-128 to 127), as EXIF SBYTE values are stored.
+    ''' </summary>
+    Public Function SignedChar(ByVal c As Char) As Integer
+        Dim i As Integer = AscW(c) And &HFF
+        If i > 127 Then i -= 256
+        Return i
+    End Function
+
 End Module
 End Namespace

@@ -868,7 +868,7 @@ L0:
     ''' "Office2003" and "Flat" are built-in styles; any other name is passed to DevExpress as a
     ''' skin name.
     ''' </summary>
-    Public Function SetSkin(ByVal SkinName As String) As Boolean
+    Public Function SetSkin(Optional ByVal SkinName As String = "") As Boolean
         If SkinName Is Nothing OrElse SkinName = "" Then
             SkinName = mvar_SkinName
         End If
@@ -1053,7 +1053,7 @@ L0:
     ''' sWorkingDir do not move the log. Lines are written only for the developer licences, in trace
     ''' mode, or when bForce is set.
     ''' </summary>
-    Public Sub dpLog(ByVal sKey As String, ByVal sValue As String, Optional ByVal bForce As Boolean = False)
+    Public Sub dpLog(ByVal sKey As String, Optional ByVal sValue As String = "", Optional ByVal bForce As Boolean = False)
         Static sWorkingDir As String
         Static oFile As StreamWriter
         Static oSyncFile As TextWriter

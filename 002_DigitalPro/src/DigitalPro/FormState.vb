@@ -120,7 +120,7 @@ Module FormState
     ''' <summary>
     ''' With LocationOnly True, the form keeps its current size and only its position is restored.
     ''' </summary>
-    Public Sub LoadWindowPosition(ByRef frmName As Form, ByVal LocationOnly As Boolean)
+    Public Sub LoadWindowPosition(ByRef frmName As Form, Optional ByVal LocationOnly As Boolean = False)
         Dim iCount As Integer
         Dim sLastWindow As String
         Dim iWState As Integer

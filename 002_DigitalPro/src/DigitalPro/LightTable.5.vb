@@ -3,6 +3,7 @@ Imports System.ComponentModel
 Imports DevExpress.XtraBars
 Imports DevExpress.XtraEditors
 Imports DevExpress.XtraEditors.Repository
+Imports DigitalPro.dpImaging
 
 
 Namespace DigitalPro

@@ -7,6 +7,7 @@ Imports System.Drawing
 Imports System.Windows.Forms
 Imports System.IO
 Imports System.Reflection
+Imports DigitalPro.dpImaging
 
 Namespace DigitalPro
 Module PSUtil

@@ -21,7 +21,7 @@ Public Module Shoots
         ' has that name.
         If System.IO.File.Exists(System.IO.Path.Combine(dpSettings_Renamed.sShootDir, sDirName)) Then
             'What kind of crackhead would do this?!
-            bOK = DevExpress.XtraEditors.XtraMessageBox.Show("There is already a file with the name: " & sDirName & ". Please choose another.", AppName & " Dialog", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            bOK = DevExpress.XtraEditors.XtraMessageBox.Show("There is already a file with the name: " & sDirName & ". Please choose another.", SPLicense.AppName & " Dialog", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Return Nothing
         End If
 

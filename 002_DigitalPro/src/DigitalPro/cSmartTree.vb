@@ -150,7 +150,7 @@ Partial Public Class cSmartTree
                             Exit Sub
                         End If
                         If NewItem IsNot Nothing Then
-                            newFullNodeName = CType(NewItem, imageDB.Category).FullPath()
+                            newFullNodeName = CType(NewItem, imageDB.Category).FullPath
                         End If
                     Case "Keywords"
                         Dim newname As String
@@ -174,7 +174,7 @@ Partial Public Class cSmartTree
                             NewItem = DPDB.CreateKeyword(newname, Parent, True)
                         End If
                         If NewItem IsNot Nothing Then
-                            newFullNodeName = CType(NewItem, imageDB.Keyword).KeywordName()
+                            newFullNodeName = CType(NewItem, imageDB.Keyword).KeywordName
                         End If
                 End Select
 

@@ -1740,7 +1740,7 @@ Friend Class clImgView
 
     End Sub
 
-    Friend Sub TagSelected(ByVal iValue As Integer, ByVal sKeyword As String)
+    Friend Sub TagSelected(ByVal iValue As Integer, Optional ByVal sKeyword As String = "")
         Dim tmpCollection As SortedList
 
         Try

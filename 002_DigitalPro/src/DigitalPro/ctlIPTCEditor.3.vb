@@ -42,7 +42,7 @@ Partial Public Class ctlIPTCEditor
         ' bEdited itself is not cleared here.
         Me.bEditedKeywords = False
         Me.bEditedCategories = False
-        Me.fileCode.bEdit = False
+        fileCode.bEdit = False
     End Sub
 
     Private Sub LoadCollectionsFromUI()
@@ -379,31 +379,31 @@ Partial Public Class ctlIPTCEditor
                 .cmbPriority.Items.Add("7 - " & GetSetting(SPLicense.RegName, "Labels", "Priority_7", "Archived"))
                 .cmbPriority.Items.Add("8 - " & GetSetting(SPLicense.RegName, "Labels", "Priority_8", "Low"))
 
-                .fileCode.fileListRead("IPTCObjectName.txt", Me.lblIPTCObjectName, True)
-                .fileCode.fileListRead("IPTCCategory.txt", Me.lblIPTCCategory, True)
-                .fileCode.fileListRead("IPTCByLine.txt", Me.lblIPTCByline, True)
-                .fileCode.fileListRead("IPTCByTitle.txt", Me.lblIPTCByTitle, True)
-                .fileCode.fileListRead("IPTCCopyright.txt", Me.lblIPTCCopyright, True)
-                .fileCode.fileListRead("IPTCCredit.txt", Me.lblIPTCCredit, True)
-                .fileCode.fileListRead("IPTCCaptWriter.txt", Me.lblIPTCCaptionWriter, True)
-                .fileCode.fileListRead("IPTCCity.txt", Me.lblIPTCCity, True)
-                .fileCode.fileListRead("IPTCState.txt", Me.lblIPTCState, True)
-                .fileCode.fileListRead("IPTCCountry1.txt", Me.lblIPTCCountry1, True)
-                .fileCode.fileListRead("IPTCCountry0.txt", Me.lblIPTCCountry0, True)
-                .fileCode.fileListRead("IPTCSuppCategories.txt", Me.lblIPTCSuppCategories, True)
+                fileCode.fileListRead("IPTCObjectName.txt", Me.lblIPTCObjectName, True)
+                fileCode.fileListRead("IPTCCategory.txt", Me.lblIPTCCategory, True)
+                fileCode.fileListRead("IPTCByLine.txt", Me.lblIPTCByline, True)
+                fileCode.fileListRead("IPTCByTitle.txt", Me.lblIPTCByTitle, True)
+                fileCode.fileListRead("IPTCCopyright.txt", Me.lblIPTCCopyright, True)
+                fileCode.fileListRead("IPTCCredit.txt", Me.lblIPTCCredit, True)
+                fileCode.fileListRead("IPTCCaptWriter.txt", Me.lblIPTCCaptionWriter, True)
+                fileCode.fileListRead("IPTCCity.txt", Me.lblIPTCCity, True)
+                fileCode.fileListRead("IPTCState.txt", Me.lblIPTCState, True)
+                fileCode.fileListRead("IPTCCountry1.txt", Me.lblIPTCCountry1, True)
+                fileCode.fileListRead("IPTCCountry0.txt", Me.lblIPTCCountry0, True)
+                fileCode.fileListRead("IPTCSuppCategories.txt", Me.lblIPTCSuppCategories, True)
 
                 ' This branch fills the headline, special instructions, transmission reference and
                 ' source lists from other files. The fields themselves stay the same.
                 If IsLiberty() Then
-                    .fileCode.fileListRead("LibertyPlant.txt", Me.lblIPTCHeadline, True)
-                    .fileCode.fileListRead("LibertyFY.txt", Me.lblIPTCSpecialInstructions, True)
-                    .fileCode.fileListRead("LibertySecurityLevel.txt", Me.lblIPTCTransRef, True)
-                    .fileCode.fileListRead("LibertyZone.txt", Me.lblIPTCSource, True)
+                    fileCode.fileListRead("LibertyPlant.txt", Me.lblIPTCHeadline, True)
+                    fileCode.fileListRead("LibertyFY.txt", Me.lblIPTCSpecialInstructions, True)
+                    fileCode.fileListRead("LibertySecurityLevel.txt", Me.lblIPTCTransRef, True)
+                    fileCode.fileListRead("LibertyZone.txt", Me.lblIPTCSource, True)
                 Else
-                    .fileCode.fileListRead("IPTCHeadline.txt", Me.lblIPTCHeadline, True)
-                    .fileCode.fileListRead("IPTCSpecialInstructions.txt", Me.lblIPTCSpecialInstructions, True)
-                    .fileCode.fileListRead("IPTCTransref.txt", Me.lblIPTCTransRef, True)
-                    .fileCode.fileListRead("IPTCSource.txt", Me.lblIPTCSource, True)
+                    fileCode.fileListRead("IPTCHeadline.txt", Me.lblIPTCHeadline, True)
+                    fileCode.fileListRead("IPTCSpecialInstructions.txt", Me.lblIPTCSpecialInstructions, True)
+                    fileCode.fileListRead("IPTCTransref.txt", Me.lblIPTCTransRef, True)
+                    fileCode.fileListRead("IPTCSource.txt", Me.lblIPTCSource, True)
                 End If
 
                 With .cmbRating

@@ -11,6 +11,7 @@ Imports Atalasoft.Imaging.Metadata
 Imports Atalasoft.Imaging.WinControls
 Imports Atalasoft.Imaging.ImageProcessing
 Imports Atalasoft.Imaging.ColorManagement
+Imports DigitalPro.dpImaging
 
 
 Namespace DigitalPro

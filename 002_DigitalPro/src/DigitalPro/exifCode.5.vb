@@ -7,7 +7,7 @@ Imports DevExpress.Xpo
 Namespace DigitalPro
 Partial Module exifCode
 #Region "IPTC Write"
-    Private Function IPTCModifyTag(ByRef ctlEXIF As DPEXIFLib.DPEXIFCtrl, ByVal iTag As Short, ByVal oldText As String, ByVal newText As String, ByRef bBatchAdd As Boolean) As Integer
+    Private Function IPTCModifyTag(ByRef ctlEXIF As DPEXIFLib.DPEXIFCtrl, ByVal iTag As Short, ByVal oldText As String, ByVal newText As String, Optional ByRef bBatchAdd As Boolean = False) As Integer
         Dim bFound As Boolean
         Dim bFlag As Boolean
         Dim bTmp As Boolean
@@ -240,7 +240,7 @@ Partial Module exifCode
     End Sub
 #End Region
 #Region "Shooting Data Display"
-    Public Function exifShowInfo(ByRef eStruct As DigitalPro.imageDB.ImageMetaData, ByRef bSep As Boolean) As String
+    Public Function exifShowInfo(ByRef eStruct As DigitalPro.imageDB.ImageMetaData, Optional ByRef bSep As Boolean = False) As String
         Dim tmpString As String
         Dim tmpJoiner As String
         If bSep Then

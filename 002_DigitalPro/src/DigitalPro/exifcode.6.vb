@@ -37,7 +37,7 @@ Partial Module exifCode
     ' BATCH MODE      - Check for the keyword being there first and don't batch unless necessary
     ' SYNC MODES      - Check the keywords carefully first, sync them and then save the changes
     ' NOBATCH mode    - Overwrite all the data.
-    Public Sub IPTCUpdateKeywords(ByVal mod_ctlexif As DPEXIFCtrl, ByVal eMeta As imageDB.ImageMetaData, ByVal bBatchAdd As Boolean, ByVal bSync As Boolean, _
+    Public Sub IPTCUpdateKeywords(ByVal mod_ctlexif As DPEXIFCtrl, ByVal eMeta As imageDB.ImageMetaData, Optional ByVal bBatchAdd As Boolean = False, Optional ByVal bSync As Boolean = False, _
                                   Optional ByVal bUpdate As Boolean = False, Optional ByVal eOldMeta As imageDB.ImageMetaData = Nothing)
 
         Try
@@ -75,7 +75,7 @@ Partial Module exifCode
     ''' <summary>
     ''' Same delete-then-insert scheme as IPTCUpdateKeywords, using tag 20 for category paths.
     ''' </summary>
-    Public Sub IPTCUpdateCategories(ByVal mod_ctlexif As DPEXIFCtrl, ByVal eMeta As imageDB.ImageMetaData, ByVal bBatchAdd As Boolean, ByVal bSync As Boolean, _
+    Public Sub IPTCUpdateCategories(ByVal mod_ctlexif As DPEXIFCtrl, ByVal eMeta As imageDB.ImageMetaData, Optional ByVal bBatchAdd As Boolean = False, Optional ByVal bSync As Boolean = False, _
                                     Optional ByVal bUpdate As Boolean = False, Optional ByVal eOldMeta As imageDB.ImageMetaData = Nothing)
 
         Try

@@ -10,6 +10,7 @@ Imports Atalasoft.Imaging
 Imports Atalasoft.Imaging.ImageProcessing
 Imports Atalasoft.Imaging.ImageProcessing.Adjustments
 Imports Atalasoft.Imaging.ImageProcessing.Transforms
+Imports DigitalPro.dpImaging
 
 Namespace DigitalPro
 Partial Friend Class frmImagePreview
@@ -238,7 +239,7 @@ Partial Friend Class frmImagePreview
         Dim sColorCode As String
         Dim ourColor As Color
 
-        sColorCode = previewDrawSelected(tImage.lPriority)
+        sColorCode = ColorTranslator.ToHtml(previewDrawSelected(tImage.lPriority))
 
         ' Save the color of the image for later
         ourColor = ColorTranslator.FromHtml(sColorCode)

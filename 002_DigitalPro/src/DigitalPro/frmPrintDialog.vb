@@ -138,7 +138,7 @@ Err_:
 
                 Dim sFile As String = oFile.FullName
                 ' Extension match ignores case, so ".PRT" is accepted too.
-                If LCase(Right(sFile, 4)) = ".prt" Then
+                If LCase(Microsoft.VisualBasic.Right(sFile, 4)) = ".prt" Then
 
                     With PrintTemplateArray(UBound(PrintTemplateArray))
                         .Name_Renamed = iniGet(sFile, "Name", "(un-named)")

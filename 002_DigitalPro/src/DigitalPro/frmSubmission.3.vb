@@ -3,6 +3,10 @@ Imports VB = Microsoft.VisualBasic
 Namespace DigitalPro
 Partial Friend Class frmSubmission
 	Inherits DevExpress.XtraEditors.XtraForm
+
+	' The templates\submissions folder, looked up on the first read.
+	Private SubmissionTemplatesDir As System.IO.DirectoryInfo
+	Private sSubmissionTemplatesPath As String
 	
 	''' <summary>
 	''' Reads every .sub file in templates\submissions under the working folder into

@@ -196,7 +196,7 @@ Partial Friend Class LightTable
             ' overflow, which the outer handler logs.
             cCell = e.cell
             dpLog("Entering Cellfilename request with cell: " & CStr(cCell), "", False)
-            Enter(ImgList)
+            System.Threading.Monitor.Enter(ImgList)
             Try
                 cFilename = ImgList.GetCellUserString(cCell)
                 If (cFilename <> "") Then
@@ -240,7 +240,7 @@ Partial Friend Class LightTable
                 Exit Sub
             End If
 
-            Enter(frmMain.pubImages.ImgList)
+            System.Threading.Monitor.Enter(frmMain.pubImages.ImgList)
             Try
                 cell = ImgList.FirstSelectedCell
                 ' With no selection, FirstSelectedCell is negative, so cell 0 is used.
@@ -393,7 +393,7 @@ Partial Friend Class LightTable
                     Exit Sub
                 End If
 
-                Enter(frmMain.pubImages.ImgList)
+                System.Threading.Monitor.Enter(frmMain.pubImages.ImgList)
                 Try
                     ' Positive user data means the cell already maps to a key in ImgCollection.
                     ' Otherwise the image object is fetched and the cell filled before it is used.
@@ -600,7 +600,7 @@ Partial Friend Class LightTable
             ' don't change the selection.
             bCellAlreadySelected = False
 
-            Enter(frmMain.pubImages.ImgList)
+            System.Threading.Monitor.Enter(frmMain.pubImages.ImgList)
             Try
                 c = frmMain.pubImages.ImgList.FirstSelectedCell
                 If c = EventArgs.cell Then
@@ -626,7 +626,7 @@ Partial Friend Class LightTable
             'run through and set the default on the last used menu item
             defbutton = New DevExpress.XtraBars.BarButtonItem()
             Dim ClickedImage As New clImage()
-            Enter(frmMain.pubImages.ImgList)
+            System.Threading.Monitor.Enter(frmMain.pubImages.ImgList)
             Try
                 ' Only cells that carry a filename get a menu default. The image is loaded fresh
                 ' from that file to read its priority.
@@ -708,7 +708,7 @@ Partial Friend Class LightTable
 
 
         ' Take the first element of the matrix into the caption
-        Enter(frmMain.pubImages.ImgList)
+        System.Threading.Monitor.Enter(frmMain.pubImages.ImgList)
         Try
             newCell = tImglist.FirstSelectedCell
             newNumCells = tImglist.NumSelectedCells

@@ -1,6 +1,7 @@
 Option Explicit On
 
 Imports DevExpress.XtraEditors
+Imports DigitalPro.dpImaging
 
 Namespace DigitalPro
 ''' <summary>

@@ -13,6 +13,7 @@ Imports System.Data.OleDb
 Imports DevExpress.Xpo
 Imports DevExpress.Xpo.Helpers
 Imports DevExpress.Xpo.Metadata
+Imports DigitalPro.imageDB.dbUtilities
 
 Namespace DigitalPro.imageDB
 <Persistent("Images")> _
