@@ -114,6 +114,7 @@ namespace DevExpress.Xpo {
 	public enum MapInheritanceType {
 		ParentTable,
 		OwnTable,
+		Auto,
 	}
 
 	public interface IXPObject : IXPSimpleObject {

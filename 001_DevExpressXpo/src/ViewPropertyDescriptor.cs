@@ -18,6 +18,7 @@ namespace DevExpress.Xpo {
 		private Type type;
 		private int index;
 		private Array data;
+		public ViewPropertyDescriptor(string name) : base(name, null) {}
 		public override bool IsReadOnly
 		{
 			get { return true; }
