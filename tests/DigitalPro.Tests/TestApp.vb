@@ -99,4 +99,31 @@ Friend Module TestApp
         OnUI(Sub() Application.DoEvents())
     End Sub
 End Module
+
+''' <summary>
+''' The tests that drive the running program share it: it starts before the first of them and
+''' closes after the last, the way Sub Main ends (main window closed, settings saved, cache
+''' cleaned, catalog disconnected).
+''' </summary>
+<CollectionDefinition("Program")> Public Class ProgramCollection
+    Implements ICollectionFixture(Of ProgramFixture)
+End Class
+
+Public Class ProgramFixture
+    Implements IDisposable
+
+    Public Sub New()
+        TestApp.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        TestApp.OnUI(Sub()
+                         fMain.Close()
+                         SaveSetting(SPLicense.RegName, "Settings", "JPEG_RAW", If(dpSettings_Renamed.bJPEGRaw, "1", "0"))
+                         If dpImaging.pubCache IsNot Nothing Then dpImaging.pubCache.CleanCache()
+                         If DPDB.dbSession IsNot Nothing Then DPDB.dbSession.Disconnect()
+                         Application.ExitThread()
+                     End Sub)
+    End Sub
+End Class
 End Namespace
