@@ -71,7 +71,6 @@ namespace DevExpress.XtraBars
 
         public void BeginInit() { initializing = true; }
         public void EndInit() { initializing = false; Build(); }
-        public void ForceInitialize() { Build(); }
 
         void FormHandleCreated(object sender, EventArgs e) { if (!built) Build(); }
 
@@ -175,6 +174,7 @@ namespace DevExpress.XtraBars
             if (dock == BarDockStyle.Left || dock == BarDockStyle.Right) strip.LayoutStyle = ToolStripLayoutStyle.VerticalStackWithOverflow;
             if (kind == StripKind.MainMenu && bar.OptionsBar.MultiLine) strip.LayoutStyle = ToolStripLayoutStyle.Flow;
             strip.Visible = bar.Visible;
+            if (dock == BarDockStyle.Top || dock == BarDockStyle.Bottom) strip.AutoSize = false;
             strip.ShowItemToolTips = true;
             strip.Tag = kind;
             bar.Strip = strip;
@@ -339,7 +339,6 @@ namespace DevExpress.XtraBars
 
         public void SaveLayoutToXml(string xmlFile) { using (var fs = File.Create(xmlFile)) SaveTo(fs, false); }
         public void SaveToXml(string xmlFile) { using (var fs = File.Create(xmlFile)) SaveTo(fs, true); }
-        public void SaveLayoutToStream(Stream stream) { SaveTo(stream, false); }
 
         public void RestoreLayoutFromXml(string xmlFile)
         {
@@ -349,13 +348,6 @@ namespace DevExpress.XtraBars
         }
 
         public void RestoreFromXml(string xmlFile) { RestoreLayoutFromXml(xmlFile); }
-
-        public void RestoreLayoutFromStream(Stream stream)
-        {
-            var doc = new XmlDocument();
-            doc.Load(stream);
-            RestoreFrom(doc);
-        }
 
         static string RegistryKeyPath(string path) { return (path ?? "").Trim('\\', '/'); }
 

@@ -303,7 +303,6 @@ namespace DevExpress.XtraBars
 
         public event ItemClickEventHandler ItemClick;
         public event ItemClickEventHandler ItemPress;
-        public event ItemClickEventHandler ItemDoubleClick;
 
         /// <summary>Acts as a click on the item (first link, if any).</summary>
         public void PerformClick() { OnClick(links.Count > 0 ? links[0] : null); }
@@ -346,8 +345,9 @@ namespace DevExpress.XtraBars
         /// <summary>Makes the strip items that show one link.</summary>
         protected internal virtual List<ToolStripItem> CreateStripItems(BarItemLink link, StripKind kind)
         {
+            // in a drop-down a menu entry; on a bar (the main menu bar too) a button
             ToolStripItem item;
-            if (kind == StripKind.Menu || kind == StripKind.MainMenu) item = new ToolStripMenuItem();
+            if (kind == StripKind.Menu) item = new ToolStripMenuItem();
             else item = new ToolStripButton();
             item.Click += (s, e) => OnClick(link);
             return new List<ToolStripItem> { Register(item, link) };
@@ -400,6 +400,21 @@ namespace DevExpress.XtraBars
         /// <summary>Called when a property changes: refreshes every strip item showing this item.</summary>
         protected void Changed()
         {
+            // a change made on a worker thread is shown on the strips' own thread
+            foreach (var s in strips.ToArray())
+            {
+                var owner = s.Owner;
+                if (owner != null && owner.IsHandleCreated && owner.InvokeRequired)
+                {
+                    owner.BeginInvoke((MethodInvoker)UpdateStrips);
+                    return;
+                }
+            }
+            UpdateStrips();
+        }
+
+        void UpdateStrips()
+        {
             foreach (var s in strips.ToArray())
             {
                 if (s.IsDisposed) { strips.Remove(s); continue; }
@@ -430,8 +445,6 @@ namespace DevExpress.XtraBars
         public BarButtonStyle ButtonStyle { get { return buttonStyle; } set { buttonStyle = value; Changed(); } }
         public int GroupIndex { get; set; }
         public bool AllowAllUp { get; set; }
-        public PopupMenu DropDownControl { get; set; }
-        public bool ActAsDropDown { get; set; }
 
         bool IsCheck { get { return buttonStyle == BarButtonStyle.Check || buttonStyle == BarButtonStyle.CheckDropDown; } }
 
@@ -466,19 +479,6 @@ namespace DevExpress.XtraBars
             RaiseItemClick(link);
         }
 
-        protected internal override List<ToolStripItem> CreateStripItems(BarItemLink link, StripKind kind)
-        {
-            if (buttonStyle == BarButtonStyle.DropDown && DropDownControl != null && kind != StripKind.Menu && kind != StripKind.MainMenu)
-            {
-                var split = new ToolStripSplitButton();
-                split.ButtonClick += (s, e) => OnClick(link);
-                split.DropDownOpening += (s, e) => DropDownControl.FillDropDown(split.DropDown);
-                DropDownControl.FillDropDown(split.DropDown);
-                return new List<ToolStripItem> { Register(split, link) };
-            }
-            return base.CreateStripItems(link, kind);
-        }
-
         protected internal override void UpdateStripItem(ToolStripItem s, BarItemLink link)
         {
             base.UpdateStripItem(s, link);
@@ -496,8 +496,6 @@ namespace DevExpress.XtraBars
         public BarLargeButtonItem(BarManager manager, string caption) : base(manager, caption) { }
 
         public bool ShowCaptionOnBar { get { return showCaptionOnBar; } set { showCaptionOnBar = value; Changed(); } }
-        public int CaptionAlignment { get; set; }
-        public int MinSize { get; set; }
 
         protected internal override void UpdateStripItem(ToolStripItem s, BarItemLink link)
         {
@@ -528,8 +526,8 @@ namespace DevExpress.XtraBars
         {
             ToolStripItem item;
             if (kind == StripKind.StatusBar) item = new ToolStripStatusLabel();
-            else if (kind == StripKind.Toolbar) item = new ToolStripLabel();
-            else item = new ToolStripMenuItem();
+            else if (kind == StripKind.Menu) item = new ToolStripMenuItem();
+            else item = new ToolStripLabel();
             item.Click += (s, e) => OnClick(link);
             return new List<ToolStripItem> { Register(item, link) };
         }
@@ -642,13 +640,6 @@ namespace DevExpress.XtraBars
 
         public event BarCustomDrawEventHandler PaintMenuBar;
         public event EventHandler Popup;
-        public event EventHandler CloseUp;
-
-        public BarItemLink AddItem(BarItem item)
-        {
-            linksPersistInfo.Add(new LinkPersistInfo(item));
-            return itemLinks[itemLinks.Count - 1];
-        }
 
         protected internal override List<ToolStripItem> CreateStripItems(BarItemLink link, StripKind kind)
         {
@@ -664,7 +655,8 @@ namespace DevExpress.XtraBars
                 LinkBuilder.Fill(dd.DropDownItems, itemLinks, StripKind.Menu);
                 if (dd.DropDownItems.Count == 0) dd.DropDownItems.Add(new ToolStripMenuItem("(empty)") { Enabled = false });
             };
-            dd.DropDownClosed += (s, e) => CloseUp?.Invoke(this, EventArgs.Empty);
+            // opening a sub-menu also reports a click on it
+            dd.Click += (s, e) => OnClick(link);
             if (dd.DropDownItems.Count == 0) dd.DropDownItems.Add(new ToolStripMenuItem("(empty)") { Enabled = false });
             return new List<ToolStripItem> { Register(dd, link) };
         }
@@ -700,8 +692,6 @@ namespace DevExpress.XtraBars
         }
 
         public event EventHandler EditValueChanged;
-        public event EventHandler ShownEditor;
-        public event EventHandler HiddenEditor;
 
         void PushValue(Control except)
         {
@@ -737,10 +727,26 @@ namespace DevExpress.XtraBars
                     EditValueChanged?.Invoke(this, EventArgs.Empty);
                 };
             }
-            editor.GotFocus += (s, e) => ShownEditor?.Invoke(this, EventArgs.Empty);
-            editor.LostFocus += (s, e) => HiddenEditor?.Invoke(this, EventArgs.Empty);
-            var host = new ToolStripControlHost(editor) { AutoSize = false, Width = editor.Width };
+            if (editor is ButtonEdit bed) bed.ShowButtons = false;
+            var host = new EditorHost(editor, editor.Width, editor is MemoEdit ? editor.Height : 21, AutoFillWidth && kind != StripKind.Menu);
             list.Add(Register(host, link));
+            // the editor's own buttons (other than the drop-down arrow) become strip buttons
+            if (edit is RepositoryItemButtonEdit rb && !(edit is RepositoryItemColorEdit) && !(edit is RepositoryItemImageEdit))
+            {
+                foreach (var b in rb.Buttons)
+                {
+                    if (!b.Visible || b.Kind == ButtonPredefines.Combo || b.Kind == ButtonPredefines.DropDown) continue;
+                    var eb = b;
+                    var sb = new ToolStripButton(b.DisplayText) { ToolTipText = b.ToolTip, Enabled = b.Enabled, Image = b.Image, DisplayStyle = ToolStripItemDisplayStyle.Text };
+                    sb.Visible = IsShown(link);
+                    sb.Click += (s, e) =>
+                    {
+                        (editor as LookUpEdit)?.AcceptText();
+                        rb.RaiseButtonClick(editor, new ButtonPressedEventArgs(eb));
+                    };
+                    list.Add(sb);
+                }
+            }
             return list;
         }
 
@@ -749,6 +755,33 @@ namespace DevExpress.XtraBars
             s.ToolTipText = Hint;
             s.Enabled = Enabled;
             s.Visible = IsShown(link);
+        }
+
+        /// <summary>Hosts an editor in a strip at a fixed size.</summary>
+        sealed class EditorHost : ToolStripControlHost
+        {
+            readonly Size size;
+            readonly bool autoFill;
+
+            public EditorHost(Control editor, int width, int height, bool autoFill) : base(editor)
+            {
+                size = new Size(width, height);
+                this.autoFill = autoFill;
+                AutoSize = false;
+                Size = size;
+            }
+
+            /// <summary>Fixed size; an auto-fill editor takes the room the other items leave (up to its width).</summary>
+            public override Size GetPreferredSize(Size constrainingSize)
+            {
+                if (!autoFill || Owner == null) return size;
+                int used = 0;
+                foreach (ToolStripItem i in Owner.Items)
+                    if (i != this && i.Available && !(i is EditorHost)) used += i.GetPreferredSize(Size.Empty).Width + i.Margin.Horizontal;
+                    else if (i != this && i.Available) used += i.Width + i.Margin.Horizontal;
+                int room = Owner.DisplayRectangle.Width - used - Margin.Horizontal - 4;
+                return new Size(Math.Max(60, Math.Min(size.Width, room)), size.Height);
+            }
         }
 
         /// <summary>The editor controls currently shown for this item.</summary>
@@ -822,19 +855,13 @@ namespace DevExpress.XtraBars
             set { visible = value; if (Strip != null) { Strip.Visible = value; Strip.Parent?.PerformLayout(); } }
         }
 
-        public BarItemLink AddItem(BarItem item)
-        {
-            linksPersistInfo.Add(new LinkPersistInfo(item));
-            return itemLinks[itemLinks.Count - 1];
-        }
-
         public void BeginUpdate() { Strip?.SuspendLayout(); }
         public void EndUpdate() { Strip?.ResumeLayout(true); }
 
         internal void ApplyAppearance()
         {
             if (Strip == null) return;
-            if (!appearance.BackColor.IsEmpty) Strip.BackColor = appearance.BackColor;
+            if (!appearance.BackColor.IsEmpty) try { Strip.BackColor = appearance.BackColor; } catch (ArgumentException) { }
             if (!appearance.ForeColor.IsEmpty) Strip.ForeColor = appearance.ForeColor;
             if (appearance.Font != null) Strip.Font = appearance.Font;
         }
@@ -915,12 +942,29 @@ namespace DevExpress.XtraBars
         {
             base.OnLayout(levent);
             int size = 0;
+            bool vertical = BarDock == BarDockStyle.Left || BarDock == BarDockStyle.Right;
             foreach (Control c in Controls)
             {
                 if (!c.Visible) continue;
-                size += BarDock == BarDockStyle.Left || BarDock == BarDockStyle.Right ? c.Width : c.Height;
+                if (c is ToolStrip ts && !vertical)
+                {
+                    // a strip is as high as its tallest item (times the rows a wrapping menu needs)
+                    int h = 0, rowWidth = 0, rows = 1, avail = Math.Max(1, ts.Width - ts.Padding.Horizontal);
+                    foreach (ToolStripItem i in ts.Items)
+                    {
+                        if (!i.Available) continue;
+                        var p = i.GetPreferredSize(Size.Empty);
+                        h = Math.Max(h, p.Height + i.Margin.Vertical);
+                        int w = p.Width + i.Margin.Horizontal;
+                        if (ts.LayoutStyle == ToolStripLayoutStyle.Flow && rowWidth > 0 && rowWidth + w > avail) { rows++; rowWidth = 0; }
+                        rowWidth += w;
+                    }
+                    int height = Math.Max(h, 18) * rows + ts.Padding.Vertical + 2;
+                    if (ts.Height != height) ts.Height = height;
+                }
+                size += vertical ? c.Width : c.Height;
             }
-            if (BarDock == BarDockStyle.Left || BarDock == BarDockStyle.Right) { if (Width != size) Width = size; }
+            if (vertical) { if (Width != size) Width = size; }
             else if (Height != size) Height = size;
         }
 
@@ -975,14 +1019,6 @@ namespace DevExpress.XtraBars
         public bool Visible { get { return strip != null && strip.Visible; } }
 
         public event EventHandler Popup;
-        public event EventHandler BeforePopup;
-        public event EventHandler CloseUp;
-
-        public BarItemLink AddItem(BarItem item)
-        {
-            linksPersistInfo.Add(new LinkPersistInfo(item));
-            return itemLinks[itemLinks.Count - 1];
-        }
 
         internal void FillDropDown(ToolStripDropDown dd)
         {
@@ -995,13 +1031,8 @@ namespace DevExpress.XtraBars
 
         public void ShowPopup(Point screenPoint)
         {
-            BeforePopup?.Invoke(this, EventArgs.Empty);
             Popup?.Invoke(this, EventArgs.Empty);
-            if (strip == null)
-            {
-                strip = new ContextMenuStrip();
-                strip.Closed += (s, e) => CloseUp?.Invoke(this, EventArgs.Empty);
-            }
+            if (strip == null) strip = new ContextMenuStrip();
             FillDropDown(strip);
             if (strip.Items.Count == 0) return;
             strip.Show(screenPoint);
@@ -1012,8 +1043,6 @@ namespace DevExpress.XtraBars
             if (manager != null) Manager = manager;
             ShowPopup(screenPoint);
         }
-
-        public void HidePopup() { strip?.Close(); }
 
         public void BeginInit() { }
         public void EndInit() { }

@@ -41,14 +41,6 @@ namespace DevExpress.XtraBars.Docking
         }
     }
 
-    public class DockPanelEventArgs : EventArgs
-    {
-        public DockPanelEventArgs(DockPanel panel) { Panel = panel; }
-        public DockPanel Panel { get; }
-    }
-
-    public delegate void DockPanelEventHandler(object sender, DockPanelEventArgs e);
-
     /// <summary>A captioned panel docked at an edge of the form, floating, or a page of a tabbed container.</summary>
     public class DockPanel : Panel
     {
@@ -136,22 +128,17 @@ namespace DevExpress.XtraBars.Docking
         public DockVisibility Visibility
         {
             get { return visibility; }
-            set { if (visibility == value) return; visibility = value; ApplyVisibility(); DockManager?.RaiseVisibilityChanged(this); }
+            set { if (visibility == value) return; visibility = value; ApplyVisibility(); }
         }
 
         public void Show() { Visibility = DockVisibility.Visible; }
         public new void Hide() { Visibility = DockVisibility.Hidden; }
 
-        public void Close()
-        {
-            var m = DockManager;
-            Visibility = DockVisibility.Hidden;
-            m?.RaiseClosedPanel(this);
-        }
+        public void Close() { Visibility = DockVisibility.Hidden; }
 
         DockPanel TabOwner { get { return Parent is TabPage && Parent.Parent?.Parent is DockPanel p ? p : null; } }
 
-        void ApplyVisibility()
+        internal void ApplyVisibility()
         {
             bool show = visibility != DockVisibility.Hidden;
             var owner = TabOwner ?? (tabHome != null && !show ? null : tabHome);
@@ -374,12 +361,6 @@ namespace DevExpress.XtraBars.Docking
             for (int i = 0; i < p.Count; i++) Collect(p[i], all);
         }
 
-        public event DockPanelEventHandler ClosedPanel;
-        public event DockPanelEventHandler VisibilityChanged;
-
-        internal void RaiseClosedPanel(DockPanel p) { ClosedPanel?.Invoke(this, new DockPanelEventArgs(p)); }
-        internal void RaiseVisibilityChanged(DockPanel p) { VisibilityChanged?.Invoke(this, new DockPanelEventArgs(p)); }
-
         public void BeginInit() { initializing = true; }
         public void EndInit() { initializing = false; Setup(); }
 
@@ -391,9 +372,23 @@ namespace DevExpress.XtraBars.Docking
             foreach (var p in rootPanels)
             {
                 if (p.Visibility == DockVisibility.Hidden) { p.Visible = false; continue; }
-                if (p.Dock == DockingStyle.Float) { p.Parent?.Controls.Remove(p); p.Show(); continue; }
+                if (p.Dock == DockingStyle.Float) { p.Parent?.Controls.Remove(p); ShowWhenFormShown(p); continue; }
                 AddSplitter(p);
             }
+        }
+
+        /// <summary>Shows a floating panel once its owner form is on screen.</summary>
+        void ShowWhenFormShown(DockPanel p)
+        {
+            if (form.Visible && form.IsHandleCreated) { p.ApplyVisibility(); return; }
+            EventHandler handler = null;
+            handler = (s, e) =>
+            {
+                if (!form.Visible) return;
+                form.VisibleChanged -= handler;
+                if (p.Visibility != DockVisibility.Hidden) p.ApplyVisibility();
+            };
+            form.VisibleChanged += handler;
         }
 
         /// <summary>Adds a splitter next to a docked panel so its size can be dragged.</summary>
@@ -460,6 +455,8 @@ namespace DevExpress.XtraBars.Docking
                 if (fl.Length == 2 && int.TryParse(fl[0], out w) && int.TryParse(fl[1], out h)) p.FloatLocation = new Point(w, h);
                 var fs = e.GetAttribute("FloatSize").Split(',');
                 if (fs.Length == 2 && int.TryParse(fs[0], out w) && int.TryParse(fs[1], out h)) p.FloatSize = new Size(w, h);
+                DockingStyle dock;
+                if (Enum.TryParse(e.GetAttribute("Dock"), out dock) && dock != p.Dock && !(p.Parent is TabPage)) p.Dock = dock;
                 DockVisibility v;
                 if (Enum.TryParse(e.GetAttribute("Visibility"), out v)) p.Visibility = v;
             }
@@ -479,23 +476,6 @@ namespace DevExpress.XtraBars.Docking
         {
             var doc = new XmlDocument();
             doc.Load(xmlFile);
-            if (doc.DocumentElement != null) ReadPanels(doc.DocumentElement);
-        }
-
-        public void SaveLayoutToStream(Stream stream)
-        {
-            using (var w = XmlWriter.Create(stream, new XmlWriterSettings { Indent = true }))
-            {
-                w.WriteStartElement("Layout");
-                WritePanels(w);
-                w.WriteEndElement();
-            }
-        }
-
-        public void RestoreLayoutFromStream(Stream stream)
-        {
-            var doc = new XmlDocument();
-            doc.Load(stream);
             if (doc.DocumentElement != null) ReadPanels(doc.DocumentElement);
         }
 

@@ -19,9 +19,19 @@ namespace DevExpress.XtraEditors
         /// <summary>Copies a repository item's appearance onto its editor control.</summary>
         public static void ApplyAppearance(Control c, AppearanceObject a)
         {
-            if (a.Options.UseBackColor && !a.BackColor.IsEmpty) c.BackColor = a.BackColor;
+            if (a.Options.UseBackColor && !a.BackColor.IsEmpty)
+            {
+                try { c.BackColor = a.BackColor; } catch (ArgumentException) { }
+            }
             if (a.Options.UseForeColor && !a.ForeColor.IsEmpty) c.ForeColor = a.ForeColor;
             if (a.Options.UseFont && a.Font != null) c.Font = a.Font;
+        }
+
+        /// <summary>Disables a control for read-only/disabled settings and enables it again only if it did so.</summary>
+        public static void ApplyEnabled(Control c, bool off, ref bool disabledByProperties)
+        {
+            if (off) { if (c.Enabled) { c.Enabled = false; disabledByProperties = true; } }
+            else if (disabledByProperties) { c.Enabled = true; disabledByProperties = false; }
         }
 
         public static bool SameValue(object a, object b)
@@ -130,8 +140,6 @@ namespace DevExpress.XtraEditors
             readonly TextEdit owner;
             public ForwardingItem(TextEdit owner) { this.owner = owner; }
             protected internal override void RaiseKeyDown(object sender, KeyEventArgs e) { owner.properties.RaiseKeyDown(sender, e); }
-            protected internal override void RaiseKeyUp(object sender, KeyEventArgs e) { owner.properties.RaiseKeyUp(sender, e); }
-            protected internal override void RaiseKeyPress(object sender, KeyPressEventArgs e) { owner.properties.RaiseKeyPress(sender, e); }
         }
     }
 
@@ -163,7 +171,7 @@ namespace DevExpress.XtraEditors
 
         public ButtonEdit()
         {
-            buttonPanel = new Panel { Dock = DockStyle.Right, Width = 0, Cursor = Cursors.Default };
+            buttonPanel = new Panel { Dock = DockStyle.Right, Size = new Size(0, 18), Cursor = Cursors.Default };
             Controls.Add(buttonPanel);
             RebuildButtons();
         }
@@ -178,7 +186,17 @@ namespace DevExpress.XtraEditors
             if (base.Properties is RepositoryItemButtonEdit p && p.TextEditStyle == TextEditStyles.DisableTextEditor) base.ReadOnly = true;
         }
 
-        protected virtual bool ShowButton(EditorButton b) { return b.Visible && b.Kind != ButtonPredefines.Combo; }
+        public override Size GetPreferredSize(Size proposedSize)
+        {
+            return new Size(Math.Max(Width, 20), PreferredHeight);
+        }
+
+        bool showButtons = true;
+
+        /// <summary>False when the buttons are shown by the container (a bar) instead.</summary>
+        internal bool ShowButtons { get { return showButtons; } set { showButtons = value; RebuildButtons(); } }
+
+        protected virtual bool ShowButton(EditorButton b) { return showButtons && b.Visible && b.Kind != ButtonPredefines.Combo; }
 
         void RebuildButtons()
         {
@@ -370,7 +388,7 @@ namespace DevExpress.XtraEditors
         {
             if (!IsRadio) { base.OnPaint(e); return; }
             // draw as a radio button
-            e.Graphics.Clear(BackColor);
+            e.Graphics.Clear(BackColor.A < 255 && Parent != null ? Parent.BackColor : BackColor);
             int size = 13;
             int y = (ClientSize.Height - size) / 2;
             ControlPaint.DrawRadioButton(e.Graphics, new Rectangle(0, y, size, size),
@@ -395,6 +413,7 @@ namespace DevExpress.XtraEditors
     /// <summary>Drop-down list of Properties.Items; EditValue is the chosen item or the typed text.</summary>
     public class ComboBoxEdit : ComboBox, IBaseEdit, ISupportInitialize
     {
+        bool disabledByProperties;
         RepositoryItemComboBox properties;
         object editValue;
         bool syncing;
@@ -425,7 +444,7 @@ namespace DevExpress.XtraEditors
                 foreach (var i in properties.Items) Items.Add(i);
                 DropDownStyle = properties.TextEditStyle == TextEditStyles.Standard ? ComboBoxStyle.DropDown : ComboBoxStyle.DropDownList;
                 if (properties.DropDownRows > 0) MaxDropDownItems = Math.Max(1, properties.DropDownRows);
-                Enabled = properties.Enabled && !properties.ReadOnly;
+                EditHelper.ApplyEnabled(this, !properties.Enabled || properties.ReadOnly, ref disabledByProperties);
                 EditHelper.ApplyAppearance(this, properties.Appearance);
                 ShowValue(current);
             }
@@ -488,6 +507,7 @@ namespace DevExpress.XtraEditors
     /// Text that matches no row raises ProcessNewValue when the user confirms it.</summary>
     public class LookUpEdit : ComboBox, IBaseEdit, ISupportInitialize
     {
+        bool disabledByProperties;
         RepositoryItemLookUpEdit properties;
         object editValue;
         bool syncing;
@@ -515,7 +535,7 @@ namespace DevExpress.XtraEditors
         void PropertiesChangedHandler(object sender, EventArgs e) { RefreshList(); }
 
         /// <summary>Reloads the rows from the data source and shows the current value again.</summary>
-        public void RefreshList()
+        void RefreshList()
         {
             syncing = true;
             try
@@ -533,7 +553,7 @@ namespace DevExpress.XtraEditors
                 }
                 if (properties.PopupWidth > 0) DropDownWidth = Math.Max(Width, properties.PopupWidth);
                 if (properties.DropDownRows > 0) MaxDropDownItems = Math.Max(1, properties.DropDownRows);
-                Enabled = properties.Enabled;
+                EditHelper.ApplyEnabled(this, !properties.Enabled, ref disabledByProperties);
                 EditHelper.ApplyAppearance(this, properties.Appearance);
                 ShowValue(editValue, typed);
             }
@@ -588,9 +608,6 @@ namespace DevExpress.XtraEditors
             }
         }
 
-        /// <summary>The row of the current value, or null.</summary>
-        public object GetSelectedDataRow() { return SelectedIndex >= 0 ? ((Entry)SelectedItem).Row : null; }
-
         public event EventHandler EditValueChanged;
 
         public event ProcessNewValueEventHandler ProcessNewValue
@@ -616,9 +633,10 @@ namespace DevExpress.XtraEditors
         }
 
         /// <summary>Takes the typed text: selects its row, or offers it through ProcessNewValue.</summary>
-        public bool AcceptText()
+        internal bool AcceptText()
         {
-            if (syncing || DropDownStyle == ComboBoxStyle.DropDownList) return true;
+            if (syncing || DropDownStyle == ComboBoxStyle.DropDownList || !userTyped) return true;
+            userTyped = false;
             string text = Text;
             if (SelectedIndex >= 0 && ((Entry)SelectedItem).Display == text) return true;
             if (string.IsNullOrEmpty(text) || text == properties.NullText)
@@ -648,6 +666,11 @@ namespace DevExpress.XtraEditors
             return true;
         }
 
+        bool userTyped;
+
+        protected override void OnKeyPress(KeyPressEventArgs e) { base.OnKeyPress(e); userTyped = true; }
+        protected override void OnTextUpdate(EventArgs e) { base.OnTextUpdate(e); userTyped = true; }
+
         protected override void OnKeyDown(KeyEventArgs e)
         {
             base.OnKeyDown(e);
@@ -668,6 +691,7 @@ namespace DevExpress.XtraEditors
     /// <summary>Date picker; EditValue is a DateTime or null (shown blank).</summary>
     public class DateEdit : DateTimePicker, IBaseEdit, ISupportInitialize
     {
+        bool disabledByProperties;
         RepositoryItemDateEdit properties;
         object editValue;
         bool syncing;
@@ -693,7 +717,7 @@ namespace DevExpress.XtraEditors
 
         void ApplyFormat()
         {
-            Enabled = properties.Enabled && !properties.ReadOnly;
+            EditHelper.ApplyEnabled(this, !properties.Enabled || properties.ReadOnly, ref disabledByProperties);
             if (editValue == null) { Format = DateTimePickerFormat.Custom; CustomFormat = " "; return; }
             string f = properties.DisplayFormat.FormatString;
             if (string.IsNullOrEmpty(f) || f == "d") Format = DateTimePickerFormat.Short;
@@ -794,7 +818,7 @@ namespace DevExpress.XtraEditors
         void ApplyProperties()
         {
             decimal min = properties.MinValue, max = properties.MaxValue;
-            if (min == 0 && max == 0) { min = decimal.MinValue; max = decimal.MaxValue; }
+            if (min == 0 && max == 0) { min = -1000000000m; max = 1000000000m; }
             if (max < min) max = min;
             Minimum = min;
             Maximum = max;

@@ -161,13 +161,9 @@ namespace DevExpress.XtraEditors.Controls
 
 namespace DevExpress.XtraEditors.Mask
 {
-    public enum MaskType { None, DateTime, DateTimeAdvancingCaret, Numeric, RegEx, Regular, Simple, Custom }
-
     public class MaskProperties
     {
         public string EditMask { get; set; } = "";
-        public MaskType MaskType { get; set; }
-        public bool UseMaskAsDisplayFormat { get; set; }
     }
 }
 
@@ -206,8 +202,6 @@ namespace DevExpress.XtraEditors.Repository
         /// <summary>Raised when a setting changes (outside BeginUpdate/EndUpdate).</summary>
         public event EventHandler PropertiesChanged;
         public event KeyEventHandler KeyDown;
-        public event KeyEventHandler KeyUp;
-        public event KeyPressEventHandler KeyPress;
         public event EventHandler EditValueChanged;
 
         public void BeginUpdate() { updateCount++; }
@@ -222,8 +216,6 @@ namespace DevExpress.XtraEditors.Repository
         }
 
         protected internal virtual void RaiseKeyDown(object sender, KeyEventArgs e) { KeyDown?.Invoke(sender, e); }
-        protected internal virtual void RaiseKeyUp(object sender, KeyEventArgs e) { KeyUp?.Invoke(sender, e); }
-        protected internal virtual void RaiseKeyPress(object sender, KeyPressEventArgs e) { KeyPress?.Invoke(sender, e); }
         protected internal virtual void RaiseEditValueChanged(object sender, EventArgs e) { EditValueChanged?.Invoke(sender, e); }
 
         /// <summary>Text shown for a value (grids and trees use it).</summary>
@@ -251,8 +243,6 @@ namespace DevExpress.XtraEditors.Repository
         internal static void Hook(Control editor, RepositoryItem props)
         {
             editor.KeyDown += (s, e) => props.RaiseKeyDown(s, e);
-            editor.KeyUp += (s, e) => props.RaiseKeyUp(s, e);
-            editor.KeyPress += (s, e) => props.RaiseKeyPress(s, e);
         }
     }
 
@@ -362,8 +352,6 @@ namespace DevExpress.XtraEditors.Repository
         decimal minValue, maxValue = 100;
         public decimal MinValue { get { return minValue; } set { minValue = value; OnPropertiesChanged(); } }
         public decimal MaxValue { get { return maxValue; } set { maxValue = value; OnPropertiesChanged(); } }
-        public decimal Increment { get; set; } = 1;
-        public bool IsFloatValue { get; set; } = true;
 
         public override Control CreateEditor()
         {
@@ -377,7 +365,6 @@ namespace DevExpress.XtraEditors.Repository
     {
         public bool ShowColorDialog { get; set; } = true;
         public bool ShowCustomColors { get; set; } = true;
-        public bool StoreColorAsInteger { get; set; }
 
         public override string GetDisplayText(object editValue)
         {
@@ -419,7 +406,6 @@ namespace DevExpress.XtraEditors.Repository
         public object ValueChecked { get; set; } = true;
         public object ValueUnchecked { get; set; } = false;
         public object ValueGrayed { get; set; }
-        public HorzAlignment GlyphAlignment { get; set; }
 
         public override string GetDisplayText(object editValue)
         {
@@ -450,7 +436,6 @@ namespace DevExpress.XtraEditors.Repository
         public int Minimum { get { return minimum; } set { minimum = value; OnPropertiesChanged(); } }
         public int Maximum { get { return maximum; } set { maximum = value; OnPropertiesChanged(); } }
         public int Step { get; set; } = 10;
-        public bool ShowTitle { get; set; }
     }
 
     /// <summary>Lookup over a list of rows: shows DisplayMember, stores ValueMember.</summary>
@@ -466,8 +451,6 @@ namespace DevExpress.XtraEditors.Repository
         public object DataSource { get { return dataSource; } set { dataSource = value; OnPropertiesChanged(); } }
         public string DisplayMember { get { return displayMember; } set { displayMember = value ?? ""; OnPropertiesChanged(); } }
         public string ValueMember { get { return valueMember; } set { valueMember = value ?? ""; OnPropertiesChanged(); } }
-        public bool ShowHeader { get; set; } = true;
-        public bool ShowFooter { get; set; } = true;
 
         public event ProcessNewValueEventHandler ProcessNewValue;
 
@@ -514,8 +497,6 @@ namespace DevExpress.XtraEditors.Repository
                 if (Equals(GetKeyValue(row), keyValue) || string.Equals(Convert.ToString(GetKeyValue(row)), Convert.ToString(keyValue))) return row;
             return null;
         }
-
-        public object GetDataSourceValue(string fieldName, object row) { return GetMember(row, fieldName); }
 
         public string GetDisplayValue(object row)
         {

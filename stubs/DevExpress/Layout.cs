@@ -60,7 +60,6 @@ namespace DevExpress.XtraLayout
     {
         public Control Control { get; set; }
         public Size MinSize { get; set; }
-        public Size MaxSize { get; set; }
         public SizeConstraintsType SizeConstraintsType { get; set; }
         public TextAlignModeItem TextAlignMode { get; set; }
         internal Label CaptionLabel;
@@ -98,7 +97,6 @@ namespace DevExpress.XtraLayout
         public LayoutType DefaultLayoutType { get; set; }
         public bool ExpandButtonVisible { get; set; }
         public bool Expanded { get; set; } = true;
-        public bool GroupBordersVisible { get; set; } = true;
 
         internal override IEnumerable<Control> Controls()
         {
@@ -110,7 +108,7 @@ namespace DevExpress.XtraLayout
     {
         readonly TabbedControlGroup owner;
         internal TabbedGroupCollection(TabbedControlGroup owner) { this.owner = owner; }
-        public void AddRange(LayoutControlGroup[] groups) { foreach (var g in groups) Add(g); }
+        public void AddRange(BaseLayoutItem[] groups) { foreach (var g in groups) if (g is LayoutControlGroup lg) Add(lg); }
         protected override void InsertItem(int index, LayoutControlGroup item) { base.InsertItem(index, item); owner.Changed(); }
     }
 
@@ -127,7 +125,7 @@ namespace DevExpress.XtraLayout
         public int SelectedTabPageIndex
         {
             get { return selectedIndex; }
-            set { selectedIndex = value; Changed(); SelectedPageChanged?.Invoke(this, EventArgs.Empty); }
+            set { selectedIndex = value; Changed(); }
         }
 
         public LayoutControlGroup SelectedTabPage
@@ -136,7 +134,6 @@ namespace DevExpress.XtraLayout
             set { int i = TabPages.IndexOf(value); if (i >= 0) SelectedTabPageIndex = i; }
         }
 
-        public event EventHandler SelectedPageChanged;
         internal LayoutControl Owner;
 
         internal void Changed() { Owner?.ApplyVisibility(); }
@@ -150,7 +147,6 @@ namespace DevExpress.XtraLayout
     /// <summary>Holds its controls at their designer bounds; adds captions, group frames, tabs and hidden items.</summary>
     public class LayoutControl : Panel, ISupportInitialize
     {
-        readonly List<BaseLayoutItem> hiddenItems = new List<BaseLayoutItem>();
         readonly List<TabbedControlGroup> tabbedGroups = new List<TabbedControlGroup>();
         LayoutControlGroup root;
         bool initializing, built;
@@ -159,24 +155,17 @@ namespace DevExpress.XtraLayout
 
         public LayoutControlGroup Root { get { return root; } set { root = value; if (!initializing && IsHandleCreated) Build(); } }
         public HiddenItemsCollection HiddenItems { get; }  = new HiddenItemsCollection();
-        public bool AllowCustomizationMenu { get; set; } = true;
 
         public event EventHandler HideCustomization;
-        public event EventHandler ShowCustomization;
 
         public void BeginInit() { initializing = true; }
         public void EndInit() { initializing = false; Build(); }
 
         protected override void OnHandleCreated(EventArgs e) { base.OnHandleCreated(e); if (!built) Build(); }
 
-        public void ShowCustomizationForm() { ShowCustomization?.Invoke(this, EventArgs.Empty); }
-        public void HideCustomizationForm() { HideCustomization?.Invoke(this, EventArgs.Empty); }
-
         /// <summary>User customisation is not kept by this stand-in; the designer layout stays.</summary>
         public void SaveLayoutToRegistry(string path) { }
         public void RestoreLayoutFromRegistry(string path) { }
-        public void SaveLayoutToXml(string file) { }
-        public void RestoreLayoutFromXml(string file) { }
 
         void Build()
         {
@@ -222,8 +211,8 @@ namespace DevExpress.XtraLayout
         {
             var bounds = ControlBounds(t.Controls());
             if (bounds.IsEmpty) return;
-            var header = new FlowLayoutPanel { AutoSize = false, WrapContents = false, Height = 26, BackColor = Color.Transparent };
-            header.SetBounds(bounds.Left, Math.Max(0, bounds.Top - 30), Math.Max(100, bounds.Width), 26);
+            var header = new FlowLayoutPanel { AutoSize = false, WrapContents = false, Height = 30, BackColor = Color.Transparent };
+            header.SetBounds(bounds.Left, Math.Max(0, bounds.Top - 32), Math.Max(100, bounds.Width), 30);
             for (int i = 0; i < t.TabPages.Count; i++)
             {
                 int index = i;

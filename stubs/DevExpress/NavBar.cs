@@ -36,14 +36,6 @@ namespace DevExpress.XtraNavBar
 
     public delegate void NavBarLinkEventHandler(object sender, NavBarLinkEventArgs e);
 
-    public class NavBarGroupEventArgs : EventArgs
-    {
-        public NavBarGroupEventArgs(NavBarGroup group) { Group = group; }
-        public NavBarGroup Group { get; }
-    }
-
-    public delegate void NavBarGroupEventHandler(object sender, NavBarGroupEventArgs e);
-
     /// <summary>An entry that can be linked into groups.</summary>
     [ToolboxItem(false)]
     public class NavBarItem : Component
@@ -64,10 +56,8 @@ namespace DevExpress.XtraNavBar
         public NavBarControl NavBar { get; internal set; }
 
         public event NavBarLinkEventHandler LinkClicked;
-        public event NavBarLinkEventHandler LinkPressed;
 
         internal void RaiseLinkClicked(NavBarItemLink link) { LinkClicked?.Invoke(this, new NavBarLinkEventArgs(link)); }
-        internal void RaiseLinkPressed(NavBarItemLink link) { LinkPressed?.Invoke(this, new NavBarLinkEventArgs(link)); }
 
         public override string ToString() { return caption; }
     }
@@ -191,13 +181,6 @@ namespace DevExpress.XtraNavBar
         public NavLinkCollection ItemLinks { get; }
         public NavBarControl NavBar { get; internal set; }
 
-        public NavBarItemLink AddItem()
-        {
-            var item = new NavBarItem();
-            NavBar?.Items.Add(item);
-            return ItemLinks.Add(item);
-        }
-
         public override string ToString() { return caption; }
     }
 
@@ -212,8 +195,6 @@ namespace DevExpress.XtraNavBar
         }
 
         public void AddRange(NavBarGroup[] groups) { foreach (var g in groups) Add(g); }
-
-        public NavBarGroup Add() { var g = new NavBarGroup(); Add(g); return g; }
 
         protected override void InsertItem(int index, NavBarGroup item)
         {
@@ -242,7 +223,6 @@ namespace DevExpress.XtraNavBar
         readonly NavBarControl owner;
         internal NavItemCollection(NavBarControl owner) { this.owner = owner; }
 
-        public NavBarItem Add() { var i = new NavBarItem(); Add(i); return i; }
         public void AddRange(NavBarItem[] items) { foreach (var i in items) Add(i); }
 
         protected override void InsertItem(int index, NavBarItem item)
@@ -298,7 +278,6 @@ namespace DevExpress.XtraNavBar
         public bool AllowSelectedLink { get; set; }
         public SkinExplorerBarViewScrollStyle SkinExplorerBarViewScrollStyle { get; set; }
         public BaseViewInfoRegistrator View { get; set; }
-        public int LinkInterval { get; set; }
 
         public NavBarGroup ActiveGroup
         {
@@ -311,7 +290,6 @@ namespace DevExpress.XtraNavBar
                 foreach (var g in groups) if (g != value && g.Expanded) g.Expanded = false;
                 listDirty = true;
                 PerformLayout();
-                ActiveGroupChanged?.Invoke(this, new NavBarGroupEventArgs(value));
             }
         }
 
@@ -327,8 +305,6 @@ namespace DevExpress.XtraNavBar
         }
 
         public event NavBarLinkEventHandler LinkClicked;
-        public event NavBarLinkEventHandler LinkPressed;
-        public event NavBarGroupEventHandler ActiveGroupChanged;
 
         public void BeginUpdate() { updateCount++; }
         public void EndUpdate() { if (updateCount > 0) updateCount--; if (updateCount == 0) { RefreshList(); PerformLayout(); } }
@@ -431,8 +407,6 @@ namespace DevExpress.XtraNavBar
             if (!link.Enabled) return;
             selectedLink = link;
             var args = new NavBarLinkEventArgs(link);
-            LinkPressed?.Invoke(this, args);
-            link.Item.RaiseLinkPressed(link);
             LinkClicked?.Invoke(this, args);
             link.Item.RaiseLinkClicked(link);
         }

@@ -65,10 +65,8 @@ namespace DevExpress.XtraEditors
         public int SplitterPosition
         {
             get { return splitterPosition; }
-            set { splitterPosition = Math.Max(0, value); PerformLayout(); Invalidate(); SplitterPositionChanged?.Invoke(this, EventArgs.Empty); }
+            set { splitterPosition = Math.Max(0, value); PerformLayout(); Invalidate(); }
         }
-
-        public event EventHandler SplitterPositionChanged;
 
         int Extent { get { return horizontal ? ClientSize.Width : ClientSize.Height; } }
 

@@ -116,7 +116,11 @@ namespace DevExpress.Utils
         public void ApplyTo(Control c)
         {
             if (c == null) return;
-            if (!backColor.IsEmpty && (options.UseBackColor || backColor != Color.Empty)) c.BackColor = backColor;
+            if (!backColor.IsEmpty)
+            {
+                // some controls refuse a transparent background; they keep their own
+                try { c.BackColor = backColor; } catch (ArgumentException) { }
+            }
             if (!foreColor.IsEmpty) c.ForeColor = foreColor;
             if (font != null) c.Font = font;
         }
