@@ -4,6 +4,7 @@
 // shown, Finish and Cancel raise their events.
 using System;
 using System.Collections.Generic;
+using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
 using ActiproSoftware.Drawing;
@@ -45,7 +46,7 @@ namespace ActiproSoftware.Wizard
         }
     }
 
-    public class Wizard : UserControl
+    public class Wizard : UserControl, ISupportInitialize
     {
         private const int HeaderHeight = 60;
         private const int ButtonBarHeight = 39;
@@ -81,7 +82,8 @@ namespace ActiproSoftware.Wizard
 
         private Button MakeButton(string text, EventHandler click)
         {
-            var b = new Button { Text = text, Width = 75, Height = 23, FlatStyle = FlatStyle.System, UseVisualStyleBackColor = false };
+            // A form's legacy auto-scaling may shrink the bar; the minimum keeps the captions readable.
+            var b = new Button { Text = text, Width = 75, Height = 23, MinimumSize = new Size(0, 23), FlatStyle = FlatStyle.System, UseVisualStyleBackColor = false };
             b.Click += click;
             return b;
         }
@@ -272,6 +274,10 @@ namespace ActiproSoftware.Wizard
                 x -= b == nextButton ? 8 : 4;
             }
         }
+
+        // The designer brackets its settings with these; the layout waits until they are all made.
+        public void BeginInit() { SuspendLayout(); }
+        public void EndInit() { ResumeLayout(); }
 
         protected override void OnParentChanged(EventArgs e)
         {

@@ -562,7 +562,8 @@ static int split_words(const char *s, char **argv, int max)
 }
 
 /* Opens a document, folder or URL with the desktop's opener, or runs a program with parameters.
- * Verbs: none, "open", "edit", "explore" open; others ("print", "openwith") have no opener here. */
+ * Verbs: none, "open", "edit", "explore" open, and "openwith" leaves the choice of program to the
+ * desktop's opener; others ("print") have no opener here. */
 EXPORT int32_t ShellExecuteA(int32_t hwnd, const char *operation, const char *file,
                              const char *parameters, const char *directory, int32_t show)
 {
@@ -571,7 +572,8 @@ EXPORT int32_t ShellExecuteA(int32_t hwnd, const char *operation, const char *fi
     if (file == NULL || *file == 0)
         return SE_ERR_FNF;
     if (operation && *operation && strcasecmp(operation, "open") != 0 &&
-        strcasecmp(operation, "edit") != 0 && strcasecmp(operation, "explore") != 0)
+        strcasecmp(operation, "edit") != 0 && strcasecmp(operation, "explore") != 0 &&
+        strcasecmp(operation, "openwith") != 0)
         return SE_ERR_NOASSOC;
 
     char *dir = linux_path(directory);

@@ -55,7 +55,7 @@ Class Stats
         SaveSetting(SPLicense.RegName, "Stats", "dateReset", Format(Me.dateReset))
     End Sub
 
-    Public Overloads Sub Finalize()
+    Protected Overrides Sub Finalize()
         Class_Terminate_Renamed()
     End Sub
 #End Region
@@ -208,7 +208,7 @@ Class Stats
         Me.NSubmitted = Me.NSubmitted + 1
         If (bUpdate) Then
             If resCode.fMain.fStats.Visible Then
-                resCode.fMain.fStats.Text = Str(Me.NSubmitted)
+                resCode.fMain.fStats.lblNSubmitted.Text = Str(Me.NSubmitted)
             End If
         End If
         ' Each submitted image also raises the active count by one.

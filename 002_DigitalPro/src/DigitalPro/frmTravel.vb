@@ -226,6 +226,8 @@ Partial Friend Class frmTravel
                     Exit Sub
                 End If
                 If Response = DialogResult.No Then Exit Sub
+                bAsked = False
+                bRenameOnConflict = False
                 Cursor.Current = Cursors.WaitCursor
                 pCommand = "Sync"
                 Result = ctlSync.Synchronize(1)
@@ -403,7 +405,7 @@ Partial Friend Class frmTravel
                     ' destination folder and file name. With it off, the file is skipped and left
                     ' at its source.
                     newname = DP.dpMakeName(Path.GetDirectoryName(eventArgs.pDest), Path.GetFileName(eventArgs.pDest))
-                    If eventArgs.type = SyncEvent.FILE_MOVE Then
+                    If chkCopyReturn.CheckState = 0 Then
                         intResult = pFile.MoveFile(newname, False, True, "", False)
                     Else
                         intResult = pFile.MoveFile(newname, True, True, "", False)

@@ -150,7 +150,7 @@ Partial Friend Class frmConvertRaw
         End If
 
         Dim lImagesConverted As Integer
-        lImagesConverted = PSUtil.PS.ConvertImages(Images, pConvert, DPCallback)
+        lImagesConverted = Images.Count - PSUtil.PS.ConvertImages(Images, pConvert, DPCallback)
         ' Reactivates the wizard once ConvertImages returns.
         Me.Activate()
 

@@ -1,0 +1,145 @@
+Imports System.Reflection
+
+Namespace DigitalPro
+''' <summary>
+''' Issue 23: converting images through frmConvertRaw, and opening images in the configured
+''' external editors.
+''' </summary>
+<Collection("Program")> Public Class RawEditTests
+
+    ''' <summary>A main-menu or toolbar item of the main window, found by name in its bar manager.</summary>
+    Friend Shared Function MainItem(ByVal sName As String) As DevExpress.XtraBars.BarItem
+        Dim mgr As DevExpress.XtraBars.BarManager = CType(GetType(frmMain).GetProperty("barMGR", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(fMain, Nothing), DevExpress.XtraBars.BarManager)
+        For Each item As DevExpress.XtraBars.BarItem In mgr.Items
+            If item.Name = sName Then Return item
+        Next
+        Throw New ArgumentException("No item " & sName)
+    End Function
+
+    ''' <summary>Shows the folder in the light table and waits for its cells.</summary>
+    Friend Shared Sub ShowFolder(ByVal sFolder As String, ByVal iCells As Integer)
+        TestApp.OnUI(Sub() frmMain.pubImages.DisplayFolder(sFolder, True, True, True))
+        Dim waited As Integer = 0
+        While TestApp.OnUI(Function() frmMain.pubImages.ImgList.CellTotal) < iCells AndAlso waited < 20000
+            TestApp.Settle(200) : waited += 200
+        End While
+    End Sub
+
+    ''' <summary>A shell script that appends its arguments, one line per start, to a file.</summary>
+    Friend Shared Function Recorder(ByVal sFolder As String, ByVal sSeen As String) As String
+        Dim sScript As String = Path.Combine(sFolder, "editor.sh")
+        File.WriteAllText(sScript, "#!/bin/sh" & vbLf & "echo ""[$*]"" >> '" & sSeen & "'" & vbLf)
+        Process.Start("chmod", "+x '" & sScript & "'").WaitForExit()
+        Return sScript
+    End Function
+
+    Friend Shared Function WaitForFile(ByVal sFile As String) As String
+        Dim waited As Integer = 0
+        While Not File.Exists(sFile) AndAlso waited < 10000
+            Threading.Thread.Sleep(100) : waited += 100
+        End While
+        Threading.Thread.Sleep(200)
+        Return If(File.Exists(sFile), File.ReadAllText(sFile), "")
+    End Function
+
+    ''' <summary>
+    ''' The light table's Edit > Editor 2 starts the program stored as EditorLocation2 with the
+    ''' selected image, Edit Raw > Editor 2 with its RAW companion; Launch Application > Editor 2
+    ''' starts it with no image.
+    ''' </summary>
+    <Fact()> Public Sub EditWithEditorTwoStartsItWithTheSelectedImage()
+        Dim sDir As String = TestApp.TestFolder("edit")
+        Dim sTools As String = TestApp.TestFolder("edit-tools")
+        Dim sSeen As String = Path.Combine(sTools, "seen.txt")
+        Samples.MakeJpeg(Path.Combine(sDir, "a.jpg"), 64, 48, Color.Red, New Date(2006, 5, 1))
+        SaveSetting(DP.SPLicense.RegName, "Settings", "EditorLocation2", Recorder(sTools, sSeen))
+        SaveSetting(DP.SPLicense.RegName, "Settings", "EditorName2", "Recorder")
+        TestApp.OnUI(Sub() PSUtil.PS.InitEditor())
+        ShowFolder(sDir, 1)
+        TestApp.OnUI(Sub()
+                         frmMain.pubImages.ImgList.SelectCell(0, 1)
+                         Assert.Equal("Recorder", fMain.cLightTable.btnEditEditor2.Caption)
+                         fMain.cLightTable.btnEditEditor2.PerformClick()
+                     End Sub)
+        Assert.Equal("[" & Path.Combine(sDir, "a.jpg") & "]", WaitForFile(sSeen).Trim())
+        File.Delete(sSeen)
+        ' Edit Raw opens the RAW file shot with the selected JPEG.
+        File.WriteAllBytes(Path.Combine(sDir, "a.NEF"), New Byte() {0})
+        TestApp.OnUI(Sub() fMain.cLightTable.btnImageEditRawEditor2.PerformClick())
+        Assert.Equal("[" & Path.Combine(sDir, "a.NEF") & "]", WaitForFile(sSeen).Trim())
+        File.Delete(sSeen)
+        TestApp.OnUI(Sub() MainItem("btnLaunchEditor2").PerformClick())
+        Assert.Equal("[0]", WaitForFile(sSeen).Trim())
+    End Sub
+
+    ''' <summary>
+    ''' File > Convert Raw Images: with nothing selected the wizard takes every image of the light
+    ''' table, makes the chosen sub-folder and hands each image to Photoshop. Photoshop is absent
+    ''' here (a plain stand-in), so each image is reported as failed and the end page counts none
+    ''' converted (the wizard itself points to Publish when Photoshop is missing).
+    ''' </summary>
+    <Fact()> Public Sub ConvertRawImagesMakesTheSubFolderAndCountsWhatPhotoshopConverted()
+        Dim sDir As String = TestApp.TestFolder("convert")
+        Samples.MakeJpeg(Path.Combine(sDir, "a.jpg"), 64, 48, Color.Red, New Date(2006, 5, 1))
+        Samples.MakeJpeg(Path.Combine(sDir, "b.jpg"), 64, 48, Color.Blue, New Date(2006, 5, 1))
+        ShowFolder(sDir, 2)
+        TestApp.OnUI(Sub() MainItem("btnToolConvertRaw").PerformClick())
+        TestApp.Settle(300)
+        Dim f As frmConvertRaw = TestApp.OnUI(Function() Application.OpenForms.OfType(Of frmConvertRaw)().First())
+        TestApp.Messages.Clear()
+        Try
+            TestApp.OnUI(Sub()
+                             Assert.Equal(2, f.lstImages.Items.Count)
+                             Assert.Equal(sDir, f.lblImageSource.Text)
+                             f.chkJPEG.Checked = True
+                             f.chkSubFolder.Checked = True
+                             f.txtSubFolder.Text = "Converted"
+                             f.chkResize.Checked = True
+                             f.txtWidth.Text = "32"
+                             f.wizConvertRaw.SelectedPage = f.pgGo
+                             NextButton(f.wizConvertRaw).PerformClick()
+                         End Sub)
+            TestApp.Settle(300)
+            TestApp.OnUI(Sub()
+                             Assert.Same(f.pgEnd, f.wizConvertRaw.SelectedPage)
+                             Assert.Equal("0 images converted.", f.lblCount.Text)
+                             Assert.Equal("Images are available in: " & Path.Combine(sDir, "Converted"), f.lblDest.Text)
+                         End Sub)
+            Assert.True(Directory.Exists(Path.Combine(sDir, "Converted")))
+            Assert.Equal(2, TestApp.Messages.Count)
+        Finally
+            TestApp.OnUI(Sub() f.Close())
+        End Try
+    End Sub
+
+    ''' <summary>Image > Edit With: the desktop's opener gets the first selected image.</summary>
+    <Fact()> Public Sub EditWithHandsTheImageToTheDesktopsOpener()
+        Dim sDir As String = TestApp.TestFolder("editwith")
+        Dim sBin As String = TestApp.TestFolder("editwith-bin")
+        Dim sSeen As String = Path.Combine(sBin, "seen.txt")
+        Samples.MakeJpeg(Path.Combine(sDir, "a.jpg"), 64, 48, Color.Red, New Date(2006, 5, 1))
+        File.Move(Recorder(sBin, sSeen), Path.Combine(sBin, "xdg-open"))
+        ShowFolder(sDir, 1)
+        Dim sPath As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", sBin & ":" & sPath)
+        Try
+            TestApp.OnUI(Sub()
+                             frmMain.pubImages.ImgList.SelectCell(0, 1)
+                             MainItem("btnOpenWith").PerformClick()
+                         End Sub)
+            Assert.Equal("[" & Path.Combine(sDir, "a.jpg") & "]", WaitForFile(sSeen).Trim())
+        Finally
+            Environment.SetEnvironmentVariable("PATH", sPath)
+        End Try
+    End Sub
+
+    Friend Shared Function NextButton(ByVal wiz As Control) As Button
+        For Each c As Control In wiz.Controls
+            For Each b As Control In c.Controls
+                If TypeOf b Is Button AndAlso b.Text = "&Next >" Then Return CType(b, Button)
+            Next
+        Next
+        Return Nothing
+    End Function
+End Class
+End Namespace
