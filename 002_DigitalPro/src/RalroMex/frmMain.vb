@@ -417,7 +417,7 @@ Partial Friend Class frmMain
                                 If Val(sRotate.ToString) <> 0 Then
                                     oRet = XtraMessageBox.Show("The preview for the image you are transforming has already been rotated. Further transforms may appear confusing. Do you still wish to continue?", SPLicense.AppName & " Dialog", MessageBoxButtons.YesNo)
                                     If oRet = Windows.Forms.DialogResult.Yes Then
-                                        wValue = vValue : bContinue = True
+                                        wValue = vValue : bContinue = True : oRet = 0
                                     Else
                                         bContinue = False
                                     End If
