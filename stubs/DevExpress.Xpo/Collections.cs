@@ -98,9 +98,12 @@ namespace DevExpress.Xpo {
 		public object this[int index] { get { EnsureLoaded(); return helper.ObjList[index]; } set { throw new NotSupportedException(); } }
 		public object Object(int index) { return this[index]; }
 		public object BaseIndexer(int index) { return this[index]; }
+		/// <summary>Adds an object once; an object already in the list keeps its place.</summary>
 		public int Add(object newObject) {
 			EnsureLoaded();
-			int index = helper.Add(newObject);
+			int index = helper.ObjList.IndexOf(newObject);
+			if(index >= 0) return index;
+			index = helper.Add(newObject);
 			index = helper.ObjList.IndexOf(newObject);
 			OnListChanged(new ListChangedEventArgs(ListChangedType.ItemAdded, index));
 			return index;
@@ -229,6 +232,8 @@ namespace DevExpress.Xpo {
 		public XPCollection(XPBaseCollection originalCollection, CriteriaOperator filter) : this(originalCollection.Session, originalCollection, filter) { }
 		public XPCollection(Session session, XPBaseCollection originalCollection, CriteriaOperator filter) : this(session ?? originalCollection.Session, originalCollection.GetObjectClassInfo(), filter) {
 			Helper.HintCollection = originalCollection;
+			// Filtered in memory from the original alone, also once a sorting is set (a hint would then give way to a query).
+			InitFilter(originalCollection);
 		}
 		/// <summary>The objects of hint that fit the filter (no query is run).</summary>
 		public XPCollection(Session session, XPClassInfo classInfo, IEnumerable hint, CriteriaOperator filter) : this(session, classInfo, filter) {

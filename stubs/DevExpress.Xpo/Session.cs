@@ -304,7 +304,9 @@ namespace DevExpress.Xpo {
 						XPDelayedProperty delayed = pi == null ? null : pi.GetDelayedStore(theObject);
 						if(delayed != null && !delayed.IsLoaded) continue;
 						object referenced = m.GetValue(theObject);
-						if(referenced != null && IsNewObject(referenced)) Save(referenced);
+						// A new referenced object is written first; an aggregated part is saved with its owner.
+						XPBaseObject part = referenced as XPBaseObject;
+						if(referenced != null && (IsNewObject(referenced) || (m.IsAggregated && part != null && part.Session == this))) Save(referenced);
 					}
 					bool isNew = IsNewObject(theObject);
 					BatchWideDataHolder batch = new BatchWideDataHolder(Dictionary);

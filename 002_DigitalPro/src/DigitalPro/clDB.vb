@@ -504,7 +504,8 @@ Friend Class clDB
                         bQuietRemove = False
                         bEndFolder = True
                         currentPath = DP.LPath.GetDirectoryName(tmpMeta.FullPath)
-                        existFlag = Directory.Exists(currentPath)
+                        ' currentPath is lower-cased for the comparisons; the folder is looked up as stored.
+                        existFlag = Directory.Exists(IO.Path.GetDirectoryName(tmpMeta.FullPath))
                         If existFlag = False Then
                             ' Clearing bEndFolder makes the other entries of this missing folder
                             ' skip the directory test and fall to the final Else. That branch
@@ -766,6 +767,7 @@ Friend Class clDB
         Dim Item As String
         Dim previous As String
         Dim previousType As Integer
+        Dim levelGroup(3) As String
 
         ' Nothing from the input box means no import and no message.
         If tmpstr Is Nothing Then
@@ -814,14 +816,16 @@ Friend Class clDB
                     If Group Is Nothing Then
                         Group = Item
                     Else
-                        ' A deeper line takes the previous item as its group, and a line at the
-                        ' same depth keeps the current group.
+                        ' A deeper line takes the previous item as its group, a line at the
+                        ' same depth keeps the current group, and a line back up takes the group
+                        ' that depth had.
                         If linelen > previousType Then
                             Group = previous
                         ElseIf linelen < previousType Then
-                            Group = Item
+                            Group = levelGroup(linelen)
                         End If
                     End If
+                    If linelen >= 0 Then levelGroup(linelen) = Group
                     previousType = linelen
                     previous = Item
 

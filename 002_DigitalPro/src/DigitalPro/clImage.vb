@@ -254,7 +254,7 @@ Friend Class clImage
         If Meta Is Nothing Then Return False
         Try
             Dim bNew As Boolean = Meta.Session.IsNewObject(Meta)
-            If Meta.FullPath Is Nothing OrElse Meta.FullPath = "" Then Meta.FullPath = LCase(mvar_FullPath)
+            If Meta.FullPath Is Nothing OrElse Meta.FullPath = "" Then Meta.FullPath = mvar_FullPath
             If Meta.FileTitle Is Nothing OrElse Meta.FileTitle = "" Then Meta.FileTitle = System.IO.Path.GetFileName(Meta.FullPath)
             SyncLock DP.MetaSaveLock
                 Meta.MetaSafeSave(bForce OrElse bNew)
@@ -679,11 +679,11 @@ Friend Class clImage
             If doc Is Nothing Then doc = clXMP.XMPSeed()
             If doc Is Nothing Then Return False
 
+            If newMeta.XMP Is Nothing Then newMeta.XMP = New imageDB.XMPData(ourSession)
             Dim xmp As New clXMP(sSidecar)
             xmp.WriteToXMP(newMeta, doc)
             doc.Save(sSidecar)
 
-            If newMeta.XMP Is Nothing Then newMeta.XMP = New imageDB.XMPData(ourSession)
             newMeta.XMP.XMPFileDate = Now
             newMeta.XMP.RawData = doc
             Return True

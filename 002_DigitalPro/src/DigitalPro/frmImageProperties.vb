@@ -87,6 +87,9 @@ Namespace DigitalPro
             Me.Text = "Image Properties: " & pImage.sFullPath
 
             ctlEXIF.ShowInfo(pMeta)
+            ' The editor edits the record it finds in gOldEstruct (the card wizard's caption
+            ' dialogs put theirs there too).
+            exifCode.gOldEstruct = pMeta
             ctlIPTC.LoadImageInfo(pImage, False, False)
 
             lstGPS.Items.Clear()

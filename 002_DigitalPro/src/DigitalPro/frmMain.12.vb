@@ -243,6 +243,7 @@ Partial Friend Class frmMain
                     ' does not clear existing captions. A Nothing EditValue throws on ToString and
                     ' is only logged by the Catch below.
                     If cLightTable.CaptionEdited AndAlso Not Trim(cLightTable.editCaption.EditValue.ToString) = "" Then
+                        If img.Meta.IPTC Is Nothing Then img.Meta.IPTC = New IPTCData(DPDB.dbSession)
                         img.Meta.IPTC.Caption = cLightTable.editCaption.EditValue.ToString
                         bMetadataEdited = True
                     End If

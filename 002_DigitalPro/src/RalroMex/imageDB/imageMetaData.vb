@@ -330,9 +330,9 @@ Friend Class ImageMetaData
 
         MyBase.New(session)
 
-        ' FullPath is stored lower-case to match its unique index, while FileTitle keeps the
-        ' original case.
-        FullPath = LCase(tImage.sFullPath)
+        ' FullPath keeps the file's own case (the catalog compares it without regard to case),
+        ' so it still opens the file where the file system tells case apart.
+        FullPath = tImage.sFullPath
         FileTitle = System.IO.Path.GetFileName(tImage.sFullPath)
 
     End Sub
@@ -859,8 +859,9 @@ Friend Class ImageMetaData
 
             Case 2
             Case Else
-                ' Paths of records older than version 2 are normalized once when saving.
-                FullPath = LPath.GetFullPath(FullPath)
+                ' Paths of records older than version 2 are normalized once when saving, keeping
+                ' the file's own case as the constructor does.
+                If Not FullPath Is Nothing AndAlso FullPath <> "" Then FullPath = Trim(Path.GetFullPath(FullPath))
                 Version = 2
         End Select
         ' The extension is refreshed on every save and includes the dot, e.g. ".jpg".

@@ -1,0 +1,312 @@
+Imports DevExpress.Xpo
+Imports DevExpress.Data.Filtering
+Imports DigitalPro.imageDB
+
+Namespace DigitalPro
+''' <summary>
+''' Issue 17: captions, keywords and categories given from the light table, the trees and the
+''' dialogs land in the catalog (and in the file where IPTC sync is on); the vocabulary is kept.
+''' </summary>
+<Collection("Program")> Public Class KeywordTests
+    <Fact()> Public Sub LightTableCaptionGoesToCatalogAndFileWithSyncOn()
+        Dim sDir As String = TestApp.TestFolder("caption1")
+        Dim a As String = Samples.MakeJpeg(Path.Combine(sDir, "a.jpg"), 64, 48, Color.Red, New Date(2006, 5, 1, 10, 30, 0))
+        Dim b As String = Samples.MakeJpeg(Path.Combine(sDir, "b.jpg"), 64, 48, Color.Blue, New Date(2006, 5, 1, 10, 31, 0))
+        Dim sCaption As String = "Sunrise over the bay " & Guid.NewGuid.ToString("N").Substring(0, 8)
+        ShowFolder(sDir)
+        SelectFiles(a)
+        dpSettings_Renamed.bIPTCSync = True
+        Try
+            TestApp.OnUI(Sub() fMain.cLightTable.editCaption.EditValue = sCaption)
+            ' Moving on to the next image saves the edit; the IPTC warning comes first.
+            Dim warn As Form = OpenModal(Sub() frmMain.pubImages.SelectCells(CShort(CellOf(b)), 1, True), Function(f) TypeOf f Is frmWarning)
+            Assert.NotNull(warn)
+            TestApp.OnUI(Sub() CType(warn, frmWarning).btnOkay.PerformClick())
+            Assert.True(WaitFor(Function() FileHolds(a, sCaption)))
+        Finally
+            dpSettings_Renamed.bIPTCSync = False
+        End Try
+        ' The next start reads the caption from the catalog file.
+        Assert.Equal(1, New SqliteProbe().Count("select count(*) from Images i join Image_IPTC_Data p on i.IPTC = p.OID where i.FullPath = @p and p.Caption = @p1", a, sCaption))
+        Assert.False(FileHolds(b, sCaption))
+    End Sub
+
+    Private Shared Function Tree(ByVal bKeywords As Boolean) As cSmartTree
+        Return TestApp.OnUI(Function() If(bKeywords, fMain.treeKeywords, fMain.treeCategories))
+    End Function
+
+    Private Shared Sub FocusNode(ByVal t As cSmartTree, ByVal sKey As String)
+        TestApp.OnUI(Sub()
+                         Dim n As DevExpress.XtraTreeList.Nodes.TreeListNode = t.TreeControl.FindNodeByKeyID(sKey)
+                         Assert.NotNull(n)
+                         t.TreeControl.SetFocusedNode(n)
+                     End Sub)
+    End Sub
+
+    <Fact()> Public Sub KeywordTreeAddsGroupAndKeywordAndRefusesToDeleteAGroupWithKeywords()
+        Dim sId As String = Guid.NewGuid.ToString("N").Substring(0, 6)
+        Dim t As cSmartTree = Tree(True)
+        AnswerInput(Sub() Press(CType(Member(t, "btnAddFolder"), DevExpress.XtraBars.BarItem)), "New Keyword Name", "Birds" & sId)
+        FocusNode(t, "Birds" & sId)
+        AnswerInput(Sub() Press(CType(Member(t, "btnAddNode"), DevExpress.XtraBars.BarItem)), "New Keyword Name", "Owl" & sId)
+        Assert.Equal(1, New SqliteProbe().Count("select count(*) from Keywords where KeywordName = @p and KeywordGroup = @p1", "Owl" & sId, "Birds" & sId))
+        ' A group that holds keywords stays.
+        TestApp.Messages.Clear()
+        FocusNode(t, "Birds" & sId)
+        TestApp.OnUI(Sub() Press(CType(Member(t, "btnDelete"), DevExpress.XtraBars.BarItem)))
+        TestApp.Settle(500)
+        Assert.NotEmpty(TestApp.Messages)
+        Assert.Equal(1, New SqliteProbe().Count("select count(*) from Keywords where KeywordName = @p and GCRecord is null", "Birds" & sId))
+        ' A keyword without children goes.
+        FocusNode(t, "Owl" & sId)
+        TestApp.OnUI(Sub() Press(CType(Member(t, "btnDelete"), DevExpress.XtraBars.BarItem)))
+        Assert.Equal(0, New SqliteProbe().Count("select count(*) from Keywords where KeywordName = @p and GCRecord is null", "Owl" & sId))
+    End Sub
+
+    <Fact()> Public Sub PermanentCategoryIsNotDeleted()
+        Dim t As cSmartTree = Tree(False)
+        TestApp.Messages.Clear()
+        FocusNode(t, "IPTC")
+        TestApp.OnUI(Sub() Press(CType(Member(t, "btnDelete"), DevExpress.XtraBars.BarItem)))
+        TestApp.Settle(500)
+        Assert.NotEmpty(TestApp.Messages)
+        Assert.Equal(1, New SqliteProbe().Count("select count(*) from Categories where FullPath = 'IPTC' and GCRecord is null"))
+    End Sub
+
+    <Fact()> Public Sub ImportKeywordFileBuildsTheGroups()
+        Dim sId As String = Guid.NewGuid.ToString("N").Substring(0, 6)
+        Dim sFile As String = Path.Combine(TestApp.TestFolder("import1"), "keys.txt")
+        File.WriteAllText(sFile, "Animals" & sId & vbLf & vbTab & "Birds" & sId & vbLf & vbTab & vbTab & "Owl" & sId & vbLf & vbTab & "Fish" & sId & vbLf)
+        AnswerInput(Sub() ClickItem("btnImportKeywords"), "DigitalPro Keyword Import", sFile)
+        Dim probe As New SqliteProbe
+        Assert.Equal(1, probe.Count("select count(*) from Keywords where KeywordName = @p and KeywordGroup = '0'", "Animals" & sId))
+        Assert.Equal(1, probe.Count("select count(*) from Keywords where KeywordName = @p and KeywordGroup = @p1", "Birds" & sId, "Animals" & sId))
+        Assert.Equal(1, probe.Count("select count(*) from Keywords where KeywordName = @p and KeywordGroup = @p1", "Owl" & sId, "Birds" & sId))
+        ' A line back up a level joins the group of that level.
+        Assert.Equal(1, probe.Count("select count(*) from Keywords where KeywordName = @p and KeywordGroup = @p1", "Fish" & sId, "Animals" & sId))
+    End Sub
+
+    <Fact()> Public Sub BatchCaptionStaysAProFeature()
+        TestApp.Messages.Clear()
+        TestApp.OnUI(Sub() Press(CType(Member(fMain.cLightTable, "btnImageBatchCaption"), DevExpress.XtraBars.BarItem)))
+        TestApp.Settle(500)
+        Assert.Contains(TestApp.Messages, Function(m) m.StartsWith("Upgrade"))
+    End Sub
+
+    ''' <summary>Where on the tree a click hits the node's part of that kind (the real hit test decides).</summary>
+    Private Shared Function PointOn(ByVal t As cTree, ByVal n As DevExpress.XtraTreeList.Nodes.TreeListNode, ByVal kind As DevExpress.XtraTreeList.HitInfoType) As Point
+        For y As Integer = 0 To t.ClientSize.Height - 1 Step 2
+            For x As Integer = 0 To t.ClientSize.Width - 1 Step 2
+                Dim hit As DevExpress.XtraTreeList.TreeListHitInfo = t.CalcHitInfo(New Point(x, y))
+                If hit.Node Is n AndAlso hit.HitInfoType = kind Then Return New Point(x, y)
+            Next
+        Next
+        Throw New Exception("node " & n.Id & " shows no " & kind.ToString)
+    End Function
+
+    ''' <summary>Clicks the check box of a tree node, as the mouse does.</summary>
+    Private Shared Sub ClickCheck(ByVal t As cSmartTree, ByVal sKey As String)
+        TestApp.OnUI(Sub()
+                         Dim tree As cTree = t.TreeControl
+                         Dim n As DevExpress.XtraTreeList.Nodes.TreeListNode = tree.FindNodeByKeyID(sKey)
+                         Assert.NotNull(n)
+                         Dim p As Point = PointOn(tree, n, DevExpress.XtraTreeList.HitInfoType.StateImage)
+                         CallHandler(tree, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0))
+                     End Sub)
+    End Sub
+
+    Private Shared Function KeywordsOf(ByVal sFile As String) As Integer
+        Return New SqliteProbe().Count("select count(*) from ImageKeywords k join Images i on k.Images = i.OID where i.FullPath = @p", sFile)
+    End Function
+
+    <Fact()> Public Sub TickedKeywordIsAppliedToTheSelectedImagesOnly()
+        Dim sId As String = Guid.NewGuid.ToString("N").Substring(0, 6)
+        Dim sDir As String = TestApp.TestFolder("tick" & sId)
+        Dim a As String = Samples.MakeJpeg(Path.Combine(sDir, "a.jpg"), 64, 48, Color.Red, New Date(2006, 5, 1, 10, 30, 0))
+        Dim b As String = Samples.MakeJpeg(Path.Combine(sDir, "b.jpg"), 64, 48, Color.Blue, New Date(2006, 5, 1, 10, 31, 0))
+        TestApp.OnUI(Sub() DPDB.CreateKeyword("Aa" & sId, "", True))
+        ShowFolder(sDir)
+        SelectFiles(a)
+        Dim t As cSmartTree = Tree(True)
+        ClickCheck(t, "Aa" & sId)
+        TestApp.OnUI(Sub() Press(CType(Member(t, "btnApply"), DevExpress.XtraBars.BarItem)))
+        Assert.Equal(1, New SqliteProbe().Count("select count(*) from ImageKeywords k join Images i on k.Images = i.OID where i.FullPath = @p and k.Keywords = @p1", a, "Aa" & sId))
+        Assert.Equal(0, KeywordsOf(b))
+        ' Sync is off: the file keeps no keyword.
+        Assert.False(FileHolds(a, "Aa" & sId))
+    End Sub
+
+    <Fact()> Public Sub FilesDroppedOnACategoryNodeJoinIt()
+        Dim sId As String = Guid.NewGuid.ToString("N").Substring(0, 6)
+        Dim sDir As String = TestApp.TestFolder("drop" & sId)
+        Dim a As String = Samples.MakeJpeg(Path.Combine(sDir, "a.jpg"), 64, 48, Color.Red, New Date(2006, 5, 1, 10, 30, 0))
+        Dim b As String = Samples.MakeJpeg(Path.Combine(sDir, "b.jpg"), 64, 48, Color.Blue, New Date(2006, 5, 1, 10, 31, 0))
+        TestApp.OnUI(Sub() DPDB.CreateCategory("Aa" & sId, "Aa" & sId, "0", False))
+        Dim t As cSmartTree = Tree(False)
+        TestApp.OnUI(Sub()
+                         Dim tree As cTree = t.TreeControl
+                         tree.RefreshTree(True)
+                         Dim n As DevExpress.XtraTreeList.Nodes.TreeListNode = tree.FindNodeByKeyID("Aa" & sId)
+                         Assert.NotNull(n)
+                         Dim p As Point = tree.PointToScreen(PointOn(tree, n, DevExpress.XtraTreeList.HitInfoType.Cell))
+                         Dim data As New DataObject(DataFormats.FileDrop, New String() {a, b})
+                         CallHandler(tree, "OnDragDrop", New DragEventArgs(data, 0, p.X, p.Y, DragDropEffects.Copy, DragDropEffects.Copy))
+                     End Sub)
+        For Each f As String In New String() {a, b}
+            Assert.Equal(1, New SqliteProbe().Count("select count(*) from ImageCategories c join Images i on c.Images = i.OID where i.FullPath = @p and c.Categories = @p1", f, "Aa" & sId))
+        Next
+    End Sub
+
+    <Fact()> Public Sub PropertiesIPTCTabWritesTheCaptionToCatalogAndFile()
+        Dim sId As String = Guid.NewGuid.ToString("N").Substring(0, 6)
+        Dim sDir As String = TestApp.TestFolder("props" & sId)
+        Dim a As String = Samples.MakeJpeg(Path.Combine(sDir, "a.jpg"), 64, 48, Color.Red, New Date(2006, 5, 1, 10, 30, 0))
+        ShowFolder(sDir)
+        SelectFiles(a)
+        Dim props As frmImageProperties = CType(OpenModal(Sub() ClickItem("btnImagePropertiesIPTC"), Function(f) TypeOf f Is frmImageProperties), frmImageProperties)
+        Assert.NotNull(props)
+        TestApp.OnUI(Sub()
+                         props.ctlIPTC.lblIPTCCity.Focus()
+                         props.ctlIPTC.lblIPTCCity.Text = "Nairobi" & sId
+                         props.btnOK.PerformClick()
+                     End Sub)
+        TestApp.Settle(500)
+        Assert.True(WaitFor(Function() FileHolds(a, "Nairobi" & sId)))
+        Assert.Equal(1, New SqliteProbe().Count("select count(*) from Images i join Image_IPTC_Data p on i.IPTC = p.OID where i.FullPath = @p and p.City = @p1", a, "Nairobi" & sId))
+    End Sub
+
+    ''' <summary>
+    ''' The batch caption dialog (beyond the Pro gate of its menu item, opened as that item opens it):
+    ''' a field typed in its IPTC editor goes into each selected image and its catalog row, and a
+    ''' template saved from it holds the field.
+    ''' </summary>
+    <Fact()> Public Sub BatchCaptionWritesTheSelectedImagesAndSavesATemplate()
+        Dim sId As String = Guid.NewGuid.ToString("N").Substring(0, 6)
+        Dim sDir As String = TestApp.TestFolder("batch" & sId)
+        Dim a As String = Samples.MakeJpeg(Path.Combine(sDir, "a.jpg"), 64, 48, Color.Red, New Date(2006, 5, 1, 10, 30, 0))
+        Dim b As String = Samples.MakeJpeg(Path.Combine(sDir, "b.jpg"), 64, 48, Color.Green, New Date(2006, 5, 1, 10, 31, 0))
+        Dim c As String = Samples.MakeJpeg(Path.Combine(sDir, "c.jpg"), 64, 48, Color.Blue, New Date(2006, 5, 1, 10, 32, 0))
+        ShowFolder(sDir)
+        SelectFiles(a)
+        TestApp.OnUI(Sub() frmMain.pubImages.SelectCells(CShort(CellOf(b)), 1, False))
+        Dim fb As frmBatchCaption = CType(OpenModal(Sub()
+                                                        fMain.fBatchCaption = New frmBatchCaption
+                                                        fMain.fBatchCaption.init()
+                                                        fMain.fBatchCaption.ShowDialog()
+                                                    End Sub, Function(f) TypeOf f Is frmBatchCaption), frmBatchCaption)
+        Assert.NotNull(fb)
+        Try
+            TestApp.OnUI(Sub()
+                             fb.CtlIPTCEdit.lblIPTCCity.Focus()
+                             fb.CtlIPTCEdit.lblIPTCCity.Text = "Mombasa" & sId
+                         End Sub)
+            Dim sTemplate As String = Path.Combine(sDir, "coast.xmp")
+            AnswerFileDialog(Sub() fb.btnSaveIPTC.PerformClick(), "", sTemplate)
+            Assert.True(FileHolds(sTemplate, "Mombasa" & sId))
+            TestApp.OnUI(Sub() fb.btnApply.PerformClick())
+            Assert.True(WaitFor(Function() FileHolds(a, "Mombasa" & sId) AndAlso FileHolds(b, "Mombasa" & sId)))
+            Assert.False(FileHolds(c, "Mombasa" & sId))
+            Dim sql As String = "select count(*) from Images i join Image_IPTC_Data p on i.IPTC = p.OID where i.FullPath = @p and p.City = @p1"
+            Assert.Equal(1, New SqliteProbe().Count(sql, a, "Mombasa" & sId))
+            Assert.Equal(1, New SqliteProbe().Count(sql, b, "Mombasa" & sId))
+        Finally
+            TestApp.OnUI(Sub() fb.btnCancel.PerformClick())
+        End Try
+    End Sub
+
+    <Fact()> Public Sub DoubleClickOnAKeywordShowsItsImages()
+        Dim sId As String = Guid.NewGuid.ToString("N").Substring(0, 6)
+        Dim sDir As String = TestApp.TestFolder("dblclick" & sId)
+        Dim a As String = Samples.MakeJpeg(Path.Combine(sDir, "a.jpg"), 64, 48, Color.Red, New Date(2006, 5, 1, 10, 30, 0))
+        Dim b As String = Samples.MakeJpeg(Path.Combine(sDir, "b.jpg"), 64, 48, Color.Blue, New Date(2006, 5, 1, 10, 31, 0))
+        Dim other As String = Samples.MakeJpeg(Path.Combine(TestApp.TestFolder("dblother" & sId), "c.jpg"), 64, 48, Color.Blue, New Date(2006, 5, 1, 10, 31, 0))
+        TestApp.OnUI(Sub()
+                         For Each f As String In New String() {a, other}
+                             Dim img As New clImage
+                             img.Init(f, True)
+                             img.MetaLoad(DPDB.dbSession, False, True, False, True)
+                             img.Meta.AddKeywordByName("Aa" & sId, False, True)
+                             img.MetaSave(True)
+                         Next
+                     End Sub)
+        ShowFolder(sDir)
+        Dim t As cSmartTree = Tree(True)
+        TestApp.OnUI(Sub() t.TreeControl.RefreshTree(True))
+        FocusNode(t, "Aa" & sId)
+        TestApp.OnUI(Sub() CallHandler(t.TreeControl, "OnDoubleClick", EventArgs.Empty))
+        TestApp.Settle(500)
+        Dim shown As List(Of String) = TestApp.OnUI(Function()
+                                                         Dim l As New List(Of String)
+                                                         For Each img As clImage In frmMain.pubImages.ImgCollection.Values : l.Add(img.sFullPath) : Next
+                                                         l.Sort()
+                                                         Return l
+                                                     End Function)
+        Dim expected As New List(Of String)(New String() {a, other})
+        expected.Sort()
+        Assert.Equal(expected, shown)
+    End Sub
+
+    <Fact()> Public Sub DraggingAKeywordOntoAnotherRegroupsIt()
+        Dim sId As String = Guid.NewGuid.ToString("N").Substring(0, 6)
+        TestApp.OnUI(Sub()
+                         DPDB.CreateKeyword("Aa" & sId, "", False)
+                         DPDB.CreateKeyword("Ab" & sId, "", True)
+                     End Sub)
+        Dim t As cSmartTree = Tree(True)
+        TestApp.OnUI(Sub()
+                         Dim tree As cTree = t.TreeControl
+                         Dim moved As DevExpress.XtraTreeList.Nodes.TreeListNode = tree.FindNodeByKeyID("Ab" & sId)
+                         Dim target As DevExpress.XtraTreeList.Nodes.TreeListNode = tree.FindNodeByKeyID("Aa" & sId)
+                         Dim p As Point = tree.PointToScreen(PointOn(tree, target, DevExpress.XtraTreeList.HitInfoType.Cell))
+                         Dim data As New DataObject()
+                         data.SetData(GetType(DevExpress.XtraTreeList.Nodes.TreeListNode), moved)
+                         CallHandler(tree, "OnDragDrop", New DragEventArgs(data, 0, p.X, p.Y, DragDropEffects.Move, DragDropEffects.Move))
+                     End Sub)
+        Assert.Equal(1, New SqliteProbe().Count("select count(*) from Keywords where KeywordName = @p and KeywordGroup = @p1", "Ab" & sId, "Aa" & sId))
+    End Sub
+
+    <Fact()> Public Sub WithBackgroundWritingTheWriterThreadTagsTheFile()
+        Dim sId As String = Guid.NewGuid.ToString("N").Substring(0, 6)
+        Dim a As String = Samples.MakeJpeg(Path.Combine(TestApp.TestFolder("delayed" & sId), "a.jpg"), 64, 48, Color.Red, New Date(2006, 5, 1, 10, 30, 0))
+        ShowFolder(Path.GetDirectoryName(a))
+        SelectFiles(a)
+        dpSettings_Renamed.bDelayedWrite = True
+        Try
+            Dim props As frmImageProperties = CType(OpenModal(Sub() ClickItem("btnImagePropertiesIPTC"), Function(f) TypeOf f Is frmImageProperties), frmImageProperties)
+            Assert.NotNull(props)
+            TestApp.OnUI(Sub()
+                             props.ctlIPTC.lblIPTCState.Focus()
+                             props.ctlIPTC.lblIPTCState.Text = "Coast" & sId
+                             props.btnOK.PerformClick()
+                         End Sub)
+            ' The catalog has the value at once; the file gets it from the writer thread.
+            Assert.Equal(1, New SqliteProbe().Count("select count(*) from Images i join Image_IPTC_Data p on i.IPTC = p.OID where i.FullPath = @p and p.State = @p1", a, "Coast" & sId))
+            Assert.True(WaitFor(Function() FileHolds(a, "Coast" & sId)))
+            Assert.True(WaitFor(Function() New SqliteProbe().Count("select count(*) from Images where FullPath = @p and WriteState = 0", a) = 1))
+        Finally
+            dpSettings_Renamed.bDelayedWrite = False
+        End Try
+    End Sub
+
+    <Fact()> Public Sub KeywordTypedInTheLightTableBoxIsCreatedAndGivenToTheSelection()
+        Dim sId As String = Guid.NewGuid.ToString("N").Substring(0, 6)
+        Dim sDir As String = TestApp.TestFolder("keybox" & sId)
+        Dim a As String = Samples.MakeJpeg(Path.Combine(sDir, "a.jpg"), 64, 48, Color.Red, New Date(2006, 5, 1, 10, 30, 0))
+        Dim b As String = Samples.MakeJpeg(Path.Combine(sDir, "b.jpg"), 64, 48, Color.Blue, New Date(2006, 5, 1, 10, 31, 0))
+        ShowFolder(sDir)
+        SelectFiles(a)
+        TestApp.MessageAnswer = DialogResult.Yes
+        ' Two keywords typed at once, the box's ProcessNewValue as the editor raises it for text not in its list.
+        CallHandler(fMain.cLightTable, "RepositoryItemLookUpEditKeyword_ProcessNewValue", Nothing, New DevExpress.XtraEditors.Controls.ProcessNewValueEventArgs("Kestrel" & sId & ", Falcon" & sId))
+        Dim sql As String = "select count(*) from ImageKeywords k join Images i on k.Images = i.OID where i.FullPath = @p and k.Keywords = @p1"
+        Assert.Equal(1, New SqliteProbe().Count(sql, a, "Kestrel" & sId))
+        Assert.Equal(1, New SqliteProbe().Count(sql, a, "Falcon" & sId))
+        Assert.Equal(0, KeywordsOf(b))
+    End Sub
+End Class
+End Namespace
+
+
+
+
+
