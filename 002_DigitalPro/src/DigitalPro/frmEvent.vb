@@ -54,6 +54,7 @@ Partial Friend Class frmEvent
         Dim x As DevExpress.XtraEditors.LookUpEdit
 
         x = DirectCast(sender, DevExpress.XtraEditors.LookUpEdit)
+        curCust = x.Properties.GetDataSourceRowByDisplayValue(x.EditValue)
 
     End Sub
 

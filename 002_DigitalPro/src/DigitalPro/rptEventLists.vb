@@ -74,6 +74,7 @@ Friend Class rptEventLists
         '
         'lblListName
         '
+        Me.lblListName.DataBindings.Add(New DevExpress.XtraReports.UI.XRBinding("Text", Me.eListCollection, "EventListName", ""))
         Me.lblListName.Location = New System.Drawing.Point(153, 0)
         Me.lblListName.Name = "lblListName"
         Me.lblListName.Size = New System.Drawing.Size(171, 21)

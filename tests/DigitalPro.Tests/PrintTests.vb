@@ -1,0 +1,136 @@
+Imports System.Text.RegularExpressions
+
+Namespace DigitalPro
+''' <summary>
+''' Issue 20: File › Print Proof Sheets (frmPrintDialog, clContactSheet): the preview of a folder's
+''' proof sheet and printing it.
+''' </summary>
+<Collection("Program")> Public Class PrintTests
+
+    ''' <summary>A main-window menu item, raised the way the bar manager raises it.</summary>
+    Private Shared Sub ClickMenu(ByVal sItem As String)
+        Dim item As DevExpress.XtraBars.BarItem = DirectCast(GetType(frmMain).GetProperty(sItem, Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(fMain, Nothing), DevExpress.XtraBars.BarItem)
+        item.PerformClick()
+    End Sub
+
+    ''' <summary>Runs an action on the UI thread without waiting, for one that opens a modal dialog.</summary>
+    Private Shared Sub Post(ByVal action As Action)
+        TestApp.OnUI(Sub() fMain.BeginInvoke(action))
+    End Sub
+
+    ''' <summary>Five square images of distinct colours, shown in the light table and all selected.</summary>
+    Private Shared Function ShowSampleFolder(ByVal sName As String) As String
+        Dim sSrc As String = TestApp.TestFolder(sName)
+        Dim colours() As Color = {Color.Red, Color.Lime, Color.Blue, Color.Yellow, Color.Magenta}
+        For i As Integer = 0 To colours.Length - 1
+            Samples.MakeJpeg(Path.Combine(sSrc, "proof" & (i + 1) & ".jpg"), 300, 300, colours(i), New Date(2026, 5, 1, 8, i, 0))
+        Next
+        TestApp.OnUI(Sub() frmMain.pubImages.DisplayFolder(sSrc, True, True, True))
+        TestApp.Settle(1500)
+        TestApp.OnUI(Sub() ClickMenu("btnEditSelectAll"))
+        Return sSrc
+    End Function
+
+    ''' <summary>
+    ''' File › Print Proof Sheets on the selected images, the shipped 4 x 5 template, file names on:
+    ''' the preview (read back through its PDF export) holds the five thumbnails in the template's
+    ''' grid and each name under its image.
+    ''' </summary>
+    <Fact()> Public Sub ProofSheetPreviewLaysOutThumbnailsAndCaptionsAsTheTemplateSays()
+        Dim sSrc As String = ShowSampleFolder("proof")
+        TestApp.OnUI(Sub() ClickMenu("btnPrintProofSheets"))
+        Dim f As frmPrintDialog = EventTests.WaitForm(Of frmPrintDialog)()
+        TestApp.OnUI(Sub()
+                         Assert.Equal(5, f.lstPrintImages.Items.Count)
+                         Assert.Equal("Proof sheet, 4 x 5 images, portrait", f.lstTemplates.Items(0))
+                         f.lstTemplates.SelectedIndex = 0
+                         f.chkPrintImageNames.Checked = True
+                     End Sub)
+        Post(Sub() f.OKButton.PerformClick())
+        Dim sPdf As String = EventTests.PreviewAsPdf(Path.Combine(sSrc, "proof.pdf"))
+        TestApp.OnUI(Sub()
+                         f.CancelButton_Renamed.PerformClick()
+                         fMain.Activate()
+                     End Sub)
+
+        ' One portrait letter page. The template: 4 across, 0.2 in apart, inside the 0.75 in side
+        ' margins of the 8.5 in page, so each cell is (7 - 4 * 0.2) / 4 = 1.55 in wide; square
+        ' images fill the cell's width. In points (72 an inch), y upwards.
+        Assert.Contains("/MediaBox [0 0 612 792]", sPdf)
+        Dim images As New List(Of RectangleF)
+        For Each m As Match In Regex.Matches(sPdf, "q (\S+) 0 0 (\S+) (\S+) (\S+) cm /Im\d+ Do Q")
+            images.Add(New RectangleF(Num(m, 3), Num(m, 4), Num(m, 1), Num(m, 2)))
+        Next
+        Assert.Equal(5, images.Count)
+        For i As Integer = 0 To 4
+            Assert.InRange(images(i).Width, 111.0F, 112.2F)
+            Assert.Equal(images(i).Width, images(i).Height)
+            ' Reading order: four in the first row, the fifth starts the second row.
+            Assert.InRange(images(i).X, 54.0F + (i Mod 4) * 126.0F - 1, 54.0F + (i Mod 4) * 126.0F + 1)
+            Assert.Equal(images((i \ 4) * 4).Y, images(i).Y)
+        Next
+        ' Rows are a cell plus the 0.2 in spacing apart; the second row stays on the page.
+        Assert.InRange(images(0).Y - images(4).Y, images(0).Height + 14.4F, images(0).Height + 36.0F)
+        Assert.True(images(4).Y > 36.0F)
+
+        ' Each file name is printed once, centred under its own image.
+        For i As Integer = 0 To 4
+            Dim ms As MatchCollection = Regex.Matches(sPdf, "q (\S+) (\S+) (\S+) (\S+) re W n [^\n]*?Td \(proof" & (i + 1) & "\.jpg\) Tj")
+            Assert.Equal(1, ms.Count)
+            Dim box As New RectangleF(Num(ms(0), 1), Num(ms(0), 2), Num(ms(0), 3), Num(ms(0), 4))
+            Assert.InRange(box.Bottom, images(i).Y - 12.0F, images(i).Y + 0.5F)
+            Assert.InRange(box.X, images(i).X, images(i).X + images(i).Width / 2)
+            Assert.InRange(box.Right, images(i).X + images(i).Width / 2, images(i).Right + 0.5F)
+        Next
+    End Sub
+
+    Private Shared Function Num(ByVal m As Match, ByVal i As Integer) As Single
+        Return Single.Parse(m.Groups(i).Value, Globalization.CultureInfo.InvariantCulture)
+    End Function
+
+    ''' <summary>
+    ''' The folder's images, Print, then "Print to file" in the print dialog and a file name: the
+    ''' proof sheet's page is written to the file (PostScript, as Mono prints). Mono prints only
+    ''' where a printer is installed (CUPS), also to a file.
+    ''' </summary>
+    <Fact()> Public Sub PrintingToAFileWritesTheProofSheetPage()
+        Dim sSrc As String = ShowSampleFolder("proofprint")
+        TestApp.OnUI(Sub() ClickMenu("btnEditClearSelection"))
+        TestApp.OnUI(Sub() ClickMenu("btnPrintProofSheets"))
+        Dim f As frmPrintDialog = EventTests.WaitForm(Of frmPrintDialog)()
+        ' Nothing is selected; the folder's images are chosen in the dialog.
+        TestApp.OnUI(Sub()
+                         Assert.Equal(0, f.lstPrintImages.Items.Count)
+                         f._optPrintScope_1.Checked = True
+                         Assert.Equal(5, f.lstPrintImages.Items.Count)
+                         f.chkPrintImageNames.Checked = True
+                     End Sub)
+        Post(Sub() f.btnPrint.PerformClick())
+        Dim dlg As Form = EventTests.WaitForm(Of Form)("Print")
+        TestApp.OnUI(Sub()
+                         Dim all As New List(Of Control)
+                         EventTests.Descendants(dlg, all)
+                         For Each c As Control In all
+                             If TypeOf c Is CheckBox AndAlso c.Text.Replace("&", "") = "Print to file" Then DirectCast(c, CheckBox).Checked = True
+                         Next
+                         For Each c As Control In all
+                             If TypeOf c Is Button AndAlso c.Text = "OK" Then DirectCast(c, Button).PerformClick()
+                         Next
+                     End Sub)
+        Dim sPs As String = Path.Combine(sSrc, "proof.ps")
+        EventTests.AnswerSaveAs(sPs)
+        TestApp.Settle(1000)
+        TestApp.OnUI(Sub()
+                         f.CancelButton_Renamed.PerformClick()
+                         fMain.Activate()
+                     End Sub)
+        Assert.True(File.Exists(sPs), "No file printed (is a CUPS printer installed?)")
+        Dim sText As String = System.Text.Encoding.GetEncoding(28591).GetString(File.ReadAllBytes(sPs))
+        Assert.StartsWith("%!PS", sText)
+        Assert.Contains("%%Pages: 1" & vbLf, sText)
+        Assert.Equal(1, EventTests.Occurrences(sText, "%%Page: "))
+        ' The five thumbnails are drawn on it.
+        Assert.Equal(5, EventTests.Occurrences(sText, vbLf & "cairo_image" & vbLf))
+    End Sub
+End Class
+End Namespace
