@@ -139,10 +139,10 @@ Partial Friend Class frmLoadCardWiz
     Private Sub pgCardLocation_NextButtonClick(ByVal sender As Object, ByVal e As ActiproSoftware.Wizard.WizardPageCancelEventArgs) Handles pgCardLocation.NextButtonClick
         Try
             Dim strDrive As String
-            strDrive = IO.Path.GetPathRoot(SystemDrives.SelectedItem.Path)
+            strDrive = IO.Path.GetPathRoot(SystemDrives.SelectedItem.Path).TrimStart("/"c)
             ' Only the drive letter is stored, e.g. root "E:\" is saved as "E". A path with no
-            ' root gives an empty string, so Substring throws, the catch logs it and the saved
-            ' default stays unchanged.
+            ' root, or the root "/" that has no letter, gives an empty string, so Substring throws,
+            ' the catch logs it and the saved default stays unchanged.
             SaveSetting(SPLicense.RegName, "Defaults", "load_card_drive", strDrive.Substring(0, 1))
         Catch ex As Exception
             dpEx(ex, "Failed to save default load card drive", False)

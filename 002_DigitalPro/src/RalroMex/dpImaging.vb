@@ -1595,7 +1595,7 @@ HandleErr:
                 Return ""
             End If
 
-            ' Colons become underscores and leading backslashes are stripped below because
+            ' Colons become underscores and leading (back)slashes are stripped below because
             ' Path.Combine returns its second argument alone when that argument is rooted. Without
             ' this, a drive or UNC folder would land outside sPreviewDir.
             Dim sFoldersWOSlash As String = Replace(sPreviewFolder, ":", "_")
@@ -1604,7 +1604,7 @@ HandleErr:
                 Return ""
             End If
 
-            While Left(sFoldersWOSlash, 1) = "\"
+            While Left(sFoldersWOSlash, 1) = "\" OrElse Left(sFoldersWOSlash, 1) = "/"
                 sFoldersWOSlash = Right(sFoldersWOSlash, Len(sFoldersWOSlash) - 1)
             End While
 
