@@ -208,7 +208,12 @@ Friend Class clImage
         Dim iResult As Integer
         SyncLock Me
             Try
-                If Not Meta Is Nothing AndAlso Not bForce Then Return 0
+                If Not Meta Is Nothing AndAlso Not bForce Then
+                    ' A record only read into memory (by a catalog sort, say) is read again when it
+                    ' is to be stored, so the one another thread has stored meanwhile is taken.
+                    If Not bSave OrElse Not Meta.Session.IsNewObject(Meta) Then Return 0
+                    Meta = Nothing
+                End If
                 If useSession Is Nothing Then useSession = DP.DPDB.dbSession
 
                 If Meta Is Nothing AndAlso bCatalog Then
@@ -312,7 +317,7 @@ Friend Class clImage
     Friend Function MakePriority(ByVal iPriority As Integer, Optional ByVal sKeyword As String = "", Optional ByVal bWrite As Boolean = True) As Integer
         Try
             If iPriority < 0 OrElse iPriority > 10 Then Return -1
-            If Meta Is Nothing Then MetaLoad(DP.DPDB.dbSession, False, True, False, True)
+            MetaLoad(DP.DPDB.dbSession, False, True, False, True)
             If Meta Is Nothing Then
                 DP.dpLog("MakePriority: no metadata for: ", mvar_FullPath, True)
                 Return -2

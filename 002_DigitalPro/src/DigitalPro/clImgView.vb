@@ -729,7 +729,7 @@ Friend Class clImgView
     ''' redisplays the current collection. Returns False when another display is running or there is
     ''' nothing to show.
     ''' </summary>
-    Friend Function DisplayFolder(ByRef sDir As String, ByVal ReSort As Boolean, ByVal ReRead As Boolean, ByVal RecalcImages As Boolean) As Boolean
+    Friend Function DisplayFolder(ByVal sDir As String, ByVal ReSort As Boolean, ByVal ReRead As Boolean, ByVal RecalcImages As Boolean) As Boolean
         ' lastPath holds the last Like pattern, so a ReSort with an empty sDir queries the same
         ' folder again.
         Static lastPath As String

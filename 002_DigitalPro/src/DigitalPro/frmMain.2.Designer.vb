@@ -334,7 +334,7 @@ Partial Friend Class frmMain
         Me.btnDateOldestFirst.GroupIndex = 3
         Me.btnDateOldestFirst.Id = 50
         Me.btnDateOldestFirst.Name = "btnDateOldestFirst"
-        Me.btnDateOldestFirst.Tag = 0
+        Me.btnDateOldestFirst.Tag = 2
         '
         'btnDateNewestFirst
         '
@@ -344,7 +344,7 @@ Partial Friend Class frmMain
         Me.btnDateNewestFirst.GroupIndex = 3
         Me.btnDateNewestFirst.Id = 51
         Me.btnDateNewestFirst.Name = "btnDateNewestFirst"
-        Me.btnDateNewestFirst.Tag = 1
+        Me.btnDateNewestFirst.Tag = 3
         '
         'btnNameAZ
         '
@@ -355,7 +355,7 @@ Partial Friend Class frmMain
         Me.btnNameAZ.Id = 52
         Me.btnNameAZ.ImageIndex = 74
         Me.btnNameAZ.Name = "btnNameAZ"
-        Me.btnNameAZ.Tag = 2
+        Me.btnNameAZ.Tag = 0
         '
         'btnNameZA
         '
@@ -366,7 +366,7 @@ Partial Friend Class frmMain
         Me.btnNameZA.Id = 53
         Me.btnNameZA.ImageIndex = 75
         Me.btnNameZA.Name = "btnNameZA"
-        Me.btnNameZA.Tag = 3
+        Me.btnNameZA.Tag = 1
         '
         'btnSortPriority
         '
