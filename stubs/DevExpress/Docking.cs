@@ -301,6 +301,9 @@ namespace DevExpress.XtraBars.Docking
                 }
                 child.hiddenPage = null;
                 child.Visible = true;
+                // Mono's TabControl shows a page only when the selected index changes; a page put
+                // back at the selected index would stay blank, so the selection is made afresh.
+                tabs.SelectedIndex = -1;
                 tabs.SelectedTab = page;
                 if (visibility == DockVisibility.Hidden) Visibility = DockVisibility.Visible;
             }
@@ -308,6 +311,13 @@ namespace DevExpress.XtraBars.Docking
             {
                 tabs.TabPages.Remove(page);
                 child.hiddenPage = page;
+                if (tabs.TabPages.Count > 0)
+                {
+                    // as above: the page that moves into the selected index is shown only on a change
+                    int selected = Math.Max(0, tabs.SelectedIndex);
+                    tabs.SelectedIndex = -1;
+                    tabs.SelectedIndex = selected;
+                }
                 if (tabs.TabPages.Count == 0 && visibility != DockVisibility.Hidden) Visibility = DockVisibility.Hidden;
             }
         }

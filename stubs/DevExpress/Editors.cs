@@ -904,6 +904,21 @@ namespace DevExpress.XtraEditors
         public BorderStyles ButtonStyle { get; set; }
         public ToolTipController ToolTipController { get; set; }
         public string ToolTip { get; set; }
+
+        // Mono's button leaves out a caption whose line does not fit inside its 4-pixel margins,
+        // so the low (21-24 px) buttons of the forms showed blank; such a caption is drawn here.
+        protected override void OnPaint(PaintEventArgs e)
+        {
+            base.OnPaint(e);
+            if (Text.Length == 0 || Image != null) return;
+            var inner = Rectangle.Inflate(ClientRectangle, -4, -4);
+            int chars, lines;
+            using (var fmt = new StringFormat(StringFormatFlags.LineLimit))
+                e.Graphics.MeasureString(Text, Font, inner.Size, fmt, out chars, out lines);
+            if (lines == 0)
+                TextRenderer.DrawText(e.Graphics, Text, Font, ClientRectangle, Enabled ? ForeColor : SystemColors.GrayText,
+                    TextFormatFlags.HorizontalCenter | TextFormatFlags.VerticalCenter | TextFormatFlags.SingleLine);
+        }
     }
 
     public class LabelControl : Label

@@ -81,7 +81,7 @@ Friend Class clImage
     ''' The file name with its extension, as shown in captions and used as the default name when
     ''' filing.
     ''' </summary>
-    Friend ReadOnly Property sTitle() As String
+    Public ReadOnly Property sTitle() As String
         Get
             If mvar_FullPath = "" Then Return ""
             Return System.IO.Path.GetFileName(mvar_FullPath)
