@@ -124,6 +124,10 @@ Public Class ProgramFixture
                          If DPDB.dbSession IsNot Nothing Then DPDB.dbSession.Disconnect()
                          Application.ExitThread()
                      End Sub)
+        ' Mono's WinForms finalizes controls' paint buffers through the X display: let that happen
+        ' while the display is still there, not at process exit.
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
     End Sub
 End Class
 End Namespace
