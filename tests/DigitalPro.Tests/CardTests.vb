@@ -5,42 +5,21 @@ Namespace DigitalPro
 ''' </summary>
 <Collection("Program")> Public Class CardTests
 
-    Private Shared Function OpenForm(Of T As Form)() As T
-        For Each f As Form In Application.OpenForms
-            If TypeOf f Is T AndAlso f.Visible Then Return DirectCast(f, T)
-        Next
-        Return Nothing
-    End Function
-
     ''' <summary>Presses one of the wizard's own buttons (Next, Finish...) by its text.</summary>
     Private Shared Sub PressWizard(ByVal wiz As frmLoadCardWiz, ByVal sText As String)
-        Dim q As New Queue(Of Control)
-        q.Enqueue(wiz.wizLoadCard)
-        While q.Count > 0
-            Dim c As Control = q.Dequeue()
+        Dim all As New List(Of Control) : Descendants(wiz.wizLoadCard, all)
+        For Each c As Control In all
             If TypeOf c Is Button AndAlso c.Text = sText Then
                 DirectCast(c, Button).PerformClick()
                 Return
             End If
-            For Each child As Control In c.Controls
-                q.Enqueue(child)
-            Next
-        End While
+        Next
         Throw New InvalidOperationException("No wizard button " & sText)
     End Sub
 
-    Private Shared Function WaitFor(ByVal condition As Func(Of Boolean), ByVal seconds As Integer) As Boolean
-        Dim tEnd As Date = Now.AddSeconds(seconds)
-        While Now < tEnd
-            If TestApp.OnUI(condition) Then Return True
-            TestApp.Settle(200)
-        End While
-        Return False
-    End Function
-
     ''' <summary>File › Load Card, the folder standing in for the card chosen, Next: the destination page.</summary>
     Private Shared Function OpenLoadCard(ByVal sCard As String) As frmLoadCardWiz
-        TestApp.OnUI(Sub() PublishTests.ClickMenu("btnLoadCard"))
+        TestApp.OnUI(Sub() ClickMenu("btnLoadCard"))
         TestApp.Settle()
         Dim wiz As frmLoadCardWiz = TestApp.OnUI(Function() fMain.fGetPhotos)
         Assert.NotNull(wiz)
@@ -61,7 +40,7 @@ Namespace DigitalPro
                          Assert.Same(wiz.pgTransfer, wiz.wizLoadCard.SelectedPage)
                          PressWizard(wiz, "&Next >")
                      End Sub)
-        Assert.True(WaitFor(Function() wiz.wizLoadCard.SelectedPage Is wiz.pgComplete, 60))
+        Assert.True(WaitFor(Function() TestApp.OnUI(Function() wiz.wizLoadCard.SelectedPage Is wiz.pgComplete), 60))
         TestApp.OnUI(Sub() PressWizard(wiz, "Close"))
     End Sub
 
@@ -97,13 +76,13 @@ Namespace DigitalPro
                          ' The custom caption dialog is modal: opened the way its button opens it.
                          wiz.BeginInvoke(New Action(Sub() wiz.btnCustomCaption.PerformClick()))
                      End Sub)
-        Assert.True(WaitFor(Function() OpenForm(Of frmLoadCaption)() IsNot Nothing, 10))
+        Assert.True(WaitFor(Function() TestApp.OnUI(Function() OpenForm(Of frmLoadCaption)() IsNot Nothing), 10))
         TestApp.OnUI(Sub()
                          Dim cap As frmLoadCaption = OpenForm(Of frmLoadCaption)()
                          cap.ctlIPTCEdit.txtIPTCCaption.Text = "Great blue heron at dawn"
                          cap.btnOkay.PerformClick()
                      End Sub)
-        Assert.True(WaitFor(Function() OpenForm(Of frmLoadCaption)() Is Nothing, 10))
+        Assert.True(WaitFor(Function() TestApp.OnUI(Function() OpenForm(Of frmLoadCaption)() Is Nothing), 10))
         Transfer(wiz)
 
         ' Renamed into the new shoot, captioned in the file; the card emptied.
@@ -196,16 +175,16 @@ Namespace DigitalPro
         File.SetLastWriteTime(sOld, Now.AddHours(-1))
         TestApp.MessageAnswer = DialogResult.Yes
         Try
-            TestApp.OnUI(Sub() PublishTests.ClickMenu("chkWatchImages"))
+            TestApp.OnUI(Sub() ClickMenu("chkWatchImages"))
         Finally
             TestApp.MessageAnswer = DialogResult.OK
         End Try
         File.Copy(Path.Combine(sSrc, sNew), Path.Combine(sFolder, sNew))
         Try
-            Assert.True(WaitFor(Function()
-                                    Dim o As clImage = frmMain.pubImages.GetImageObject(0)
-                                    Return o IsNot Nothing AndAlso o.sTitle = sNew
-                                End Function, 15))
+            Assert.True(WaitFor(Function() TestApp.OnUI(Function()
+                                                            Dim o As clImage = frmMain.pubImages.GetImageObject(0)
+                                                            Return o IsNot Nothing AndAlso o.sTitle = sNew
+                                                        End Function), 15))
             ' The older image of the folder is shown after it.
             Assert.True(TestApp.OnUI(Function()
                                          For i As Integer = 1 To frmMain.pubImages.ImgCollection.Count - 1
@@ -214,7 +193,7 @@ Namespace DigitalPro
                                          Return False
                                      End Function))
         Finally
-            TestApp.OnUI(Sub() PublishTests.ClickMenu("chkWatchImages"))
+            TestApp.OnUI(Sub() ClickMenu("chkWatchImages"))
         End Try
     End Sub
 End Class

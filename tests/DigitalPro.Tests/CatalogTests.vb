@@ -11,47 +11,12 @@ Namespace DigitalPro
 Friend Module CatalogDriver
     ''' <summary>Raises the ItemClick of the main window's bar item of that name.</summary>
     Friend Sub ClickItem(ByVal sName As String)
-        TestApp.OnUI(Sub()
-                         Dim bars As DevExpress.XtraBars.BarManager = CType(Member(fMain, "barMGR"), DevExpress.XtraBars.BarManager)
-                         For Each item As DevExpress.XtraBars.BarItem In bars.Items
-                             If item.Name = sName Then Press(item) : Exit Sub
-                         Next
-                         Throw New ArgumentException("No bar item " & sName)
-                     End Sub)
+        TestApp.OnUI(Sub() MainItem(sName).PerformClick())
     End Sub
-
-    ''' <summary>Clicks a bar item the way its links do (the stand-in keeps PerformClick to itself).</summary>
-    Friend Sub Press(ByVal item As DevExpress.XtraBars.BarItem)
-        GetType(DevExpress.XtraBars.BarItem).GetMethod("PerformClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).Invoke(item, Nothing)
-    End Sub
-
-    ''' <summary>A control or field the form keeps to itself (WithEvents fields are properties).</summary>
-    Friend Function Member(ByVal target As Object, ByVal sName As String) As Object
-        Const flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public
-        Dim t As Type = target.GetType()
-        Do
-            Dim p As Reflection.PropertyInfo = t.GetProperty(sName, flags Or Reflection.BindingFlags.DeclaredOnly)
-            If p IsNot Nothing Then Return p.GetValue(target, Nothing)
-            Dim f As Reflection.FieldInfo = t.GetField(sName, flags Or Reflection.BindingFlags.DeclaredOnly)
-            If f IsNot Nothing Then Return f.GetValue(target)
-            t = t.BaseType
-        Loop While t IsNot Nothing
-        Throw New MissingMemberException(target.GetType().Name, sName)
-    End Function
-
     ''' <summary>Calls a method of the program that only its own events reach.</summary>
     Friend Function CallHandler(ByVal target As Object, ByVal sName As String, ParamArray args() As Object) As Object
         Dim m As Reflection.MethodInfo = target.GetType().GetMethod(sName, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public)
         Return TestApp.OnUI(Function() m.Invoke(target, args))
-    End Function
-
-    Friend Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 20) As Boolean
-        Dim limit As Date = Now.AddSeconds(seconds)
-        Do
-            If condition() Then Return True
-            TestApp.Settle(200)
-        Loop While Now < limit
-        Return condition()
     End Function
 
     ''' <summary>The catalog row of a file, read by the UI thread's session.</summary>
@@ -277,9 +242,7 @@ Friend Module LightTableDriver
         Dim dlg As Form = OpenModal(start, Function(f) f.GetType().Name = "DialogForm" AndAlso (sTitle = "" OrElse f.Text = sTitle))
         Assert.NotNull(dlg)
         TestApp.OnUI(Sub()
-                         Dim fd As Object = dlg.GetType().GetField("owner", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(dlg)
-                         CType(Member(fd, "fileNameComboBox"), ComboBox).Text = sFile
-                         CType(Member(fd, "openSaveButton"), Button).PerformClick()
+                         FillFileDialog(dlg, sFile)
                      End Sub)
         TestApp.Settle(500)
     End Sub

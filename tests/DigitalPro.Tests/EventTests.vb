@@ -8,17 +8,6 @@ Namespace DigitalPro
 ''' </summary>
 <Collection("Program")> Public Class EventTests
 
-    ''' <summary>A main-window menu item, raised the way the bar manager raises it.</summary>
-    Private Shared Sub ClickMenu(ByVal sItem As String)
-        Dim item As DevExpress.XtraBars.BarItem = DirectCast(GetType(frmMain).GetProperty(sItem, Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(fMain, Nothing), DevExpress.XtraBars.BarItem)
-        item.PerformClick()
-    End Sub
-
-    ''' <summary>Runs an action on the UI thread without waiting, for one that opens a modal dialog.</summary>
-    Private Shared Sub Post(ByVal action As Action)
-        TestApp.OnUI(Sub() fMain.BeginInvoke(action))
-    End Sub
-
     ''' <summary>Waits for a visible form of the type and returns it.</summary>
     Friend Shared Function WaitForm(Of T As Form)(Optional ByVal sText As String = Nothing) As T
         For i As Integer = 0 To 100
@@ -71,15 +60,7 @@ Namespace DigitalPro
     ''' <summary>Answers the file dialog that asks where to save: the name typed in, then Save; waits for the file.</summary>
     Friend Shared Sub AnswerSaveAs(ByVal sFile As String)
         Dim dlg As Form = WaitForm(Of Form)("Save As")
-        TestApp.OnUI(Sub()
-                         Dim boxes As New List(Of Control) : Descendants(dlg, boxes)
-                         For Each c As Control In boxes
-                             If TypeOf c Is ComboBox AndAlso DirectCast(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then c.Text = sFile
-                         Next
-                         For Each c As Control In boxes
-                             If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = "Save" Then DirectCast(c, Button).PerformClick()
-                         Next
-                     End Sub)
+        TestApp.OnUI(Sub() FillFileDialog(dlg, sFile))
         For i As Integer = 0 To 50
             If File.Exists(sFile) Then Exit For
             TestApp.Settle(100)
@@ -89,20 +70,6 @@ Namespace DigitalPro
     Friend Shared Function Occurrences(ByVal sText As String, ByVal sPart As String) As Integer
         Return (sText.Length - sText.Replace(sPart, "").Length) \ sPart.Length
     End Function
-
-    Friend Shared Sub Descendants(ByVal c As Control, ByVal found As List(Of Control))
-        For Each k As Control In c.Controls
-            found.Add(k)
-            Descendants(k, found)
-        Next
-    End Sub
-
-    ''' <summary>Shows the folder in the light table and selects all its images, as Edit › Select All does.</summary>
-    Private Shared Sub ShowAndSelectAll(ByVal sFolder As String)
-        TestApp.OnUI(Sub() frmMain.pubImages.DisplayFolder(sFolder, True, True, True))
-        TestApp.Settle(1500)
-        TestApp.OnUI(Sub() ClickMenu("btnEditSelectAll"))
-    End Sub
 
     ''' <summary>
     ''' Image › Log Event for Image(s): a new customer made from the dialog, chosen, and a sale of

@@ -65,7 +65,7 @@ Namespace DigitalPro
         UI.SelectFiles("DSC_0011.jpg", "DSC_0012.jpg")
         Dim iFiled As Integer = gStats.NFiled
 
-        UI.Later(Sub() UI.Click(fMain, "btnFileImagesLarge"))
+        Post(Sub() UI.Click(fMain, "btnFileImagesLarge"))
         Dim dlg As frmFileDialog = FileDialog()
         ' The dialog offers the cabinet folder selected in the tree, with its prefix and number.
         Assert.Equal(sTarget, TestApp.OnUI(Function() dlg._txtDestFolder_0.Text))
@@ -96,7 +96,7 @@ Namespace DigitalPro
                          fMain.listRecentFolders.ItemIndex = fMain.listRecentFolders.Strings.Count - 1
                      End Sub)
         UI.SelectFiles("DSC_0011.jpg", "DSC_0012.jpg")
-        UI.Later(Sub() UI.Click(fMain, "listRecentFolders"))
+        Post(Sub() UI.Click(fMain, "listRecentFolders"))
         Dim dlg As frmFileDialog = FileDialog()
         Assert.Equal(sTarget, TestApp.OnUI(Function() dlg._txtDestFolder_0.Text))
         TestApp.OnUI(Sub()
@@ -123,7 +123,7 @@ Namespace DigitalPro
         UI.Show(sSource)
         UI.SelectFiles("a.jpg", "b.jpg")
         Dim sTarget As String = CabinetFolder("Clash")
-        UI.Later(Sub() UI.Click(fMain, "btnFileImagesLarge"))
+        Post(Sub() UI.Click(fMain, "btnFileImagesLarge"))
         Dim dlg As frmFileDialog = FileDialog()
         TestApp.OnUI(Sub()
                          dlg._optDest_0.Checked = True
@@ -142,7 +142,7 @@ Namespace DigitalPro
         Dim sOutside As String = TestApp.TestFolder("dropped")
         Dim sFile As String = Samples.MakeJpeg(Path.Combine(sOutside, "card.jpg"), 40, 30, Color.Teal, New Date(2019, 7, 4, 12, 0, 0))
         Dim sTarget As String = CabinetFolder("Dropped")
-        UI.Later(Sub() Drop(sTarget, sFile))
+        Post(Sub() Drop(sTarget, sFile))
         Dim dlg As frmFileDialog = FileDialog()
         Assert.Equal(New Object() {"card.jpg"}, TestApp.OnUI(Function() dlg.lstSourceFiles.Items.Cast(Of Object).ToArray()))
         TestApp.OnUI(Sub()
@@ -189,7 +189,7 @@ Namespace DigitalPro
         Source("here-source", 1)
         UI.SelectFiles("DSC_0011.jpg")
         Dim sTarget As String = CabinetFolder("Here")
-        UI.Later(Sub() ContextMenu(sTarget, "File Images here..."))
+        Post(Sub() ContextMenu(sTarget, "File Images here..."))
         Dim dlg As frmFileDialog = FileDialog()
         Assert.Equal(sTarget, TestApp.OnUI(Function() dlg._txtDestFolder_0.Text))
         TestApp.OnUI(Sub() dlg.CancelButton_Renamed.PerformClick())
@@ -261,7 +261,7 @@ Namespace DigitalPro
 
         TestApp.MessageAnswer = DialogResult.Yes
         Try
-            UI.Later(Sub() ProjectMouse(sName, MouseButtons.Right))
+            Post(Sub() ProjectMouse(sName, MouseButtons.Right))
             TestApp.Settle(500)
             TestApp.OnUI(Sub() CType(GetType(frmMain).GetProperty("cmnuProjectDelete", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(fMain, Nothing), MenuItem).PerformClick())
             TestApp.Settle(500)

@@ -95,7 +95,7 @@ Namespace DigitalPro
         Catalog(a, "") : Catalog(b, "") : Catalog(c, "")
         ShowFolder(sDir)
         SelectFiles(a)
-        TestApp.OnUI(Sub() Press(CType(Member(fMain.cLightTable, "btnFindByDateDay"), DevExpress.XtraBars.BarItem)))
+        TestApp.OnUI(Sub() BarItemOf(fMain.cLightTable, "btnFindByDateDay").PerformClick())
         TestApp.Settle(500)
         Dim shown As String() = TestApp.OnUI(Function() frmMain.pubImages.ImgCollection.Values.Cast(Of clImage)().Select(Function(i) Path.GetFileName(i.sFullPath)).OrderBy(Function(s) s).ToArray())
         Assert.Equal(New String() {"a.jpg", "b.jpg"}, shown)

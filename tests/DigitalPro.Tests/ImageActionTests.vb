@@ -32,7 +32,7 @@ Namespace DigitalPro
         Assert.Equal(ColorTranslator.ToOle(Color.Green), UI.CellColour("img3.jpg"))
 
         ' Show Priority leaves only the tagged images; switched off, all come back.
-        UI.Later(Sub() UI.Click(fMain.cLightTable, "btnShowPriority"))
+        Post(Sub() UI.Click(fMain.cLightTable, "btnShowPriority"))
         UI.ConfirmWarning()
         TestApp.Settle(1500)
         Assert.Equal(New String() {"img1.jpg", "img3.jpg"}, UI.Shown())
@@ -58,7 +58,7 @@ Namespace DigitalPro
         Dim sDir As String = Folder("rename", 2)
         UI.SelectFiles("img1.jpg")
         UI.Click(fMain, "btnPriority3")
-        UI.Later(Sub() UI.Click(fMain, "btnRenameImage"))
+        Post(Sub() UI.Click(fMain, "btnRenameImage"))
         UI.Answer("Rename Image", "sunset")
         TestApp.Settle(500)
         Dim sNew As String = Path.Combine(sDir, "sunset.jpg")
@@ -73,7 +73,7 @@ Namespace DigitalPro
         Dim sDir As String = Folder("batchrename", 3)
         TestApp.MessageAnswer = DialogResult.Yes
         Try
-            UI.Later(Sub() UI.Click(fMain, "btnToolsAutoRenameimages"))
+            Post(Sub() UI.Click(fMain, "btnToolsAutoRenameimages"))
             UI.Answer("Input Image Prefix", "Trip_")
             UI.Answer("Input Sequence Number", "0098")
             TestApp.Settle(1500)
@@ -102,7 +102,7 @@ Namespace DigitalPro
         Dim offered As New List(Of String)
         TestApp.MessageAnswer = DialogResult.Yes
         Try
-            UI.Later(Sub() UI.Click(fMain, "btnToolsAutoRenameimages"))
+            Post(Sub() UI.Click(fMain, "btnToolsAutoRenameimages"))
             offered.Add(UI.Answer("Input Image Prefix", "Trip_"))
             offered.Add(UI.Answer("Input Sequence Number", Nothing))
             TestApp.Settle(1500)
@@ -223,7 +223,7 @@ Namespace DigitalPro
             Assert.True(File.Exists(sPreview))
 
             Dim sCopy As String = Path.Combine(TestApp.TestFolder("misc-copy"), "copy.jpg")
-            UI.Later(Sub() UI.Click(fMain, "btnFileCopyImage"))
+            Post(Sub() UI.Click(fMain, "btnFileCopyImage"))
             UI.SaveAs(sCopy)
             TestApp.Settle(300)
             Assert.True(File.Exists(sCopy))
@@ -254,22 +254,10 @@ End Class
 Friend NotInheritable Class UI
     Private Const Members As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
 
-    ''' <summary>The bar item the owner (main window, light table ...) holds under that name.</summary>
-    Friend Shared Function Item(ByVal owner As Object, ByVal sName As String) As DevExpress.XtraBars.BarItem
-        Dim p As PropertyInfo = owner.GetType.GetProperty(sName, Members)
-        If p IsNot Nothing Then Return CType(p.GetValue(owner, Nothing), DevExpress.XtraBars.BarItem)
-        Return CType(owner.GetType.GetField(sName, Members).GetValue(owner), DevExpress.XtraBars.BarItem)
-    End Function
-
     ''' <summary>Clicks a bar item on the UI thread and waits for its handler.</summary>
     Friend Shared Sub Click(ByVal owner As Object, ByVal sName As String)
-        Dim barItem As DevExpress.XtraBars.BarItem = Item(owner, sName)
-        TestApp.OnUI(Sub() GetType(DevExpress.XtraBars.BarItem).GetMethod("PerformClick", Members).Invoke(barItem, Nothing))
-    End Sub
-
-    ''' <summary>Queues an action on the UI thread without waiting (for one that opens a modal dialog).</summary>
-    Friend Shared Sub Later(ByVal action As Action)
-        fMain.BeginInvoke(action)
+        Dim barItem As DevExpress.XtraBars.BarItem = BarItemOf(owner, sName)
+        TestApp.OnUI(Sub() barItem.PerformClick())
     End Sub
 
     ''' <summary>
@@ -404,12 +392,7 @@ Friend NotInheritable Class UI
             If Now > until Then Throw New TimeoutException("No file dialog")
             Threading.Thread.Sleep(100)
         Loop
-        TestApp.OnUI(Sub()
-                         Dim owner As Object = dlg.GetType.GetField("owner", Members).GetValue(dlg)
-                         Dim t As Type = GetType(FileDialog)
-                         CType(t.GetField("fileNameComboBox", Members).GetValue(owner), ComboBox).Text = sFile
-                         CType(t.GetField("openSaveButton", Members).GetValue(owner), Button).PerformClick()
-                     End Sub)
+        TestApp.OnUI(Sub() FillFileDialog(dlg, sFile))
     End Sub
 
     ''' <summary>The trash's files folder (XDG) the recycle bin stand-in moves files to.</summary>

@@ -46,20 +46,20 @@ Namespace DigitalPro
     <Fact()> Public Sub KeywordTreeAddsGroupAndKeywordAndRefusesToDeleteAGroupWithKeywords()
         Dim sId As String = Guid.NewGuid.ToString("N").Substring(0, 6)
         Dim t As cSmartTree = Tree(True)
-        AnswerInput(Sub() Press(CType(Member(t, "btnAddFolder"), DevExpress.XtraBars.BarItem)), "New Keyword Name", "Birds" & sId)
+        AnswerInput(Sub() BarItemOf(t, "btnAddFolder").PerformClick(), "New Keyword Name", "Birds" & sId)
         FocusNode(t, "Birds" & sId)
-        AnswerInput(Sub() Press(CType(Member(t, "btnAddNode"), DevExpress.XtraBars.BarItem)), "New Keyword Name", "Owl" & sId)
+        AnswerInput(Sub() BarItemOf(t, "btnAddNode").PerformClick(), "New Keyword Name", "Owl" & sId)
         Assert.Equal(1, New SqliteProbe().Count("select count(*) from Keywords where KeywordName = @p and KeywordGroup = @p1", "Owl" & sId, "Birds" & sId))
         ' A group that holds keywords stays.
         TestApp.Messages.Clear()
         FocusNode(t, "Birds" & sId)
-        TestApp.OnUI(Sub() Press(CType(Member(t, "btnDelete"), DevExpress.XtraBars.BarItem)))
+        TestApp.OnUI(Sub() BarItemOf(t, "btnDelete").PerformClick())
         TestApp.Settle(500)
         Assert.NotEmpty(TestApp.Messages)
         Assert.Equal(1, New SqliteProbe().Count("select count(*) from Keywords where KeywordName = @p and GCRecord is null", "Birds" & sId))
         ' A keyword without children goes.
         FocusNode(t, "Owl" & sId)
-        TestApp.OnUI(Sub() Press(CType(Member(t, "btnDelete"), DevExpress.XtraBars.BarItem)))
+        TestApp.OnUI(Sub() BarItemOf(t, "btnDelete").PerformClick())
         Assert.Equal(0, New SqliteProbe().Count("select count(*) from Keywords where KeywordName = @p and GCRecord is null", "Owl" & sId))
     End Sub
 
@@ -67,7 +67,7 @@ Namespace DigitalPro
         Dim t As cSmartTree = Tree(False)
         TestApp.Messages.Clear()
         FocusNode(t, "IPTC")
-        TestApp.OnUI(Sub() Press(CType(Member(t, "btnDelete"), DevExpress.XtraBars.BarItem)))
+        TestApp.OnUI(Sub() BarItemOf(t, "btnDelete").PerformClick())
         TestApp.Settle(500)
         Assert.NotEmpty(TestApp.Messages)
         Assert.Equal(1, New SqliteProbe().Count("select count(*) from Categories where FullPath = 'IPTC' and GCRecord is null"))
@@ -88,7 +88,7 @@ Namespace DigitalPro
 
     <Fact()> Public Sub BatchCaptionStaysAProFeature()
         TestApp.Messages.Clear()
-        TestApp.OnUI(Sub() Press(CType(Member(fMain.cLightTable, "btnImageBatchCaption"), DevExpress.XtraBars.BarItem)))
+        TestApp.OnUI(Sub() BarItemOf(fMain.cLightTable, "btnImageBatchCaption").PerformClick())
         TestApp.Settle(500)
         Assert.Contains(TestApp.Messages, Function(m) m.StartsWith("Upgrade"))
     End Sub
@@ -129,7 +129,7 @@ Namespace DigitalPro
         SelectFiles(a)
         Dim t As cSmartTree = Tree(True)
         ClickCheck(t, "Aa" & sId)
-        TestApp.OnUI(Sub() Press(CType(Member(t, "btnApply"), DevExpress.XtraBars.BarItem)))
+        TestApp.OnUI(Sub() BarItemOf(t, "btnApply").PerformClick())
         Assert.Equal(1, New SqliteProbe().Count("select count(*) from ImageKeywords k join Images i on k.Images = i.OID where i.FullPath = @p and k.Keywords = @p1", a, "Aa" & sId))
         Assert.Equal(0, KeywordsOf(b))
         ' Sync is off: the file keeps no keyword.

@@ -7,19 +7,14 @@ Namespace DigitalPro
 ''' light table shows.
 ''' </summary>
 Friend Module ViewUi
-    ''' <summary>A bar item the form or control holds in a (private) WithEvents field.</summary>
-    Friend Function UiItem(ByVal owner As Object, ByVal sName As String) As DevExpress.XtraBars.BarItem
-        Return CType(owner.GetType().GetProperty(sName, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(owner, Nothing), DevExpress.XtraBars.BarItem)
-    End Function
-
     ''' <summary>Clicks the item on the UI thread and waits, answering the catalog warning with OK.</summary>
     Friend Sub UiClick(ByVal owner As Object, ByVal sName As String)
-        Dim target As DevExpress.XtraBars.BarItem = TestApp.OnUI(Function() UiItem(owner, sName))
+        Dim target As DevExpress.XtraBars.BarItem = TestApp.OnUI(Function() BarItemOf(owner, sName))
         Dim done As New Threading.ManualResetEvent(False)
         fMain.BeginInvoke(New Action(Sub()
                                          Try
                                              ' As a click on one of its menu or bar entries does.
-                                             GetType(DevExpress.XtraBars.BarItem).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, New Object() {Nothing})
+                                             target.PerformClick()
                                          Finally
                                              done.Set()
                                          End Try
@@ -96,7 +91,7 @@ Friend Module ViewUi
     End Sub
 
     Friend Function StatusText(ByVal sPanel As String) As String
-        Return TestApp.OnUI(Function() UiItem(fMain, sPanel).Caption)
+        Return TestApp.OnUI(Function() BarItemOf(fMain, sPanel).Caption)
     End Function
 End Module
 

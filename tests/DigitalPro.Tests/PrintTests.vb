@@ -7,17 +7,6 @@ Namespace DigitalPro
 ''' </summary>
 <Collection("Program")> Public Class PrintTests
 
-    ''' <summary>A main-window menu item, raised the way the bar manager raises it.</summary>
-    Private Shared Sub ClickMenu(ByVal sItem As String)
-        Dim item As DevExpress.XtraBars.BarItem = DirectCast(GetType(frmMain).GetProperty(sItem, Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(fMain, Nothing), DevExpress.XtraBars.BarItem)
-        item.PerformClick()
-    End Sub
-
-    ''' <summary>Runs an action on the UI thread without waiting, for one that opens a modal dialog.</summary>
-    Private Shared Sub Post(ByVal action As Action)
-        TestApp.OnUI(Sub() fMain.BeginInvoke(action))
-    End Sub
-
     ''' <summary>Five square images of distinct colours, shown in the light table and all selected.</summary>
     Private Shared Function ShowSampleFolder(ByVal sName As String) As String
         Dim sSrc As String = TestApp.TestFolder(sName)
@@ -25,9 +14,7 @@ Namespace DigitalPro
         For i As Integer = 0 To colours.Length - 1
             Samples.MakeJpeg(Path.Combine(sSrc, "proof" & (i + 1) & ".jpg"), 300, 300, colours(i), New Date(2026, 5, 1, 8, i, 0))
         Next
-        TestApp.OnUI(Sub() frmMain.pubImages.DisplayFolder(sSrc, True, True, True))
-        TestApp.Settle(1500)
-        TestApp.OnUI(Sub() ClickMenu("btnEditSelectAll"))
+        ShowAndSelectAll(sSrc)
         Return sSrc
     End Function
 
@@ -109,7 +96,7 @@ Namespace DigitalPro
         Dim dlg As Form = EventTests.WaitForm(Of Form)("Print")
         TestApp.OnUI(Sub()
                          Dim all As New List(Of Control)
-                         EventTests.Descendants(dlg, all)
+                         Descendants(dlg, all)
                          For Each c As Control In all
                              If TypeOf c Is CheckBox AndAlso c.Text.Replace("&", "") = "Print to file" Then DirectCast(c, CheckBox).Checked = True
                          Next

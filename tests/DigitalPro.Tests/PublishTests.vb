@@ -7,27 +7,6 @@ Namespace DigitalPro
 ''' </summary>
 <Collection("Program")> Public Class PublishTests
 
-    ''' <summary>A main-window menu item clicked: the bar item's own click, which raises ItemClick.</summary>
-    Friend Shared Sub ClickMenu(ByVal sItem As String)
-        Const Any As Reflection.BindingFlags = Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
-        Dim item As Object = GetType(frmMain).GetProperty(sItem, Any).GetValue(fMain, Nothing)
-        GetType(DevExpress.XtraBars.BarItem).GetMethod("PerformClick", Any).Invoke(item, Nothing)
-    End Sub
-
-    ''' <summary>Shows the folder in the light table and selects all its images, as Edit › Select All does.</summary>
-    Private Shared Sub ShowAndSelectAll(ByVal sFolder As String)
-        TestApp.OnUI(Sub() frmMain.pubImages.DisplayFolder(sFolder, True, True, True))
-        TestApp.Settle(1500)
-        TestApp.OnUI(Sub() ClickMenu("btnEditSelectAll"))
-    End Sub
-
-    Private Shared Function OpenForm(Of T As Form)() As T
-        For Each f As Form In Application.OpenForms
-            If TypeOf f Is T AndAlso f.Visible Then Return DirectCast(f, T)
-        Next
-        Return Nothing
-    End Function
-
     ''' <summary>File › Publish opens the dialog on the selection; chosen options go through OK.</summary>
     Private Shared Function OpenPublish() As frmSubmission
         TestApp.OnUI(Sub() ClickMenu("btnSubmitImages"))
@@ -142,7 +121,7 @@ Namespace DigitalPro
                                End Function)
         End While
         Assert.NotNull(dlg)
-        TestApp.OnUI(Sub() TypeAndSave(dlg, sFile))
+        TestApp.OnUI(Sub() FillFileDialog(dlg, sFile))
         TestApp.Settle()
         Assert.True(File.Exists(sFile), sFile)
         f = OpenPublish()
@@ -157,21 +136,6 @@ Namespace DigitalPro
                          f.Close()
                      End Sub)
         File.Delete(sFile)
-    End Sub
-
-    Private Shared Sub TypeAndSave(ByVal dlg As Form, ByVal sFile As String)
-        Dim q As New Queue(Of Control)
-        q.Enqueue(dlg)
-        Dim save As Button = Nothing
-        While q.Count > 0
-            Dim c As Control = q.Dequeue()
-            If TypeOf c Is ComboBox AndAlso DirectCast(c, ComboBox).DropDownStyle <> ComboBoxStyle.DropDownList AndAlso c.Enabled Then c.Text = sFile
-            If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = "Save" Then save = DirectCast(c, Button)
-            For Each child As Control In c.Controls
-                q.Enqueue(child)
-            Next
-        End While
-        save.PerformClick()
     End Sub
 
     ''' <summary>

@@ -7,15 +7,6 @@ Namespace DigitalPro
 ''' </summary>
 <Collection("Program")> Public Class RawEditTests
 
-    ''' <summary>A main-menu or toolbar item of the main window, found by name in its bar manager.</summary>
-    Friend Shared Function MainItem(ByVal sName As String) As DevExpress.XtraBars.BarItem
-        Dim mgr As DevExpress.XtraBars.BarManager = CType(GetType(frmMain).GetProperty("barMGR", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(fMain, Nothing), DevExpress.XtraBars.BarManager)
-        For Each item As DevExpress.XtraBars.BarItem In mgr.Items
-            If item.Name = sName Then Return item
-        Next
-        Throw New ArgumentException("No item " & sName)
-    End Function
-
     ''' <summary>Shows the folder in the light table and waits for its cells.</summary>
     Friend Shared Sub ShowFolder(ByVal sFolder As String, ByVal iCells As Integer)
         TestApp.OnUI(Sub() frmMain.pubImages.DisplayFolder(sFolder, True, True, True))

@@ -164,7 +164,7 @@ Namespace DigitalPro
         Dim sMedia As String = TestApp.TestFolder("offline-media")
         Samples.MakeJpeg(Path.Combine(sMedia, "disc.jpg"), 64, 48, Color.Red, New Date(2006, 5, 1))
         TestApp.Messages.Clear()
-        TestApp.OnUI(Sub() RawEditTests.MainItem("btnCatalogOfflineMediaforArchiving").PerformClick())
+        TestApp.OnUI(Sub() MainItem("btnCatalogOfflineMediaforArchiving").PerformClick())
         TestApp.Settle(300)
         Assert.Equal(1, TestApp.Messages.Count)
         Assert.Null(TestApp.OnUI(Function() Application.OpenForms.OfType(Of frmOffline)().FirstOrDefault()))

@@ -7,7 +7,7 @@ Namespace DigitalPro
 
     ''' <summary>Opens a modal dialog the way the menu item does and returns it once it shows.</summary>
     Private Shared Function OpenModal(Of T As Form)(ByVal sItem As String) As T
-        TestApp.OnUI(Sub() fMain.BeginInvoke(New Action(Sub() RawEditTests.MainItem(sItem).PerformClick())))
+        TestApp.OnUI(Sub() fMain.BeginInvoke(New Action(Sub() MainItem(sItem).PerformClick())))
         Dim f As T = Nothing
         Dim waited As Integer = 0
         While f Is Nothing AndAlso waited < 10000
@@ -95,9 +95,9 @@ Namespace DigitalPro
             Dim sItem As String = panes(i, 0)
             Dim dock As DevExpress.XtraBars.Docking.DockPanel = TestApp.OnUI(Function() CType(GetType(frmMain).GetProperty(panes(i, 1), Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).GetValue(fMain, Nothing), DevExpress.XtraBars.Docking.DockPanel))
             Dim before As DevExpress.XtraBars.Docking.DockVisibility = TestApp.OnUI(Function() dock.Visibility)
-            TestApp.OnUI(Sub() RawEditTests.MainItem(sItem).PerformClick())
+            TestApp.OnUI(Sub() MainItem(sItem).PerformClick())
             Dim toggled As DevExpress.XtraBars.Docking.DockVisibility = TestApp.OnUI(Function() dock.Visibility)
-            TestApp.OnUI(Sub() RawEditTests.MainItem(sItem).PerformClick())
+            TestApp.OnUI(Sub() MainItem(sItem).PerformClick())
             Dim back As DevExpress.XtraBars.Docking.DockVisibility = TestApp.OnUI(Function() dock.Visibility)
             If before = DevExpress.XtraBars.Docking.DockVisibility.Hidden Then
                 Assert.Equal(DevExpress.XtraBars.Docking.DockVisibility.Visible, toggled)
@@ -112,18 +112,18 @@ Namespace DigitalPro
     <Fact()> Public Sub WindowMenuSavesTheUserLayoutAndViewStoresTheSkin()
         Dim sLayout As String = Path.Combine(Path.Combine(DP.dpSettings_Renamed.sWorkingDir, "layouts"), DP.dpUserLayoutName())
         Try
-            TestApp.OnUI(Sub() RawEditTests.MainItem("btnWindowSaveAsDefault").PerformClick())
+            TestApp.OnUI(Sub() MainItem("btnWindowSaveAsDefault").PerformClick())
             Assert.True(File.Exists(sLayout))
             Assert.Contains("dockKeywords", File.ReadAllText(sLayout))
-            TestApp.OnUI(Sub() RawEditTests.MainItem("btnWindowResetUser").PerformClick())
+            TestApp.OnUI(Sub() MainItem("btnWindowResetUser").PerformClick())
             Assert.Equal(sLayout, TestApp.OnUI(Function() fMain.UseLayout))
         Finally
             File.Delete(sLayout)
         End Try
         Dim sSkin As String = GetSetting(DP.SPLicense.RegName, "Settings", "Skin", "")
-        TestApp.OnUI(Sub() RawEditTests.MainItem("btnSkinBlack").PerformClick())
+        TestApp.OnUI(Sub() MainItem("btnSkinBlack").PerformClick())
         Assert.Equal("Black", GetSetting(DP.SPLicense.RegName, "Settings", "Skin", ""))
-        TestApp.OnUI(Sub() RawEditTests.MainItem("btnStyleOffice2003").PerformClick())
+        TestApp.OnUI(Sub() MainItem("btnStyleOffice2003").PerformClick())
         Assert.Equal("Office2003", GetSetting(DP.SPLicense.RegName, "Settings", "Skin", ""))
         If sSkin <> "" Then TestApp.OnUI(Sub() DP.SetSkin(sSkin))
     End Sub
@@ -131,11 +131,11 @@ Namespace DigitalPro
     <Fact()> Public Sub ClearPreviewCacheEmptiesTheCacheFolderWhenConfirmed()
         Dim sFile As String = Path.Combine(DP.dpSettings_Renamed.sCacheDir, "stale-preview.jpg")
         File.WriteAllText(sFile, "x")
-        TestApp.OnUI(Sub() RawEditTests.MainItem("btnToolsClearPreviewCache").PerformClick())
+        TestApp.OnUI(Sub() MainItem("btnToolsClearPreviewCache").PerformClick())
         Assert.True(File.Exists(sFile))
         TestApp.MessageAnswer = DialogResult.Yes
         Try
-            TestApp.OnUI(Sub() RawEditTests.MainItem("btnToolsClearPreviewCache").PerformClick())
+            TestApp.OnUI(Sub() MainItem("btnToolsClearPreviewCache").PerformClick())
         Finally
             TestApp.MessageAnswer = DialogResult.OK
         End Try
@@ -198,7 +198,7 @@ Namespace DigitalPro
 
     <Fact()> Public Sub CheckForUpdatesReportsTheServerCouldNotBeReached()
         TestApp.Messages.Clear()
-        TestApp.OnUI(Sub() RawEditTests.MainItem("btnHelpCheckUpdates").PerformClick())
+        TestApp.OnUI(Sub() MainItem("btnHelpCheckUpdates").PerformClick())
         Assert.Equal(1, TestApp.Messages.Count)
     End Sub
 
@@ -213,11 +213,11 @@ Namespace DigitalPro
         Dim sPath As String = Environment.GetEnvironmentVariable("PATH")
         Environment.SetEnvironmentVariable("PATH", sBin & ":" & sPath)
         Try
-            Dim sUrl As String = TestApp.OnUI(Function() CStr(RawEditTests.MainItem("btnDigitalProSupportResources").Tag))
-            TestApp.OnUI(Sub() RawEditTests.MainItem("btnDigitalProSupportResources").PerformClick())
+            Dim sUrl As String = TestApp.OnUI(Function() CStr(MainItem("btnDigitalProSupportResources").Tag))
+            TestApp.OnUI(Sub() MainItem("btnDigitalProSupportResources").PerformClick())
             Assert.Equal("[" & sUrl & "]", RawEditTests.WaitForFile(sSeen).Trim())
             File.Delete(sSeen)
-            Assert.ThrowsAny(Of Exception)(Sub() TestApp.OnUI(Sub() RawEditTests.MainItem("btnHelpPurchase").PerformClick()))
+            Assert.ThrowsAny(Of Exception)(Sub() TestApp.OnUI(Sub() MainItem("btnHelpPurchase").PerformClick()))
             Threading.Thread.Sleep(500)
             Assert.False(File.Exists(sSeen))
         Finally
