@@ -231,6 +231,34 @@ Namespace DigitalPro
                 Dim sText As String = System.Text.Encoding.GetEncoding(28591).GetString(File.ReadAllBytes(sFile))
                 Assert.True(sText.Contains("Egret" & sId) AndAlso sText.Contains("Ibis" & sId), kv.Key & " left out a row")
             Next
+            ' Print Report: the preview (read back through its PDF export) holds both rows.
+            Post(Sub() CType(Member(f, "btnPrintReport"), Button).PerformClick())
+            Dim sPrinted As String = EventTests.PreviewAsPdf(Path.Combine(sOut, "printed.pdf"))
+            Assert.True(sPrinted.Contains("Egret" & sId) AndAlso sPrinted.Contains("Ibis" & sId), "the printed report left out a row")
+        Finally
+            TestApp.OnUI(Sub() f.Close())
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Load Report... then Create HTML: the report takes the loaded layout (a heading renamed, the
+    ''' caption hidden) and still holds the found row.
+    ''' </summary>
+    <Fact()> Public Sub LoadedReportLayoutShapesTheReport()
+        Dim sId As String = Guid.NewGuid.ToString("N").Substring(0, 6)
+        Dim sDir As String = TestApp.TestFolder("layout" & sId)
+        Catalog(Samples.MakeJpeg(Path.Combine(sDir, "Heron" & sId & ".jpg"), 64, 48, Color.Red, New Date(2005, 7, 1, 9, 0, 0)), "Dawn" & sId)
+        Dim sLayout As String = Path.Combine(sDir, "notes.repx")
+        File.WriteAllText(sLayout, "<ReportLayout><Control Name=""XrLabel2"" Text=""Notes" & sId & """ /><Control Name=""rCaption"" Visible=""false"" /></ReportLayout>")
+        Dim f As frmFindImage = FindByName("layout" & sId)
+        Try
+            AnswerFileDialog(Sub() CType(Member(f, "btnReportLoad"), Button).PerformClick(), "", sLayout)
+            Dim sHtml As String = Path.Combine(sDir, "report.htm")
+            AnswerFileDialog(Sub() CType(Member(f, "btnHTML"), Button).PerformClick(), "Select HTML file to create with your report:", sHtml)
+            Dim sText As String = File.ReadAllText(sHtml)
+            Assert.Contains("Heron" & sId, sText)
+            Assert.Contains("Notes" & sId, sText)
+            Assert.DoesNotContain("Dawn" & sId, sText)
         Finally
             TestApp.OnUI(Sub() f.Close())
         End Try

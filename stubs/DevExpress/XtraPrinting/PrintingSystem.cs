@@ -310,6 +310,7 @@ namespace DevExpress.XtraPrinting
         readonly PagePanel pagePanel;
         readonly ToolStripLabel pageLabel;
         readonly ToolStripComboBox zoomBox;
+        readonly ToolStrip bar;
         int pageIndex;
         float zoom = 1f;
         bool fit = true;
@@ -334,7 +335,7 @@ namespace DevExpress.XtraPrinting
             Height = 760;
             StartPosition = FormStartPosition.CenterParent;
             ShowInTaskbar = false;
-            var bar = new ToolStrip { GripStyle = ToolStripGripStyle.Hidden };
+            bar = new ToolStrip { GripStyle = ToolStripGripStyle.Hidden };
             bar.Items.Add(new ToolStripButton("Print...", null, (s, e) => PrintingSystem.PrintDlg()));
             bar.Items.Add(new ToolStripButton("Export PDF...", null, (s, e) => ExportPdf()));
             bar.Items.Add(new ToolStripSeparator());
@@ -372,6 +373,9 @@ namespace DevExpress.XtraPrinting
         }
 
         PrintingSystem PrintingSystem { get; }
+
+        /// <summary>Adds a button after the print and export buttons.</summary>
+        internal void AddTool(string text, EventHandler click) => bar.Items.Insert(2, new ToolStripButton(text, null, click));
 
         protected override void OnVisibleChanged(EventArgs e)
         {

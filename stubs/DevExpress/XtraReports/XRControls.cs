@@ -91,6 +91,8 @@ namespace DevExpress.XtraReports.UI
 
         public string Name { get; set; } = "";
         public virtual string Text { get; set; } = "";
+        /// <summary>A hidden control is not printed (set by a loaded layout).</summary>
+        internal bool Visible { get; set; } = true;
         public Font Font { get; set; }
         public Color ForeColor { get; set; } = Color.Empty;
         public Color BackColor { get; set; } = Color.Empty;

@@ -1,13 +1,16 @@
 // Stand-in for DevExpress XtraReports: XtraReport lays its bands out on pages (report header, group headers,
 // one detail band per record of its DataSource with XRBinding paths applied and BeforePrint raised, page
 // header and footer on every page) and previews, prints or exports the pages through a PrintingSystem.
+// Layouts are saved and loaded in this stand-in's own XML (see LoadLayout); the designer is the preview.
 using System;
 using System.Collections;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
 using System.Drawing.Printing;
+using System.Globalization;
 using System.Windows.Forms;
+using System.Xml;
 using DevExpress.XtraGrid;
 using DevExpress.XtraPrinting;
 
@@ -51,6 +54,7 @@ namespace DevExpress.XtraReports.UI
         /// grown control move down by its growth. Returns null for a control that is not printed.</summary>
         Placed Layout(XRControl c, float x, float y)
         {
+            if (!c.Visible) return null;
             report.ApplyBindings(c);
             if (!c.RaiseBeforePrint()) return null;
             var p = new Placed { Control = c, X = x, Y = y, W = c.Width, H = c.Height };
@@ -244,15 +248,63 @@ namespace DevExpress.XtraReports.UI
             PrintingSystem.ExportToHtml(path);
         }
 
-        /// <summary>Layout files of the report designer cannot be read by this stand-in; the report keeps the
-        /// layout its code builds. A missing file is an error, as it is for the designer's loader.</summary>
+        /// <summary>Reads a layout saved by SaveLayout (this stand-in's own XML, not the designer's .repx): each
+        /// Control element sets the position, size, visibility and text of the report's control of that Name.
+        /// A missing file is an error, as it is for the designer's loader.</summary>
         public void LoadLayout(string fileName)
         {
             if (!System.IO.File.Exists(fileName)) throw new System.IO.FileNotFoundException("Report layout not found", fileName);
+            var doc = new XmlDocument();
+            doc.Load(fileName);
+            var byName = new Dictionary<string, XRControl>();
+            foreach (XRControl c in AllControls()) if (c.Name != "") byName[c.Name] = c;
+            foreach (XmlElement e in doc.DocumentElement.SelectNodes("Control"))
+            {
+                if (!byName.TryGetValue(e.GetAttribute("Name"), out XRControl c)) continue;
+                int Get(string name, int value) => e.HasAttribute(name) ? int.Parse(e.GetAttribute(name), CultureInfo.InvariantCulture) : value;
+                c.Location = new Point(Get("Left", c.Left), Get("Top", c.Top));
+                c.Width = Get("Width", c.Width);
+                c.Height = Get("Height", c.Height);
+                if (e.HasAttribute("Visible")) c.Visible = bool.Parse(e.GetAttribute("Visible"));
+                if (e.HasAttribute("Text")) c.Text = e.GetAttribute("Text");
+            }
         }
 
-        /// <summary>There is no report designer here; the report's layout is shown in the preview.</summary>
-        public void ShowDesigner() => ShowPreview();
+        /// <summary>Writes the report's named controls as a layout LoadLayout reads.</summary>
+        public void SaveLayout(string fileName)
+        {
+            using (XmlWriter w = XmlWriter.Create(fileName, new XmlWriterSettings { Indent = true }))
+            {
+                w.WriteStartElement("ReportLayout");
+                foreach (XRControl c in AllControls())
+                {
+                    if (c.Name == "") continue;
+                    w.WriteStartElement("Control");
+                    w.WriteAttributeString("Name", c.Name);
+                    w.WriteAttributeString("Left", c.Left.ToString(CultureInfo.InvariantCulture));
+                    w.WriteAttributeString("Top", c.Top.ToString(CultureInfo.InvariantCulture));
+                    w.WriteAttributeString("Width", c.Width.ToString(CultureInfo.InvariantCulture));
+                    w.WriteAttributeString("Height", c.Height.ToString(CultureInfo.InvariantCulture));
+                    w.WriteAttributeString("Visible", c.Visible ? "true" : "false");
+                    w.WriteAttributeString("Text", c.Text ?? "");
+                    w.WriteEndElement();
+                }
+                w.WriteEndElement();
+            }
+        }
+
+        /// <summary>There is no report designer here: the preview, with a button that saves the report's layout
+        /// to a file (edited by hand, then loaded with LoadLayout).</summary>
+        public void ShowDesigner()
+        {
+            EnsureDocument();
+            PrintingSystem.PreviewFormEx.AddTool("Save Layout...", (s, e) =>
+            {
+                using (var dlg = new SaveFileDialog { Filter = "Report layouts (*.repx)|*.repx", DefaultExt = "repx" })
+                    if (dlg.ShowDialog() == DialogResult.OK) SaveLayout(dlg.FileName);
+            });
+            PrintingSystem.ShowPreview();
+        }
 
         public void BeginInit() { }
         public void EndInit() { }
