@@ -47,6 +47,8 @@ Namespace DigitalPro
         Catalog(a, "Heron at dawn " & sId, "Heron" & sId, "Marsh" & sId)
         Catalog(b, "", "Heron" & sId)
         Catalog(c, "", "Marsh" & sId)
+        ' Browsed once, the folder's images have their previews.
+        ShowAndSelectAll(sDir)
 
         ClickItem("btnFindLarge")
         Dim f As frmFindImage = Nothing
@@ -75,6 +77,13 @@ Namespace DigitalPro
                              f.btnFind.PerformClick()
                          End Sub)
             Assert.Equal("a.jpg", FoundTitles(f))
+            ' The focused row is previewed beside the grid.
+            Dim preview As Color = TestApp.OnUI(Function()
+                                                    Using bmp As Bitmap = f.boxPreview.Image.ToBitmap()
+                                                        Return bmp.GetPixel(bmp.Width \ 2, bmp.Height \ 2)
+                                                    End Using
+                                                End Function)
+            Assert.True(preview.R > 200 AndAlso preview.G < 60 AndAlso preview.B < 60, preview.ToString())
             ' Display puts the results on the light table.
             TestApp.OnUI(Sub() f.btnDisplay.PerformClick())
             TestApp.Settle(500)
