@@ -297,13 +297,12 @@ namespace DevExpress.XtraReports.UI
         /// to a file (edited by hand, then loaded with LoadLayout).</summary>
         public void ShowDesigner()
         {
-            EnsureDocument();
             PrintingSystem.PreviewFormEx.AddTool("Save Layout...", (s, e) =>
             {
                 using (var dlg = new SaveFileDialog { Filter = "Report layouts (*.repx)|*.repx", DefaultExt = "repx" })
                     if (dlg.ShowDialog() == DialogResult.OK) SaveLayout(dlg.FileName);
             });
-            PrintingSystem.ShowPreview();
+            ShowPreview();
         }
 
         public void BeginInit() { }
