@@ -31,6 +31,23 @@ Namespace DigitalPro
         Assert.False(FileHolds(b, sCaption))
     End Sub
 
+    <Fact()> Public Sub LightTableCaptionOfTwoImagesGoesToCatalogWithSyncOff()
+        Dim sDir As String = TestApp.TestFolder("caption2")
+        Dim a As String = Samples.MakeJpeg(Path.Combine(sDir, "a.jpg"), 64, 48, Color.Red, New Date(2006, 5, 2, 10, 30, 0))
+        Dim b As String = Samples.MakeJpeg(Path.Combine(sDir, "b.jpg"), 64, 48, Color.Blue, New Date(2006, 5, 2, 10, 31, 0))
+        Dim c As String = Samples.MakeJpeg(Path.Combine(sDir, "c.jpg"), 64, 48, Color.Green, New Date(2006, 5, 2, 10, 32, 0))
+        Dim sCaption As String = "Heron at dusk " & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Assert.False(dpSettings_Renamed.bIPTCSync)
+        ShowFolder(sDir)
+        SelectFiles(a, b)
+        TestApp.OnUI(Sub() fMain.cLightTable.editCaption.EditValue = sCaption)
+        ' Clicking another cell saves the edit, to the catalog alone.
+        TestApp.OnUI(Sub() frmMain.pubImages.SelectCells(CShort(CellOf(c)), 1, True))
+        TestApp.Settle()
+        Assert.Equal(2, New SqliteProbe().Count("select count(*) from Images i join Image_IPTC_Data p on i.IPTC = p.OID where p.Caption = @p", sCaption))
+        Assert.False(FileHolds(a, sCaption))
+    End Sub
+
     Private Shared Function Tree(ByVal bKeywords As Boolean) As cSmartTree
         Return TestApp.OnUI(Function() If(bKeywords, fMain.treeKeywords, fMain.treeCategories))
     End Function

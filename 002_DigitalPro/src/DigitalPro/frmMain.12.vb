@@ -299,9 +299,8 @@ Partial Friend Class frmMain
 
                     End Try
                 Else
-                    ' Without sync, changes go to the catalog only. A caption-only edit with both
-                    ' tree updates off is not saved on this path.
-                    If UpdateKey OrElse UpdateCat Then
+                    ' Without sync, changes go to the catalog only: tree updates and a caption edit.
+                    If UpdateKey OrElse UpdateCat OrElse cLightTable.CaptionEdited Then
                         'Save changes does not write IPTC into the file but does save
                         'whatever changes were requested into the database
                         If bMetadataEdited Then img.MetaSave(True)
