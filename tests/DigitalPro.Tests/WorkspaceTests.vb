@@ -95,9 +95,9 @@ Namespace DigitalPro
             Dim sItem As String = panes(i, 0)
             Dim dock As DevExpress.XtraBars.Docking.DockPanel = TestApp.OnUI(Function() CType(GetType(frmMain).GetProperty(panes(i, 1), Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).GetValue(fMain, Nothing), DevExpress.XtraBars.Docking.DockPanel))
             Dim before As DevExpress.XtraBars.Docking.DockVisibility = TestApp.OnUI(Function() dock.Visibility)
-            TestApp.OnUI(Sub() MainItem(sItem).PerformClick())
+            TestApp.OnUI(Sub() BarItemOf(fMain, sItem).PerformClick())
             Dim toggled As DevExpress.XtraBars.Docking.DockVisibility = TestApp.OnUI(Function() dock.Visibility)
-            TestApp.OnUI(Sub() MainItem(sItem).PerformClick())
+            TestApp.OnUI(Sub() BarItemOf(fMain, sItem).PerformClick())
             Dim back As DevExpress.XtraBars.Docking.DockVisibility = TestApp.OnUI(Function() dock.Visibility)
             If before = DevExpress.XtraBars.Docking.DockVisibility.Hidden Then
                 Assert.Equal(DevExpress.XtraBars.Docking.DockVisibility.Visible, toggled)
@@ -203,7 +203,7 @@ Namespace DigitalPro
     End Sub
 
     ''' <summary>
-    ''' Help's web links go to the desktop's opener with the item's address; Purchase still goes
+    ''' Help's and Web Sites' links go to the desktop's opener with the item's address; Purchase still goes
     ''' through the absent licence library, so it fails and opens nothing.
     ''' </summary>
     <Fact()> Public Sub HelpWebLinksOpenThroughTheDesktopAndPurchaseNeedsTheLicenceLibrary()
@@ -213,10 +213,12 @@ Namespace DigitalPro
         Dim sPath As String = Environment.GetEnvironmentVariable("PATH")
         Environment.SetEnvironmentVariable("PATH", sBin & ":" & sPath)
         Try
-            Dim sUrl As String = TestApp.OnUI(Function() CStr(MainItem("btnDigitalProSupportResources").Tag))
-            TestApp.OnUI(Sub() MainItem("btnDigitalProSupportResources").PerformClick())
-            Assert.Equal("[" & sUrl & "]", RawEditTests.WaitForFile(sSeen).Trim())
-            File.Delete(sSeen)
+            For Each sItem As String In New String() {"btnDigitalProSupportResources", "btnZalbeZaLLC", "btnObviDex"}
+                Dim sUrl As String = TestApp.OnUI(Function() CStr(BarItemOf(fMain, sItem).Tag))
+                TestApp.OnUI(Sub() BarItemOf(fMain, sItem).PerformClick())
+                Assert.Equal("[" & sUrl & "]", RawEditTests.WaitForFile(sSeen).Trim())
+                File.Delete(sSeen)
+            Next
             Assert.ThrowsAny(Of Exception)(Sub() TestApp.OnUI(Sub() MainItem("btnHelpPurchase").PerformClick()))
             Threading.Thread.Sleep(500)
             Assert.False(File.Exists(sSeen))

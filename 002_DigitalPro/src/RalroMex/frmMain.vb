@@ -604,7 +604,7 @@ Partial Friend Class frmMain
 #End Region
 #Region "Tools Menu"
     Private Sub btnWebURL_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnWildlifeResearchPhotography.ItemClick, _
-                                                                                                                                    btnProShootersLLC.ItemClick, _
+                                                                                                                                    btnZalbeZaLLC.ItemClick, btnObviDex.ItemClick, _
                                                                                                                                     btnCardinalPhoto.ItemClick, _
                                                                                                                                     btnNikonUSATechSupportSite.ItemClick, _
                                                                                                                                     btnLexarMedia.ItemClick
