@@ -179,5 +179,44 @@ Namespace DigitalPro
         Assert.Equal(0, TestApp.Messages.Count)
         Assert.False(Directory.Exists(Path.Combine(If(DP.dpSettings_Renamed.sOfflineDir, Path.Combine(DP.dpSettings_Renamed.sWorkingDir, "offline")), "Disc1")))
     End Sub
+
+    ''' <summary>
+    ''' With the edition a Pro licence reads (set here by the test, reset after), Catalog Offline
+    ''' Media writes a proxy per image, dpinfo.txt with the volume and each image's full path, and
+    ''' an Offline entry in the Projects bar.
+    ''' </summary>
+    <Fact()> Public Sub CatalogOfflineMediaWithProEditionWritesProxiesAndAnOfflineEntry()
+        Dim sMedia As String = TestApp.TestFolder("offline-pro")
+        For Each c As Color In New Color() {Color.Red, Color.Green, Color.Blue}
+            Samples.MakeJpeg(Path.Combine(sMedia, c.Name & ".jpg"), 64, 48, c, New Date(2006, 5, 1))
+        Next
+        Dim version As DP.dpVersion = DP.SPLicense.Version
+        DP.SPLicense.Version = DP.dpVersion.DP_VERSION_PRO
+        Try
+            TestApp.OnUI(Sub() offlineCode.SetOfflineDir())
+            TestApp.OnUI(Sub() fMain.BeginInvoke(New Action(Sub() MainItem("btnCatalogOfflineMediaforArchiving").PerformClick())))
+            Dim f As frmOffline = Nothing
+            Assert.True(WaitFor(Function()
+                                    f = TestApp.OnUI(Function() Application.OpenForms.OfType(Of frmOffline)().FirstOrDefault(Function(x) x.Visible))
+                                    Return f IsNot Nothing
+                                End Function))
+            TestApp.Messages.Clear()
+            TestApp.OnUI(Sub()
+                             f.lblMediaPath.Text = sMedia
+                             f.txtCatalogName.Text = "Disc2"
+                             f.btnCatalog.PerformClick()
+                             f.btnCancel.PerformClick()
+                         End Sub)
+            Assert.Single(TestApp.Messages)
+        Finally
+            DP.SPLicense.Version = version
+        End Try
+        Dim sDir As String = Path.Combine(DP.dpSettings_Renamed.sOfflineDir, "Disc2")
+        Assert.Equal(3, Directory.GetFiles(sDir, "*.ofl").Length)
+        Dim sInfo As String = Path.Combine(sDir, iniCode.sDPInfoFileName)
+        Assert.Equal(sMedia, iniCode.iniKeyGet(sInfo, "Offline", "Location", ""))
+        Assert.Equal(Path.Combine(sMedia, "Red.jpg"), iniCode.iniKeyGet(sInfo, "Tags " & DP.dpSafeName("Red.jpg", offlineCode.DP_OFFLINE_EXTENSION), "Tag6", ""))
+        Assert.Contains("Disc2", TestApp.OnUI(Function() fMain.cProjects.Groups(fMain.DP_GROUP_OFFLINE).ItemLinks.Select(Function(l) l.Caption).ToArray()))
+    End Sub
 End Class
 End Namespace

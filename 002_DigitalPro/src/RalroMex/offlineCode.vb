@@ -162,10 +162,10 @@ Public Module offlineCode
                                 cImageOffline.WriteTag(3, 0, "Offline", True, False)
                                 cImageOffline.WriteTag(4, lSN, "", True, False)
                                 cImageOffline.WriteTag(5, 0, sVolumeName, True, False)
-                                ' Drops the drive letter and colon, e.g. "E:\Shoots\a.nef" becomes
+                                ' Drops a drive letter and colon, e.g. "E:\Shoots\a.nef" becomes
                                 ' "\Shoots\a.nef", so the path holds whichever letter the drive
-                                ' gets later.
-                                sTemp2 = Microsoft.VisualBasic.Right(cImage.sFullPath, Len(cImage.sFullPath) - 2)
+                                ' gets later. A path without one (/media/...) stays whole.
+                                sTemp2 = If(Mid(cImage.sFullPath, 2, 1) = ":", Microsoft.VisualBasic.Right(cImage.sFullPath, Len(cImage.sFullPath) - 2), cImage.sFullPath)
                                 cImageOffline.WriteTag(6, 0, sTemp2, True, False)
 
                             Catch ex As Exception
