@@ -317,7 +317,7 @@ namespace DevExpress.XtraBars
 
         void SaveTo(Stream s, bool withItems)
         {
-            using (var w = XmlWriter.Create(s, new XmlWriterSettings { Indent = true }))
+            using (var w = XmlWriter.Create(s, new XmlWriterSettings { Indent = true, Encoding = new System.Text.UTF8Encoding(false) }))
                 WriteLayout(w, withItems);
         }
 

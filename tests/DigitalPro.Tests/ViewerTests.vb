@@ -124,6 +124,7 @@ Namespace DigitalPro
         OpenInCabinet(sDir)
         SelectOnly("2nd.tif")
 
+        TestApp.Messages.Clear()
         UiClick(fMain, "btnViewSlideshow")
         Dim viewer As frmImagePreview = TestApp.OnUI(Function() fMain.fImagePreview)
         Dim shown = Function() TestApp.OnUI(Function()
@@ -150,6 +151,8 @@ Namespace DigitalPro
         viewer = TestApp.OnUI(Function() fMain.fImagePreview)
         Assert.True(TestApp.OnUI(Function() viewer.Visible))
         Assert.Equal("Viewing: 3rd.tif, # 3 of 3 ff0000ff", shown())
+        ' The bar layout saved when the viewer closed loads again without an error box.
+        Assert.Empty(TestApp.Messages)
         TestApp.OnUI(Sub() viewer.Close())
     End Sub
 
