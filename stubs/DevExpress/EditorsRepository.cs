@@ -448,7 +448,20 @@ namespace DevExpress.XtraEditors.Repository
         public RepositoryItemLookUpEdit() { NullText = "[EditValue is null]"; }
 
         public LookUpColumnInfoCollection Columns { get { return columns; } }
-        public object DataSource { get { return dataSource; } set { dataSource = value; OnPropertiesChanged(); } }
+        /// <summary>The rows; a list that reports its changes (IBindingList) refreshes the editors when it changes.</summary>
+        public object DataSource
+        {
+            get { return dataSource; }
+            set
+            {
+                if (dataSource is IBindingList previous) previous.ListChanged -= DataSourceListChanged;
+                dataSource = value;
+                if (dataSource is IBindingList list) list.ListChanged += DataSourceListChanged;
+                OnPropertiesChanged();
+            }
+        }
+
+        void DataSourceListChanged(object sender, ListChangedEventArgs e) { OnPropertiesChanged(); }
         public string DisplayMember { get { return displayMember; } set { displayMember = value ?? ""; OnPropertiesChanged(); } }
         public string ValueMember { get { return valueMember; } set { valueMember = value ?? ""; OnPropertiesChanged(); } }
 
