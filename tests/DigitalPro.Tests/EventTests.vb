@@ -100,8 +100,9 @@ Namespace DigitalPro
                      End Sub)
         TestApp.Settle()
         TestApp.OnUI(Sub()
+                         ' The new customer is in the list at once, and is chosen from it.
                          fEvent.ActiveControl = fEvent.lookOrganizationDB
-                         fEvent.lookOrganizationDB.EditValue = sCustomer
+                         fEvent.lookOrganizationDB.SelectedIndex = fEvent.lookOrganizationDB.FindStringExact(sCustomer)
                          fEvent.ActiveControl = fEvent.cmbEventType
                          fEvent.cmbEventType.SelectedItem = "Sale"
                          TypeInto(fEvent, fEvent.txtEventName, sEvent)
@@ -136,7 +137,8 @@ Namespace DigitalPro
     End Sub
 
     ''' <summary>
-    ''' Tools › Prepare Delivery Memo: a new customer saved in the dialog, chosen, and a delivery
+    ''' Tools › Prepare Delivery Memo: a customer found, then a new one saved in the dialog (the
+    ''' one found stays as it was), chosen from Quick Find, and a delivery
     ''' of the selected images; the delivery, its events and the customer are in the catalog and
     ''' the delivery in the event-list report.
     ''' </summary>
@@ -147,21 +149,33 @@ Namespace DigitalPro
         ShowAndSelectAll(sSrc)
         Dim sCustomer As String = "Egret" & Hex(Now.Ticks Mod &HFFFF)
         Dim sDelivery As String = "Dlv" & Hex(Now.Ticks Mod &HFFFF)
+        Dim sFirst As String = "Ibis" & Hex(Now.Ticks Mod &HFFFF)
+        Dim first As imageDB.Customer = TestApp.OnUI(Function()
+                                                         Dim c As New imageDB.Customer(DPDB.dbSession)
+                                                         c.OrganizationName = sFirst
+                                                         c.Save()
+                                                         Return c
+                                                     End Function)
 
         TestApp.OnUI(Sub() ClickMenu("btnToolsDeliveryMemo"))
         Dim f As frmDelivery = WaitForm(Of frmDelivery)()
         TestApp.OnUI(Sub()
+                         ' Quick Find a customer, then New: what is typed goes to the new one alone.
+                         f.ActiveControl = f.lookOrganizationDB
+                         f.lookOrganizationDB.SelectedIndex = f.lookOrganizationDB.FindStringExact(sFirst)
+                         Assert.Equal(sFirst, f.txtOrganizationNameDB.Text)
                          Press(f, f.btnNew)
                          TypeInto(f, f.txtOrganizationNameDB, sCustomer)
                          TypeInto(f, f.txtContactNameDB, "Bo Reed")
                          TypeInto(f, f.txtCityDB, "Hull")
                          Press(f, f.btnSaveOrg)
                          f.ActiveControl = f.lookOrganizationDB
-                         f.lookOrganizationDB.EditValue = sCustomer
+                         f.lookOrganizationDB.SelectedIndex = f.lookOrganizationDB.FindStringExact(sCustomer)
                          TypeInto(f, f.txtDeliveryNameDB, sDelivery)
                          Press(f, f.btnOkay)
                      End Sub)
         TestApp.Settle()
+        Assert.Equal(sFirst, first.OrganizationName)
 
         TestApp.OnUI(Sub()
                          Dim found As imageDB.Delivery = Nothing

@@ -386,6 +386,12 @@ NoFile:
             ' Bindings must be cleared before rebinding, because WinForms rejects a second binding
             ' on the same Text property.
             If Not bBind Then 'going to a new customer....clear out data binding
+                ' Mono's DataBindings.Clear leaves each binding on its box, still writing into the
+                ' customer it was made for: the bindings are switched off first.
+                For Each b As Binding In Me.BindingContext(curCustomer).Bindings
+                    b.DataSourceUpdateMode = DataSourceUpdateMode.Never
+                    b.ControlUpdateMode = ControlUpdateMode.Never
+                Next
                 Me.txtOrganizationNameDB.DataBindings.Clear()
                 Me.txtContactNameDB.DataBindings.Clear()
                 Me.txtAddress1DB.DataBindings.Clear()
