@@ -197,13 +197,12 @@ Namespace DigitalPro
         Assert.Equal(New String() {sFile}, Directory.GetFiles(sDir, "*.jpg"))
     End Sub
 
-    <Fact()> Public Sub MiscellaneousActionsReachWallpaperThumbnailsCopyMailExplorerAndAudio()
+    <Fact()> Public Sub MiscellaneousActionsReachWallpaperThumbnailsCopyMailAndExplorer()
         Dim sDir As String = Folder("misc", 2)
         Dim sFile As String = Path.Combine(sDir, "img1.jpg")
-        File.WriteAllBytes(Path.Combine(sDir, "img1.wav"), New Byte(43) {})
         UI.Show(sDir)
         Dim sPath As String = Environment.GetEnvironmentVariable("PATH")
-        Dim sLog As String = UI.FakePrograms("gsettings", "xdg-email", "xdg-open", "paplay")
+        Dim sLog As String = UI.FakePrograms("gsettings", "xdg-email", "xdg-open")
         Try
             UI.SelectFiles("img1.jpg")
 
@@ -230,17 +229,12 @@ Namespace DigitalPro
 
             UI.Click(fMain, "btnMailImages")
             UI.Click(fMain.cLightTable, "btnLayoutWindowsFolder")
-            ' The voice memo beside img1.jpg marks its cell with the audio glyph; a click plays it.
-            Assert.Contains(CInt(clImgView.GlyphNumber.glyph_audio), UI.CellGlyphs("img1.jpg"))
-            Assert.DoesNotContain(CInt(clImgView.GlyphNumber.glyph_audio), UI.CellGlyphs("img2.jpg"))
-            UI.ClickGlyph("img1.jpg", clImgView.GlyphNumber.glyph_audio)
             TestApp.Settle(1500)
             Dim sRan As String = File.ReadAllText(sLog)
             Assert.Contains("gsettings set org.gnome.desktop.background picture-uri file://" & sWall, sRan)
             Assert.Contains("xdg-email", sRan)
             Assert.Contains("--attach " & sFile, sRan)
             Assert.Contains("xdg-open " & sDir, sRan)
-            Assert.Contains("paplay " & Path.Combine(sDir, "img1.wav"), sRan)
         Finally
             Environment.SetEnvironmentVariable("PATH", sPath)
         End Try
@@ -318,27 +312,6 @@ Friend NotInheritable Class UI
         Dim cell As Object = cells(CellOf(sName))
         Return CInt(cell.GetType.GetField("TextBackground").GetValue(cell))
     End Function
-
-    ''' <summary>
-    ''' The glyphs (GlyphNumber values) the light table put on a file's cell. The glyph pictures
-    ''' come from frmMain.lstGlyphs, whose image stream is a null resource here, so the grid draws
-    ''' none; a click on one reaches the light table as CellGlyphHit with the glyph as user data.
-    ''' </summary>
-    Friend Shared Function CellGlyphs(ByVal sName As String) As Integer()
-        Dim grid As Object = frmMain.pubImages.ImgList.GetOcx()
-        Return TestApp.OnUI(Function()
-                                Dim cells As IList = CType(grid.GetType.GetField("cells", Members).GetValue(grid), IList)
-                                Dim cell As Object = cells(CellOf(sName))
-                                Dim shown As IDictionary(Of Short, Short) = CType(cell.GetType.GetField("Glyphs").GetValue(cell), IDictionary(Of Short, Short))
-                                Return shown.Values.Select(Function(g) CInt(g)).ToArray()
-                            End Function)
-    End Function
-
-    ''' <summary>A click on a cell's glyph, as the grid reports it to the light table.</summary>
-    Friend Shared Sub ClickGlyph(ByVal sName As String, ByVal iGlyph As Integer)
-        TestApp.OnUI(Sub() GetType(LightTable).GetMethod("ImgList_CellGlyphHit", Members).Invoke(fMain.cLightTable, _
-                         New Object() {Nothing, New AxIMGLISTLib._DImgListEvents_CellGlyphHitEvent(CShort(CellOf(sName)), 1, iGlyph)}))
-    End Sub
 
     ''' <summary>The catalog record of a file, read afresh from the catalog.</summary>
     Friend Shared Function Cataloged(ByVal sFile As String) As imageDB.ImageMetaData

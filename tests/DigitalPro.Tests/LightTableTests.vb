@@ -93,6 +93,36 @@ Friend Module ViewUi
     Friend Function StatusText(ByVal sPanel As String) As String
         Return TestApp.OnUI(Function() BarItemOf(fMain, sPanel).Caption)
     End Function
+
+    ''' <summary>
+    ''' The middle of the glyph's place on the cell, in the grid's own coordinates, as the grid
+    ''' lays it out (the light table puts each glyph at the position of its number); Nothing while
+    ''' the cell shows no picture for that glyph.
+    ''' </summary>
+    Friend Function GlyphPoint(ByVal cell As Integer, ByVal glyph As clImgView.GlyphNumber) As Point?
+        Const flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+        Return TestApp.OnUI(Function()
+                                Dim grid As Object = frmMain.pubImages.ImgList.GetOcx()
+                                Dim c As Object = CType(grid.GetType().GetField("cells", flags).GetValue(grid), IList)(cell)
+                                Dim box As Rectangle = CType(grid.GetType().GetMethod("CellBounds", flags).Invoke(grid, New Object() {cell}), Rectangle)
+                                Dim picture As New Rectangle(box.X, box.Y, frmMain.pubImages.ImgList.CellWidth, frmMain.pubImages.ImgList.CellHeight)
+                                For Each place As KeyValuePair(Of Short, Rectangle) In CType(grid.GetType().GetMethod("GlyphPlaces", flags).Invoke(grid, New Object() {c, picture}), IEnumerable)
+                                    If place.Key = glyph Then Return New Point?(New Point(place.Value.X + place.Value.Width \ 2, place.Value.Y + place.Value.Height \ 2))
+                                Next
+                                Return New Point?()
+                            End Function)
+    End Function
+
+    ''' <summary>A left click at the point, sent to the grid as the window system's button messages.</summary>
+    Friend Sub ClickGrid(ByVal p As Point)
+        TestApp.OnUI(Sub()
+                         Dim grid As Control = CType(frmMain.pubImages.ImgList.GetOcx(), Control)
+                         Dim wndProc As MethodInfo = GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance)
+                         ' WM_LBUTTONDOWN with MK_LBUTTON, then WM_LBUTTONUP; the point packed as y:x.
+                         wndProc.Invoke(grid, New Object() {Message.Create(grid.Handle, &H201, New IntPtr(1), New IntPtr(p.Y << 16 Or p.X))})
+                         wndProc.Invoke(grid, New Object() {Message.Create(grid.Handle, &H202, IntPtr.Zero, New IntPtr(p.Y << 16 Or p.X))})
+                     End Sub)
+    End Sub
 End Module
 
 <Collection("Program")> Public Class LightTableTests
@@ -354,6 +384,28 @@ End Module
                          Assert.Equal("Data for: second.tif", fMain.CtlImageProperties1.Text)
                      End Sub)
         Assert.Equal("Viewing: second.tif, # 2 of 2 images.", StatusText("LeftStatus"))
+    End Sub
+
+    ' An image's glyphs show on its cell; a click on the audio-note glyph plays the voice memo
+    ' recorded beside the image.
+    <Fact()> Public Sub ClickOnTheAudioGlyphPlaysTheVoiceMemo()
+        Dim sDir As String = TestApp.TestFolder("Glyphs")
+        Samples.MakeJpeg(Path.Combine(sDir, "memo.jpg"), 90, 60, Color.Olive, New Date(2020, 1, 1))
+        Samples.MakeJpeg(Path.Combine(sDir, "quiet.jpg"), 90, 60, Color.Navy, New Date(2020, 1, 1))
+        File.WriteAllBytes(Path.Combine(sDir, "memo.wav"), New Byte(43) {})
+        OpenInCabinet(sDir)
+        Dim memo As Short = CellOfTitle("memo.jpg")
+        Assert.True(WaitFor(Function() GlyphPoint(memo, clImgView.GlyphNumber.glyph_exif).HasValue), "the EXIF glyph on the cataloged image")
+        Assert.False(GlyphPoint(CellOfTitle("quiet.jpg"), clImgView.GlyphNumber.glyph_audio).HasValue)
+
+        Dim sPath As String = Environment.GetEnvironmentVariable("PATH")
+        Dim sLog As String = UI.FakePrograms("paplay")
+        Try
+            ClickGrid(GlyphPoint(memo, clImgView.GlyphNumber.glyph_audio).Value)
+            Assert.True(WaitFor(Function() File.ReadAllText(sLog).Contains("paplay " & Path.Combine(sDir, "memo.wav"))), File.ReadAllText(sLog))
+        Finally
+            Environment.SetEnvironmentVariable("PATH", sPath)
+        End Try
     End Sub
 End Class
 End Namespace
