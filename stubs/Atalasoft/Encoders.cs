@@ -1,6 +1,7 @@
 // Stand-in for Atalasoft DotImage: image encoders on System.Drawing. JPEG is written with the given
 // quality and, when the image carries an ICC profile with data, the profile in APP2 segments.
-// TIFF is written single-page (GDI+ under Mono cannot add pages).
+// TIFF is written single-page (GDI+ under Mono cannot add pages). JPEG and TIFF carry the image's
+// resolution in dots per inch, which GDI+ under Mono leaves out.
 using System;
 using System.Drawing;
 using System.Drawing.Imaging;
@@ -49,6 +50,13 @@ namespace Atalasoft.Imaging.Codec
             }
             finally { if (!ReferenceEquals(bmp, image.Bitmap)) bmp.Dispose(); }
             var bytes = ms.ToArray();
+            var dpi = image.Resolution;
+            // The JFIF APP0 that GDI+ writes first: units at 13 (1 = dots per inch), X and Y density.
+            if (dpi.Width >= 1 && dpi.Height >= 1 && bytes.Length > 18 && bytes[3] == 0xE0 && bytes[6] == (byte)'J')
+            {
+                int x = (int)Math.Min(65535, Math.Round(dpi.Width)), y = (int)Math.Min(65535, Math.Round(dpi.Height));
+                bytes[13] = 1; bytes[14] = (byte)(x >> 8); bytes[15] = (byte)x; bytes[16] = (byte)(y >> 8); bytes[17] = (byte)y;
+            }
             var icc = image.ColorProfile == null ? null : image.ColorProfile.Data;
             if (icc != null && icc.Length > 0) bytes = InsertIcc(bytes, icc);
             stream.Write(bytes, 0, bytes.Length);
@@ -103,7 +111,17 @@ namespace Atalasoft.Imaging.Codec
         public override void Save(Stream stream, AtalaImage image, ProgressEventHandler progress)
         {
             image.CheckAlive();
-            image.Bitmap.Save(stream, ImageFormat.Tiff);
+            var ms = new MemoryStream();
+            image.Bitmap.Save(ms, ImageFormat.Tiff);
+            var dpi = image.Resolution;
+            if (dpi.Width < 1 || dpi.Height < 1) { ms.WriteTo(stream); return; }
+            ms.Position = 0;
+            var tiff = new Tiff.TiffFile();
+            tiff.Read(ms);
+            tiff.Images[0].Tags.Add(new TiffTag(282, dpi.Width, TiffTagDataType.Rational));
+            tiff.Images[0].Tags.Add(new TiffTag(283, dpi.Height, TiffTagDataType.Rational));
+            tiff.Images[0].Tags.Add(new TiffTag(296, 2, TiffTagDataType.Short));
+            tiff.Save(stream);
         }
     }
 }

@@ -88,6 +88,54 @@ Namespace DigitalPro
     End Sub
 
     ''' <summary>
+    ''' Batch publishing two JPEGs with "EXIF DPI" 150 and "Add EXIF info as IPTC" (a Pro option),
+    ''' no format chosen: JPEG copies whose JFIF header says 150 dpi and whose IPTC caption holds
+    ''' each original's camera and capture time, the capture date as date created.
+    ''' </summary>
+    <Fact()> Public Sub PublishWritesDpiAndPhotoInfo()
+        Dim sSrc As String = TestApp.TestFolder("dpi-src")
+        Dim sOut As String = TestApp.TestFolder("dpi-out")
+        Dim shots() As Date = {New Date(2026, 5, 1, 9, 0, 0), New Date(2026, 5, 2, 10, 30, 0)}
+        Dim models() As String = {"NIKON D2X", "Canon EOS 5D"}
+        Samples.MakeJpeg(Path.Combine(sSrc, "crane1.jpg"), 600, 400, Color.Gray, shots(0))
+        Samples.MakeJpeg(Path.Combine(sSrc, "crane2.jpg"), 400, 600, Color.Teal, shots(1), "Canon", models(1))
+        ShowAndSelectAll(sSrc)
+        Dim eVersion As dpVersion = SPLicense.Version
+        SPLicense.Version = dpVersion.DP_VERSION_PRO
+        Try
+            Dim f As frmSubmission = OpenPublish()
+            TestApp.OnUI(Sub()
+                             f._optDest_1.Checked = True
+                             f._txtDestFolder_1.Text = sOut
+                             f.chkConvert.Checked = True
+                             f.chkConvertFormat.Checked = False
+                             f.chkDPI.Checked = True
+                             f.txtDPI.Text = "150"
+                             Assert.True(f.chkPhotoInfo.Enabled)
+                             f.chkPhotoInfo.Checked = True
+                             f.chkZIPFile.Checked = False
+                             f.chkWebPages.Checked = False
+                             f.OKButton.PerformClick()
+                         End Sub)
+            TestApp.Settle()
+        Finally
+            SPLicense.Version = eVersion
+        End Try
+        For i As Integer = 0 To 1
+            Dim sFile As String = Path.Combine(sOut, "crane" & (i + 1).ToString & ".jpg")
+            Dim b() As Byte = File.ReadAllBytes(sFile)
+            ' JFIF: units 1 (dots per inch), X density, Y density.
+            Assert.Equal("JFIF", System.Text.Encoding.ASCII.GetString(b, 6, 4))
+            Assert.Equal(New Byte() {1, 0, 150, 0, 150}, b.Skip(13).Take(5).ToArray())
+            Dim iptc As Atalasoft.Imaging.Metadata.IptcCollection = New clImage().GetIPTCfromFile(sFile)
+            Dim sCaption As String = CStr(iptc.LookupTag(120, 0).Data)
+            Assert.Contains(models(i), sCaption)
+            Assert.Contains(shots(i).ToString("yyyy:MM:dd HH:mm:ss"), sCaption)
+            Assert.Equal(shots(i).ToUniversalTime().ToString("yyyyMMdd"), CStr(iptc.LookupTag(55, 0).Data))
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Save As Template writes the dialog's settings to templates\submissions; the next Publish lists
     ''' the template beside the shipped one, and choosing it puts the settings back.
     ''' </summary>

@@ -883,9 +883,10 @@ Friend Class clImage
 
     ''' <summary>
     ''' Makes the publishing copy of the image at dest following the submission settings: colour
-    ''' fixes, size, sharpening, watermark, profile and file format. The copy is shown in
-    ''' ctlPreview. Returns the path written (its extension follows the format, and a name already
-    ''' taken is made unique), or "" on failure.
+    ''' fixes, size, sharpening, watermark, profile, resolution, file format and, with iEXIF, the
+    ''' shooting data in the copy's IPTC. The copy is shown in ctlPreview. Returns the path written
+    ''' (its extension follows the format, and a name already taken is made unique), or "" on
+    ''' failure.
     ''' </summary>
     Friend Function ProcessImage(ByVal dest As String, ByVal pSettings As Submissions.DP_Submission_Settings, ByVal ctlPreview As Atalasoft.Imaging.WinControls.WorkspaceViewer) As String
         Dim ws As New dpWorkspace
@@ -918,16 +919,28 @@ Friend Class clImage
                 ' The amount is given in percent (100 = 1.0); the radius defaults to 1 pixel.
                 Dim dRadius As Double = pSettings.fSharpenRadius
                 If dRadius <= 0 Then dRadius = 1.0
-                ws.ApplyCommand(New Atalasoft.Imaging.ImageProcessing.Filters.UnsharpMaskCommand(pSettings.lSharpenThreshhold, pSettings.lSharpenAmount / 100.0, dRadius))
+                If pSettings.bSharpenAdaptive Then
+                    ' Adaptive (slow): the unsharp mask, whose threshold leaves flat areas alone.
+                    ws.ApplyCommand(New Atalasoft.Imaging.ImageProcessing.Filters.UnsharpMaskCommand(pSettings.lSharpenThreshhold, pSettings.lSharpenAmount / 100.0, dRadius))
+                Else
+                    ' Plain: the matrix sharpen over the radius, strength to amount as in dpWorkspace.SharpenNormal.
+                    ws.ApplyCommand(New Atalasoft.Imaging.ImageProcessing.Filters.SharpenCommand(pSettings.lSharpenAmount \ 2, 2 * CInt(dRadius) + 1))
+                End If
             End If
 
             If Not pSettings.sWatermark Is Nothing AndAlso pSettings.sWatermark <> "" Then AddWatermark(ws, pSettings)
 
             If Not pSettings.sConvertToProfile Is Nothing AndAlso InStr(LCase(pSettings.sConvertToProfile), "srgb") > 0 Then ws.ConvertToSRGB()
 
+            If pSettings.lDPI > 0 Then ws.Image.Resolution = New SizeF(pSettings.lDPI, pSettings.lDPI)
+
+            ' Without "Convert to Format" (-1) the copy keeps the original's format.
+            Dim eFormat As Submissions.DP_Image_Format = pSettings.eFormat
+            If eFormat < 0 AndAlso IsJPEG() Then eFormat = Submissions.DP_Image_Format.DP_EXIF_JPEG
+            If eFormat < 0 AndAlso DP.dpExt(mvar_FullPath) = "png" Then eFormat = Submissions.DP_Image_Format.DP_PNG
             Dim enc As ImageEncoder
             Dim sExt As String
-            Select Case pSettings.eFormat
+            Select Case eFormat
                 Case Submissions.DP_Image_Format.DP_TIFF_RGB, Submissions.DP_Image_Format.DP_TIFF_RGB_COMPRESSED, _
                      Submissions.DP_Image_Format.DP_TIFF_CMYK, Submissions.DP_Image_Format.DP_TIFF_CMYK_COMPRESSED
                     enc = New TiffEncoder
@@ -939,7 +952,7 @@ Friend Class clImage
                     enc = New JpegEncoder(JpegQuality(pSettings.lQuality))
                     sExt = ".jpg"
                 Case Else
-                    DP.dpLog("ProcessImage: format " & pSettings.eFormat.ToString & " is written as TIFF for: ", mvar_FullPath, True)
+                    DP.dpLog("ProcessImage: format " & eFormat.ToString & " is written as TIFF for: ", mvar_FullPath, True)
                     enc = New TiffEncoder
                     sExt = ".tif"
             End Select
@@ -953,6 +966,19 @@ Friend Class clImage
             Dim sDir As String = System.IO.Path.GetDirectoryName(dest)
             If Not System.IO.Directory.Exists(sDir) Then System.IO.Directory.CreateDirectory(sDir)
             ws.Save(dest, enc)
+
+            ' "Add EXIF info as IPTC": the shooting data goes after the original's caption, as the
+            ' card loader puts it, and the capture time becomes the date created.
+            If pSettings.iEXIF <> 0 AndAlso Not Meta Is Nothing Then
+                Dim newMeta As New imageDB.ImageMetaData(DP.DPDB.dbSession)
+                newMeta.IPTC = New imageDB.IPTCData(DP.DPDB.dbSession)
+                newMeta.IPTC.Caption = exifCode.exifShowInfo(Meta, True)
+                If Not Meta.IPTC Is Nothing AndAlso Meta.IPTC.Caption <> "" Then newMeta.IPTC.Caption = Meta.IPTC.Caption & newMeta.IPTC.Caption
+                If Not Meta.EXIF Is Nothing AndAlso Meta.EXIF.DateTime <> "" Then exifCode.IPTCSetDateTime(DP.dpMakeDate(Meta.EXIF.DateTime), newMeta)
+                Dim oCopy As New clImage
+                oCopy.Init(dest, True)
+                oCopy.WriteIPTC(Nothing, newMeta, True)
+            End If
 
             If Not ctlPreview Is Nothing Then
                 Try
