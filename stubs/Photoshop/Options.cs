@@ -1,5 +1,5 @@
 // Plain stand-in for a host program: Adobe Photoshop's scripting option objects and enums, which
-// the caller fills in before handing them to the (absent) host.
+// the caller fills in before handing them to the stand-in's Application and Document.
 using System.Collections.Generic;
 
 namespace Photoshop
@@ -12,6 +12,11 @@ namespace Photoshop
         public void PutPath(int Key, string Value)
         {
             values[Key] = Value;
+        }
+
+        internal string GetPath(int Key)
+        {
+            return (string)values[Key];
         }
 
         public void PutObject(int Key, int ClassID, ActionDescriptor Value)

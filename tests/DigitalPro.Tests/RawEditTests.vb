@@ -65,39 +65,53 @@ Namespace DigitalPro
 
     ''' <summary>
     ''' File > Convert Raw Images: with nothing selected the wizard takes every image of the light
-    ''' table, makes the chosen sub-folder and hands each image to Photoshop. Photoshop is absent
-    ''' here (a plain stand-in), so each image is reported as failed and the end page counts none
-    ''' converted (the wizard itself points to Publish when Photoshop is missing).
+    ''' table. Walked page by page (LZW TIFF, fit in 40 x 40 pixels, the first image as the "master",
+    ''' another folder), it has Photoshop (a plain stand-in) open each RAW file's embedded preview
+    ''' and the JPEG, resize them and save them in that folder.
     ''' </summary>
-    <Fact()> Public Sub ConvertRawImagesMakesTheSubFolderAndCountsWhatPhotoshopConverted()
+    <Fact()> Public Sub ConvertRawImagesWritesEachImageResizedWhereTheWizardSays()
         Dim sDir As String = TestApp.TestFolder("convert")
-        Samples.MakeJpeg(Path.Combine(sDir, "a.jpg"), 64, 48, Color.Red, New Date(2006, 5, 1))
-        Samples.MakeJpeg(Path.Combine(sDir, "b.jpg"), 64, 48, Color.Blue, New Date(2006, 5, 1))
-        ShowFolder(sDir, 2)
+        Dim sOut As String = TestApp.TestFolder("convert-out")
+        Samples.MakeRaw(Path.Combine(sDir, "a.nef"), 80, 60, Color.Red, New Date(2006, 5, 1))
+        Samples.MakeRaw(Path.Combine(sDir, "b.nef"), 60, 80, Color.Blue, New Date(2006, 5, 1))
+        Samples.MakeJpeg(Path.Combine(sDir, "c.jpg"), 100, 50, Color.Lime, New Date(2006, 5, 1))
+        ShowFolder(sDir, 3)
         TestApp.OnUI(Sub() MainItem("btnToolConvertRaw").PerformClick())
         TestApp.Settle(300)
         Dim f As frmConvertRaw = TestApp.OnUI(Function() Application.OpenForms.OfType(Of frmConvertRaw)().First())
         TestApp.Messages.Clear()
         Try
             TestApp.OnUI(Sub()
-                             Assert.Equal(2, f.lstImages.Items.Count)
-                             Assert.Equal(sDir, f.lblImageSource.Text)
-                             f.chkJPEG.Checked = True
-                             f.chkSubFolder.Checked = True
-                             f.txtSubFolder.Text = "Converted"
+                             Assert.Equal(3, f.lstImages.Items.Count)
+                             NextButton(f.wizConvertRaw).PerformClick()
+                             f.chkTIFF.Checked = True
+                             f.chkTIFFLZW.Checked = True
                              f.chkResize.Checked = True
-                             f.txtWidth.Text = "32"
-                             f.wizConvertRaw.SelectedPage = f.pgGo
+                             f.txtWidth.Text = "40"
+                             f.txtHeight.Text = "40"
+                             f.chkFirstImage.Checked = True
+                             NextButton(f.wizConvertRaw).PerformClick()
+                             f.chkOtherFolder.Checked = True
+                             f.txtOtherFolder.Text = sOut
+                             NextButton(f.wizConvertRaw).PerformClick()
+                             Assert.Same(f.pgGo, f.wizConvertRaw.SelectedPage)
                              NextButton(f.wizConvertRaw).PerformClick()
                          End Sub)
             TestApp.Settle(300)
             TestApp.OnUI(Sub()
                              Assert.Same(f.pgEnd, f.wizConvertRaw.SelectedPage)
-                             Assert.Equal("0 images converted.", f.lblCount.Text)
-                             Assert.Equal("Images are available in: " & Path.Combine(sDir, "Converted"), f.lblDest.Text)
+                             Assert.Equal("3 images converted.", f.lblCount.Text)
+                             Assert.Equal("Images are available in: " & sOut, f.lblDest.Text)
                          End Sub)
-            Assert.True(Directory.Exists(Path.Combine(sDir, "Converted")))
-            Assert.Equal(2, TestApp.Messages.Count)
+            Assert.Empty(TestApp.Messages)
+            For Each want As String() In {New String() {"a.tif", "40x30", "Red"}, New String() {"b.tif", "30x40", "Blue"}, New String() {"c.tif", "40x20", "Lime"}}
+                Using img As New Bitmap(Path.Combine(sOut, want(0)))
+                    Assert.Equal(want(1), img.Width & "x" & img.Height)
+                    Assert.Equal(5, BitConverter.ToUInt16(img.GetPropertyItem(259).Value, 0))
+                    Dim c As Color = img.GetPixel(img.Width \ 2, img.Height \ 2), fill As Color = Color.FromName(want(2))
+                    Assert.True(Math.Abs(CInt(c.R) - fill.R) + Math.Abs(CInt(c.G) - fill.G) + Math.Abs(CInt(c.B) - fill.B) < 40, want(0) & ": " & c.ToString())
+                End Using
+            Next
         Finally
             TestApp.OnUI(Sub() f.Close())
         End Try

@@ -2,8 +2,8 @@ Imports System.Drawing.Imaging
 
 Namespace DigitalPro
 ''' <summary>
-''' Sample images made for the tests: JPEGs with an EXIF block (make, model, capture date) and
-''' plain TIFFs, each a solid colour so that pixel counts are known.
+''' Sample images made for the tests: JPEGs with an EXIF block (make, model, capture date), plain
+''' TIFFs and RAW files with an embedded JPEG preview, each a solid colour so that pixel counts are known.
 ''' </summary>
 Friend Module Samples
 
@@ -29,6 +29,26 @@ Friend Module Samples
     Friend Function MakeTiff(ByVal sPath As String, ByVal width As Integer, ByVal height As Integer, ByVal fill As Color) As String
         Using bmp As Bitmap = Solid(width, height, fill)
             bmp.Save(sPath, ImageFormat.Tiff)
+        End Using
+        Return sPath
+    End Function
+
+    ''' <summary>
+    ''' Writes a TIFF-based RAW file as a camera does: IFD0 names colour-filter-array sensor data
+    ''' (none is stored) and points to its embedded JPEG preview, a MakeJpeg image.
+    ''' </summary>
+    Friend Function MakeRaw(ByVal sPath As String, ByVal width As Integer, ByVal height As Integer, ByVal fill As Color, ByVal captured As Date) As String
+        Dim preview() As Byte = File.ReadAllBytes(MakeJpeg(sPath, width, height, fill, captured))
+        Using fs As New FileStream(sPath, FileMode.Create), w As New BinaryWriter(fs)
+            w.Write(New Byte() {&H49, &H49, &H2A, 0}) : w.Write(8)
+            w.Write(CShort(5))
+            Entry(w, &H100, 4, 1, width)
+            Entry(w, &H101, 4, 1, height)
+            Entry(w, &H106, 3, 1, 32803)
+            Entry(w, &H201, 4, 1, 8 + 2 + 5 * 12 + 4)
+            Entry(w, &H202, 4, 1, preview.Length)
+            w.Write(0)
+            w.Write(preview)
         End Using
         Return sPath
     End Function
