@@ -3,16 +3,18 @@
 // run "with all dialogs" runs as one without). A document is the image that the imaging stand-in
 // (stubs/Atalasoft) decodes from the file, for a RAW file its largest embedded JPEG preview (no
 // Camera Raw development); ResizeImage and RotateCanvas change its pixels through that stand-in's
-// commands, and SaveAs writes JPEG (quality 1-12) or TIFF (plain, or LZW: TiffLzw.cs).
+// commands, and SaveAs writes JPEG (quality 1-12) or TIFF (plain, or LZW through LibTiff.NET).
 using System;
 using System.Collections.Generic;
 using System.Drawing;
+using System.Drawing.Imaging;
 using System.IO;
 using System.Runtime.InteropServices;
 using Atalasoft.Imaging;
 using Atalasoft.Imaging.Codec;
 using Atalasoft.Imaging.ImageProcessing;
 using Atalasoft.Imaging.ImageProcessing.Transforms;
+using BitMiracle.LibTiff.Classic;
 
 namespace Photoshop
 {
@@ -179,9 +181,39 @@ namespace Photoshop
                 if (jpeg != null)
                     new JpegEncoder((int)Math.Round(Math.Max(0, Math.Min(12, jpeg.Quality)) * 100 / 12.0)).Save(fs, image, null);
                 else if (tiff.ImageCompression == PsTiffEncodingType.psTiffLZW)
-                    TiffLzw.Write(fs, image);
+                    SaveLzw(fs);
                 else
                     new TiffEncoder().Save(fs, image, null);
+            }
+        }
+
+        /// <summary>LZW TIFF (GDI+ under Mono writes TIFF uncompressed only), through LibTiff.NET: 8-bit RGB rows.</summary>
+        private void SaveLzw(Stream stream)
+        {
+            using (var bmp = image.ToBitmap())
+            using (var tif = BitMiracle.LibTiff.Classic.Tiff.ClientOpen("image", "w", stream, new BitMiracle.LibTiff.Classic.TiffStream()))
+            {
+                int w = bmp.Width, h = bmp.Height;
+                tif.SetField(TiffTag.IMAGEWIDTH, w);
+                tif.SetField(TiffTag.IMAGELENGTH, h);
+                tif.SetField(TiffTag.SAMPLESPERPIXEL, 3);
+                tif.SetField(TiffTag.BITSPERSAMPLE, 8);
+                tif.SetField(TiffTag.PHOTOMETRIC, Photometric.RGB);
+                tif.SetField(TiffTag.PLANARCONFIG, PlanarConfig.CONTIG);
+                tif.SetField(TiffTag.COMPRESSION, Compression.LZW);
+                tif.SetField(TiffTag.ROWSPERSTRIP, h);
+                tif.SetField(TiffTag.XRESOLUTION, image.Resolution.Width);
+                tif.SetField(TiffTag.YRESOLUTION, image.Resolution.Height);
+                tif.SetField(TiffTag.RESOLUTIONUNIT, ResUnit.INCH);
+                var data = bmp.LockBits(new Rectangle(0, 0, w, h), ImageLockMode.ReadOnly, System.Drawing.Imaging.PixelFormat.Format24bppRgb);
+                var row = new byte[w * 3];
+                for (int y = 0; y < h; y++)
+                {
+                    Marshal.Copy(data.Scan0 + y * data.Stride, row, 0, row.Length);
+                    for (int x = 0; x < row.Length; x += 3) { byte b = row[x]; row[x] = row[x + 2]; row[x + 2] = b; }
+                    tif.WriteScanline(row, y);
+                }
+                bmp.UnlockBits(data);
             }
         }
 
