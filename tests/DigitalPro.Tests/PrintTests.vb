@@ -116,8 +116,19 @@ Namespace DigitalPro
         Assert.StartsWith("%!PS", sText)
         Assert.Contains("%%Pages: 1" & vbLf, sText)
         Assert.Equal(1, EventTests.Occurrences(sText, "%%Page: "))
-        ' The five thumbnails are drawn on it.
+        ' The five thumbnails are drawn on it. Its text (the strings shown between BT and ET, split
+        ' where the glyphs are kerned) holds each image's name and the footer.
         Assert.Equal(5, EventTests.Occurrences(sText, vbLf & "cairo_image" & vbLf))
+        Dim sShown As String = ""
+        For Each bt As Match In Regex.Matches(sText, "\nBT\n.*?\nET\n", RegexOptions.Singleline)
+            For Each m As Match In Regex.Matches(bt.Value, "\(((?:\\.|[^\\)])*)\)", RegexOptions.Singleline)
+                sShown &= Regex.Replace(m.Groups(1).Value, "\\\n|\\(.)", "$1")
+            Next
+        Next
+        For i As Integer = 1 To 5
+            Assert.Contains("proof" & i & ".jpg", sShown)
+        Next
+        Assert.Contains(", 5 images", sShown)
     End Sub
 End Class
 End Namespace

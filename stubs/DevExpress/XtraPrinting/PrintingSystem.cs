@@ -224,14 +224,18 @@ namespace DevExpress.XtraPrinting
 
         #region output
 
-        /// <summary>Draws a page; offsets (1/100 inch) shift it, e.g. by a printer's hard margins.</summary>
-        internal void DrawPage(Graphics g, int index, float offsetX, float offsetY)
+        /// <summary>Draws a page; offsets (1/100 inch) shift it, e.g. by a printer's hard margins. Mono's printer
+        /// Graphics (cairo PostScript) places text in points whatever the page unit, and sizes fonts at 96 dpi:
+        /// there the page is drawn in points scaled to 1/96 inch.</summary>
+        internal void DrawPage(Graphics g, int index, float offsetX, float offsetY, bool printer = false)
         {
             Page page = Pages[index];
             BeforePagePaint?.Invoke(this, new PageEventArgs(page));
             GraphicsUnit old = g.PageUnit;
-            g.PageUnit = GraphicsUnit.Pixel;
-            float sx = g.DpiX / 300f, sy = g.DpiY / 300f;
+            System.Drawing.Drawing2D.Matrix oldTransform = g.Transform;
+            g.PageUnit = printer ? GraphicsUnit.Point : GraphicsUnit.Pixel;
+            if (printer) g.ScaleTransform(72f / 96f, 72f / 96f);
+            float sx = printer ? 96f / 300f : g.DpiX / 300f, sy = printer ? sx : g.DpiY / 300f;
             var ctx = new PageRenderContext { PageIndex = index, PageCount = Pages.Count, Created = created, Scale = sx };
             foreach (var kv in page.Placed)
             {
@@ -240,6 +244,7 @@ namespace DevExpress.XtraPrinting
                 try { kv.Key.Draw(g, pr, ctx); }
                 catch (ArgumentException) { }   // a disposed or invalid image is left out
             }
+            g.Transform = oldTransform;
             g.PageUnit = old;
         }
 
@@ -266,7 +271,7 @@ namespace DevExpress.XtraPrinting
                 {
                     bool preview = doc.PrintController != null && doc.PrintController.IsPreview;
                     if (preview) DrawPage(e.Graphics, next, 0, 0);
-                    else DrawPage(e.Graphics, next, -e.PageSettings.HardMarginX, -e.PageSettings.HardMarginY);
+                    else DrawPage(e.Graphics, next, -e.PageSettings.HardMarginX, -e.PageSettings.HardMarginY, true);
                     next++;
                 }
                 e.HasMorePages = next < Pages.Count;
