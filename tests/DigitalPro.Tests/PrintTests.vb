@@ -69,6 +69,12 @@ Namespace DigitalPro
             Assert.InRange(box.X, images(i).X, images(i).X + images(i).Width / 2)
             Assert.InRange(box.Right, images(i).X + images(i).Width / 2, images(i).Right + 0.5F)
         Next
+
+        ' The title is printed whole, in the template's 14 points, across the page.
+        Dim title As Match = Regex.Match(sPdf, "q (\S+) \S+ (\S+) \S+ re W n [^\n]*?/F2 (\S+) Tf [^\n]*?Td \(Images printed on [^\n]+ for [^\n]+\.\) Tj")
+        Assert.True(title.Success, "no title")
+        Assert.Equal(14.0F, Num(title, 3))
+        Assert.InRange(Num(title, 1), 0.0F, 612.0F - Num(title, 2))
     End Sub
 
     Private Shared Function Num(ByVal m As Match, ByVal i As Integer) As Single

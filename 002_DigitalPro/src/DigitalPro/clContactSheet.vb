@@ -112,7 +112,7 @@ Friend Class clContactSheet
         Const iResolution As Short = 300
         ' Scales the title point size to document units, e.g. a TitleFontSize of 12 becomes 12 *
         ' 300 / 72 = 50.
-        Dim font100 As Font = New Font(tPrintTemplate.FontName, CSng(tPrintTemplate.TitleFontSize * (iResolution / 72)), FontStyle.Bold, GraphicsUnit.Point)
+        Dim font100 As Font = New Font(tPrintTemplate.FontName, CSng(tPrintTemplate.TitleFontSize * (iResolution / 72)), FontStyle.Bold, GraphicsUnit.Document)
         Dim iMinusMargin As Integer
 
         ' Any non-zero numeric setting turns splitting on; text that Val cannot read counts as 0.
