@@ -69,6 +69,12 @@ Namespace DigitalPro
             Assert.InRange(box.X, images(i).X, images(i).X + images(i).Width / 2)
             Assert.InRange(box.Right, images(i).X + images(i).Width / 2, images(i).Right + 0.5F)
         Next
+
+        ' The title is printed whole, in the template's 14 points, across the page.
+        Dim title As Match = Regex.Match(sPdf, "q (\S+) \S+ (\S+) \S+ re W n [^\n]*?/F2 (\S+) Tf [^\n]*?Td \(Images printed on [^\n]+ for [^\n]+\.\) Tj")
+        Assert.True(title.Success, "no title")
+        Assert.Equal(14.0F, Num(title, 3))
+        Assert.InRange(Num(title, 1), 0.0F, 612.0F - Num(title, 2))
     End Sub
 
     Private Shared Function Num(ByVal m As Match, ByVal i As Integer) As Single
@@ -116,8 +122,19 @@ Namespace DigitalPro
         Assert.StartsWith("%!PS", sText)
         Assert.Contains("%%Pages: 1" & vbLf, sText)
         Assert.Equal(1, EventTests.Occurrences(sText, "%%Page: "))
-        ' The five thumbnails are drawn on it.
+        ' The five thumbnails are drawn on it. Its text (the strings shown between BT and ET, split
+        ' where the glyphs are kerned) holds each image's name and the footer.
         Assert.Equal(5, EventTests.Occurrences(sText, vbLf & "cairo_image" & vbLf))
+        Dim sShown As String = ""
+        For Each bt As Match In Regex.Matches(sText, "\nBT\n.*?\nET\n", RegexOptions.Singleline)
+            For Each m As Match In Regex.Matches(bt.Value, "\(((?:\\.|[^\\)])*)\)", RegexOptions.Singleline)
+                sShown &= Regex.Replace(m.Groups(1).Value, "\\\n|\\(.)", "$1")
+            Next
+        Next
+        For i As Integer = 1 To 5
+            Assert.Contains("proof" & i & ".jpg", sShown)
+        Next
+        Assert.Contains(", 5 images", sShown)
     End Sub
 End Class
 End Namespace
