@@ -252,6 +252,9 @@ namespace Atalasoft.Imaging.WinControls
                         g.DrawRectangle(p, Rectangle.FromLTRB(a.X, a.Y, b.X, b.Y));
                     }
                 if (_magnifying) PaintMagnifier(g);
+                // Under Mono the double buffer is copied to the window before this Graphics is
+                // released; an image covering the whole buffer is not in it until flushed.
+                g.Flush(FlushIntention.Sync);
             }
             catch (ObjectDisposedException) { }   // the image was disposed while being painted
             catch (ArgumentException) { }

@@ -23,21 +23,39 @@ Namespace DigitalPro
     End Sub
 
     ' Job 3: View > Show Histogram counts the preview's pixels: a solid colour fills one bin of
-    ' each channel, drawn full height, and nothing else.
+    ' each channel, drawn full height, and nothing else. The window shows each selected image's
+    ' histogram at once.
     <Fact()> Public Sub HistogramCountsThePreviewPixels()
-        PreviewSolid("Histogram", Color.FromArgb(200, 100, 50))
+        Dim sDir As String = TestApp.TestFolder("Histogram")
+        Samples.MakeTiff(Path.Combine(sDir, "a.tif"), 64, 48, Color.FromArgb(200, 100, 50))
+        Samples.MakeTiff(Path.Combine(sDir, "b.tif"), 64, 48, Color.FromArgb(30, 220, 140))
+        OpenInCabinet(sDir)
+        SelectOnly("a.tif")
 
         UiClick(fMain, "btnShowHistogram")
 
         Assert.Equal("Histogram, Average Red: 200, Green: 100, Blue: 50", TestApp.OnUI(Function() fMain.dockHistogram.Text))
+        HistogramOnScreen(Color.FromArgb(200, 100, 50), 170)
+        SelectOnly("b.tif")
+        HistogramOnScreen(Color.FromArgb(30, 220, 140), 200)
+    End Sub
+
+    ''' <summary>
+    ''' Reads the histogram window from the screen: bin i is drawn at x = i/255 of the width,
+    ''' from the bottom up. Each channel of fill reaches the top; the column of bin blank is black.
+    ''' </summary>
+    Private Shared Sub HistogramOnScreen(ByVal fill As Color, ByVal blank As Integer)
         TestApp.OnUI(Sub()
-                         Dim hist As Atalasoft.Imaging.AtalaImage = fMain.cHistoViewer.Image
-                         Dim w As Integer = hist.Width, y As Integer = 2
-                         ' Bin i is drawn at x = i/255 of the width, from the bottom up.
-                         Assert.Equal(Color.Red.ToArgb(), PixelAt(hist, CInt(200 / 255 * w) + 1, y).ToArgb())
-                         Assert.Equal(Color.Green.ToArgb(), PixelAt(hist, CInt(100 / 255 * w) + 1, y).ToArgb())
-                         Assert.Equal(Color.Blue.ToArgb(), PixelAt(hist, CInt(50 / 255 * w) + 1, y).ToArgb())
-                         Assert.Equal(Color.Black.ToArgb(), PixelAt(hist, CInt(170 / 255 * w), hist.Height - 2).ToArgb())
+                         Dim r As Rectangle = fMain.cHistoViewer.RectangleToScreen(fMain.cHistoViewer.ClientRectangle)
+                         Using shot As New Bitmap(r.Width, r.Height), g As Graphics = Graphics.FromImage(shot)
+                             g.CopyFromScreen(r.Location, Point.Empty, r.Size)
+                             Dim at As Func(Of Integer, Integer, Integer) = Function(i, y) shot.GetPixel(CInt(i / 255 * r.Width) + 1, y).ToArgb()
+                             Assert.Equal(Color.Red.ToArgb(), at(fill.R, 2))
+                             Assert.Equal(Color.Green.ToArgb(), at(fill.G, 2))
+                             Assert.Equal(Color.Blue.ToArgb(), at(fill.B, 2))
+                             Assert.Equal(Color.Black.ToArgb(), at(blank, 2))
+                             Assert.Equal(Color.Black.ToArgb(), at(blank, r.Height - 2))
+                         End Using
                      End Sub)
     End Sub
 
