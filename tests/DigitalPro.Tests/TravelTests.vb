@@ -195,11 +195,7 @@ Namespace DigitalPro
         Try
             TestApp.OnUI(Sub() offlineCode.SetOfflineDir())
             TestApp.OnUI(Sub() fMain.BeginInvoke(New Action(Sub() MainItem("btnCatalogOfflineMediaforArchiving").PerformClick())))
-            Dim f As frmOffline = Nothing
-            Assert.True(WaitFor(Function()
-                                    f = TestApp.OnUI(Function() Application.OpenForms.OfType(Of frmOffline)().FirstOrDefault(Function(x) x.Visible))
-                                    Return f IsNot Nothing
-                                End Function))
+            Dim f As frmOffline = EventTests.WaitForm(Of frmOffline)()
             TestApp.Messages.Clear()
             TestApp.OnUI(Sub()
                              f.lblMediaPath.Text = sMedia
