@@ -7,28 +7,28 @@ Namespace DigitalPro
 ''' </summary>
 <Collection("Program")> Public Class PrintTests
 
-    ''' <summary>Five square images of distinct colours, shown in the light table and all selected.</summary>
-    Private Shared Function ShowSampleFolder(ByVal sName As String) As String
+    ''' <summary>Square images (five by default) in five colours, shown in the light table and all selected.</summary>
+    Private Shared Function ShowSampleFolder(ByVal sName As String, Optional ByVal iCount As Integer = 5) As String
         Dim sSrc As String = TestApp.TestFolder(sName)
         Dim colours() As Color = {Color.Red, Color.Lime, Color.Blue, Color.Yellow, Color.Magenta}
-        For i As Integer = 0 To colours.Length - 1
-            Samples.MakeJpeg(Path.Combine(sSrc, "proof" & (i + 1) & ".jpg"), 300, 300, colours(i), New Date(2026, 5, 1, 8, i, 0))
+        For i As Integer = 0 To iCount - 1
+            Samples.MakeJpeg(Path.Combine(sSrc, "proof" & (i + 1) & ".jpg"), 300, 300, colours(i Mod 5), New Date(2026, 5, 1, 8, i, 0))
         Next
         ShowAndSelectAll(sSrc)
         Return sSrc
     End Function
 
     ''' <summary>
-    ''' File › Print Proof Sheets on the selected images, the shipped 4 x 5 template, file names on:
-    ''' the preview (read back through its PDF export) holds the five thumbnails in the template's
-    ''' grid and each name under its image.
+    ''' File › Print Proof Sheets on 20 selected images, the shipped 4 x 5 template, file names on:
+    ''' the preview (read back through its PDF export) is one page holding the 20 thumbnails in the
+    ''' template's grid and each name under its image, the last row's too.
     ''' </summary>
     <Fact()> Public Sub ProofSheetPreviewLaysOutThumbnailsAndCaptionsAsTheTemplateSays()
-        Dim sSrc As String = ShowSampleFolder("proof")
+        Dim sSrc As String = ShowSampleFolder("proof", 20)
         TestApp.OnUI(Sub() ClickMenu("btnPrintProofSheets"))
         Dim f As frmPrintDialog = EventTests.WaitForm(Of frmPrintDialog)()
         TestApp.OnUI(Sub()
-                         Assert.Equal(5, f.lstPrintImages.Items.Count)
+                         Assert.Equal(20, f.lstPrintImages.Items.Count)
                          Assert.Equal("Proof sheet, 4 x 5 images, portrait", f.lstTemplates.Items(0))
                          f.lstTemplates.SelectedIndex = 0
                          f.chkPrintImageNames.Checked = True
@@ -44,25 +44,29 @@ Namespace DigitalPro
         ' margins of the 8.5 in page, so each cell is (7 - 4 * 0.2) / 4 = 1.55 in wide; square
         ' images fill the cell's width. In points (72 an inch), y upwards.
         Assert.Contains("/MediaBox [0 0 612 792]", sPdf)
+        Assert.Contains("/Count 1 ", sPdf)
         Dim images As New List(Of RectangleF)
         For Each m As Match In Regex.Matches(sPdf, "q (\S+) 0 0 (\S+) (\S+) (\S+) cm /Im\d+ Do Q")
             images.Add(New RectangleF(Num(m, 3), Num(m, 4), Num(m, 1), Num(m, 2)))
         Next
-        Assert.Equal(5, images.Count)
-        For i As Integer = 0 To 4
+        Assert.Equal(20, images.Count)
+        ' The thumbnails are drawn as they load: put them in reading order.
+        images.Sort(Function(a, b) If(a.Y = b.Y, a.X.CompareTo(b.X), b.Y.CompareTo(a.Y)))
+        For i As Integer = 0 To 19
             Assert.InRange(images(i).Width, 111.0F, 112.2F)
             Assert.Equal(images(i).Width, images(i).Height)
-            ' Reading order: four in the first row, the fifth starts the second row.
+            ' Reading order: four to a row, the fifth starts the second row.
             Assert.InRange(images(i).X, 54.0F + (i Mod 4) * 126.0F - 1, 54.0F + (i Mod 4) * 126.0F + 1)
             Assert.Equal(images((i \ 4) * 4).Y, images(i).Y)
         Next
-        ' Rows are a cell plus the 0.2 in spacing apart; the second row stays on the page.
+        ' Rows are a cell plus the 0.2 in spacing apart; the fifth row stays on the page.
         Assert.InRange(images(0).Y - images(4).Y, images(0).Height + 14.4F, images(0).Height + 36.0F)
-        Assert.True(images(4).Y > 36.0F)
+        Assert.True(images(16).Y > 36.0F)
 
-        ' Each file name is printed once, centred under its own image.
-        For i As Integer = 0 To 4
-            Dim ms As MatchCollection = Regex.Matches(sPdf, "q (\S+) (\S+) (\S+) (\S+) re W n [^\n]*?Td \(proof" & (i + 1) & "\.jpg\) Tj")
+        ' Each file name is printed once, centred under its own image (in the light table's order, by name).
+        Dim names() As String = Enumerable.Range(1, 20).Select(Function(n) "proof" & n).OrderBy(Function(n) n, StringComparer.Ordinal).ToArray()
+        For i As Integer = 0 To 19
+            Dim ms As MatchCollection = Regex.Matches(sPdf, "q (\S+) (\S+) (\S+) (\S+) re W n [^\n]*?Td \(" & names(i) & "\.jpg\) Tj")
             Assert.Equal(1, ms.Count)
             Dim box As New RectangleF(Num(ms(0), 1), Num(ms(0), 2), Num(ms(0), 3), Num(ms(0), 4))
             Assert.InRange(box.Bottom, images(i).Y - 12.0F, images(i).Y + 0.5F)

@@ -182,7 +182,7 @@ Friend Class clContactSheet
 			' function returns False.
 			CurrentCol = CInt((iWidth - (tPrintTemplate.ImagesAcross * tPrintTemplate.SpaceHorizontal * iResolution)) / tPrintTemplate.ImagesAcross)
 			' One caption line height is taken off each cell so the caption fits under the image.
-			CurrentRow = CInt(((iHeight / tPrintTemplate.ImagesDown) - (tPrintTemplate.SpaceVertical * iResolution)) - DevExpress.XtraPrinting.BrickGraphics.MeasureString("CAPTION", Font, CurrentRow, New StringFormat, GraphicsUnit.Point).Height)
+			CurrentRow = CInt(((iHeight / tPrintTemplate.ImagesDown) - (tPrintTemplate.SpaceVertical * iResolution)) - DevExpress.XtraPrinting.BrickGraphics.MeasureString("CAPTION", Font, CurrentRow, New StringFormat, GraphicsUnit.Document).Height)
 			' Rounds up, e.g. 25 images at 12 per page gives 24 \ 12 + 1 = 3 pages.
 			iPageTotal = (printImages.Count - 1) \ CurrentPrintImage + 1
 
