@@ -104,7 +104,7 @@ namespace DevExpress.Xpo.DB {
 				case DBColumnType.Boolean: case DBColumnType.Byte: case DBColumnType.SByte: case DBColumnType.Int16: case DBColumnType.UInt16:
 				case DBColumnType.Int32: case DBColumnType.UInt32: case DBColumnType.Int64: case DBColumnType.UInt64:
 					return "INTEGER";
-				case DBColumnType.Single: case DBColumnType.Double: case DBColumnType.Decimal: return "REAL";
+				case DBColumnType.Single: case DBColumnType.Double: case DBColumnType.Decimal: return "DOUBLE"; // REAL affinity; Mono.Data.Sqlite reads a column declared REAL as Single
 				case DBColumnType.ByteArray: return "BLOB";
 				default: return "TEXT COLLATE NOCASE";
 			}

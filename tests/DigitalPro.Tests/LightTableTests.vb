@@ -407,5 +407,39 @@ End Module
             Environment.SetEnvironmentVariable("PATH", sPath)
         End Try
     End Sub
+
+    ' A click on the GPS glyph opens Image Properties on its GPS tab, listing the image's GPS
+    ' record; an image without GPS has no such glyph, and its GPS tab is empty.
+    <Fact()> Public Sub ClickOnTheGpsGlyphListsTheImagesGpsData()
+        Dim sDir As String = TestApp.TestFolder("GpsGlyph")
+        Samples.MakeJpeg(Path.Combine(sDir, "paris.jpg"), 90, 60, Color.Olive, New Date(2020, 1, 1), bGps:=True)
+        Samples.MakeJpeg(Path.Combine(sDir, "plain.jpg"), 90, 60, Color.Navy, New Date(2020, 1, 1))
+        OpenInCabinet(sDir)
+        Dim paris As Short = CellOfTitle("paris.jpg"), plain As Short = CellOfTitle("plain.jpg")
+        Assert.True(WaitFor(Function() GlyphPoint(paris, clImgView.GlyphNumber.glyph_gps).HasValue), "the GPS glyph")
+        Assert.False(GlyphPoint(plain, clImgView.GlyphNumber.glyph_gps).HasValue)
+
+        Dim p As Point = GlyphPoint(paris, clImgView.GlyphNumber.glyph_gps).Value
+        Post(Sub() ClickGrid(p))
+        Dim props As frmImageProperties = EventTests.WaitForm(Of frmImageProperties)()
+        TestApp.OnUI(Sub()
+                         Assert.Equal(2, props.tabProperties.SelectedIndex)
+                         Dim rows As New List(Of String)
+                         For Each item As ListViewItem In props.lstGPS.Items
+                             rows.Add(item.Text & "=" & item.SubItems(1).Text)
+                         Next
+                         Assert.Equal(New String() {"Latitude=48.8", "Longitude=2.3", "Altitude=35 ", "Satellites=7"}, rows.ToArray())
+                         props.btnCancel.PerformClick()
+                     End Sub)
+        TestApp.Settle(300)
+
+        p = GlyphPoint(plain, clImgView.GlyphNumber.glyph_exif).Value
+        Post(Sub() ClickGrid(p))
+        props = EventTests.WaitForm(Of frmImageProperties)()
+        TestApp.OnUI(Sub()
+                         Assert.Equal(0, props.lstGPS.Items.Count)
+                         props.btnCancel.PerformClick()
+                     End Sub)
+    End Sub
 End Class
 End Namespace

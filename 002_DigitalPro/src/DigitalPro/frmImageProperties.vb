@@ -93,7 +93,7 @@ Namespace DigitalPro
             ctlIPTC.LoadImageInfo(pImage, False, False)
 
             lstGPS.Items.Clear()
-            If Not pMeta.GPS Is Nothing AndAlso pMeta.GPS.bGPSExists Then
+            If Not pMeta.GPS Is Nothing Then
                 With pMeta.GPS
                     lstGPS.Items.Add(New System.Windows.Forms.ListViewItem(New String() {"Latitude", clGPS.ToDecimal(.lGPSLattitude, .sGPSLatRef).ToString}))
                     lstGPS.Items.Add(New System.Windows.Forms.ListViewItem(New String() {"Longitude", clGPS.ToDecimal(.lGPSLongitude, .sGPSLongRef).ToString}))
