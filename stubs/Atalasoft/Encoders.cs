@@ -1,7 +1,7 @@
 // Stand-in for Atalasoft DotImage: image encoders on System.Drawing. JPEG is written with the given
 // quality and, when the image carries an ICC profile with data, the profile in APP2 segments.
-// TIFF is written single-page (GDI+ under Mono cannot add pages). JPEG and TIFF carry the image's
-// resolution in dots per inch, which GDI+ under Mono leaves out.
+// TIFF is written single-page (GDI+ under Mono cannot add pages). JPEG, TIFF and PNG carry the image's
+// resolution, which GDI+ under Mono leaves out.
 using System;
 using System.Drawing;
 using System.Drawing.Imaging;
@@ -102,7 +102,33 @@ namespace Atalasoft.Imaging.Codec
         public override void Save(Stream stream, AtalaImage image, ProgressEventHandler progress)
         {
             image.CheckAlive();
-            image.Bitmap.Save(stream, ImageFormat.Png);
+            var ms = new MemoryStream();
+            image.Bitmap.Save(ms, ImageFormat.Png);
+            var bytes = ms.ToArray();
+            var dpi = image.Resolution;
+            if (dpi.Width < 1 || dpi.Height < 1) { stream.Write(bytes, 0, bytes.Length); return; }
+            // A pHYs chunk (pixels per metre, unit 1 = metre) after the signature and IHDR (33 bytes).
+            var phys = new byte[21];
+            phys[3] = 9;
+            System.Text.Encoding.ASCII.GetBytes("pHYs").CopyTo(phys, 4);
+            BigEndian(phys, 8, (uint)Math.Round(dpi.Width / 0.0254));
+            BigEndian(phys, 12, (uint)Math.Round(dpi.Height / 0.0254));
+            phys[16] = 1;
+            uint crc = 0xFFFFFFFF;
+            for (int i = 4; i < 17; i++)
+            {
+                crc ^= phys[i];
+                for (int k = 0; k < 8; k++) crc = (crc & 1) != 0 ? 0xEDB88320 ^ (crc >> 1) : crc >> 1;
+            }
+            BigEndian(phys, 17, ~crc);
+            stream.Write(bytes, 0, 33);
+            stream.Write(phys, 0, phys.Length);
+            stream.Write(bytes, 33, bytes.Length - 33);
+        }
+
+        static void BigEndian(byte[] b, int at, uint v)
+        {
+            b[at] = (byte)(v >> 24); b[at + 1] = (byte)(v >> 16); b[at + 2] = (byte)(v >> 8); b[at + 3] = (byte)v;
         }
     }
 
