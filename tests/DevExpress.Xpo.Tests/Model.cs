@@ -4,7 +4,7 @@ using DevExpress.Xpo;
 
 namespace DevExpress.Xpo.Tests {
 	// A small model shaped like the catalog's: an identity key, a string key, a one-to-many and a
-	// many-to-many association, and a class spread over two tables.
+	// many-to-many association, a class spread over two tables and one that shares its parent's table.
 	[Persistent("Photos")]
 	public class Photo : XPBaseObject {
 		[Key(AutoGenerate = true)] public int OID = -1;
@@ -34,6 +34,11 @@ namespace DevExpress.Xpo.Tests {
 	public class SentList : NoteList {
 		public string SentTo;
 		public SentList(Session session) : base(session) { }
+	}
+	[Persistent("DraftLists"), MapInheritance(MapInheritanceType.ParentTable)]
+	public class DraftList : NoteList {
+		public string Draft;
+		public DraftList(Session session) : base(session) { }
 	}
 
 	/// <summary>A fresh catalog file per test, named the way the program names it (a Jet connection string).</summary>

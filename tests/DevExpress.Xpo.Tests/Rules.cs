@@ -65,6 +65,18 @@ namespace DevExpress.Xpo.Tests {
 		}
 
 		[Fact]
+		public void ClassInItsParentsTableFindsOnlyItsOwnRows() {
+			using(TempCatalog catalog = new TempCatalog()) {
+				Session session = catalog.NewSession();
+				new NoteList(session) { Name = "June" }.Save();
+				new DraftList(session) { Name = "July", Draft = "yes" }.Save();
+				DraftList found = (DraftList)session.FindObject(typeof(DraftList), null);
+				Assert.Equal("July", found.Name);
+				session.Disconnect();
+			}
+		}
+
+		[Fact]
 		public void TypesManagerStoresOneRecordPerClass() {
 			using(TempCatalog catalog = new TempCatalog()) {
 				Session session = catalog.NewSession();

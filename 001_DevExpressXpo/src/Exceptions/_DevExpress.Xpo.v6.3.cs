@@ -309,8 +309,8 @@ namespace DevExpress.Xpo.Generators {
 				// The types manager is validated before any type lookups, and before AllTypes is
 				// enumerated below.
 				TypesPatchManager.EnsureIsTypedObjectValid();
-				// Only classes mapped with Auto inheritance get a type filter.
-				if (classInfo.TableMapType == MapInheritanceType.Auto) {
+				// Only classes mapped with Auto or ParentTable inheritance get a type filter.
+				if (classInfo.TableMapType == MapInheritanceType.Auto || classInfo.TableMapType == MapInheritanceType.ParentTable) {
 						// The return value is discarded. The call runs before IsTypedObject is
 						// read.
 						TypesPatchManager.GetObjectType(classInfo);
