@@ -63,9 +63,8 @@ namespace DevExpress.Xpo.Generators {
 				}
 				return parent.GetPropertyNode(new OperandProperty(name), type);
 			}
-			// Properties of the sub-select itself are always joined inner, whatever type was
-			// requested.
-			return base.GetPropertyNode(property, JoinType.Inner);
+			// Properties of the sub-select itself are joined with the requested type.
+			return base.GetPropertyNode(property, type);
 		}
 		public SubSelectQueryGenerator(BaseQueryGenerator parent, BatchWideDataHolder batchWideData, string propertyName, XPClassInfo objectInfo, CriteriaOperator aggregateProperty, Aggregate aggregate, CollectionCriteriaPatcher collectionCriteriaPatcher) : base(objectInfo, batchWideData, collectionCriteriaPatcher) {
 			this.aggregateProperty = aggregateProperty;
