@@ -20,13 +20,14 @@ namespace DevExpress.Xpo.Helpers {
 		}
 		Hashtable loadedTypes;
 		Hashtable loadedTypesId;
+		volatile bool typesLoaded;
 		/// <summary>
 		/// The unlocked check skips the lock once loading is done. The XPObjectType record is
 		/// registered before the table is read. A SchemaCorrectionNeededException leaves that
 		/// record as the only entry.
 		/// </summary>
 		Hashtable GetAllTypes() {
-			if (loadedTypes != null) {
+			if (typesLoaded) {
 				return loadedTypes;
 			}
 			lock (this) {
@@ -41,6 +42,7 @@ namespace DevExpress.Xpo.Helpers {
 						FillLoadedTypes(loadedLoadedTypes);
 					} catch (SchemaCorrectionNeededException) {
 					}
+					typesLoaded = true;
 				}
 				return loadedTypes;
 			}
@@ -113,6 +115,10 @@ namespace DevExpress.Xpo.Helpers {
 				return ret;
 			}
 			lock (this) {
+				ret = (XPObjectType)loadedTypes[objectType];
+				if (ret != null) {
+					return ret;
+				}
 				ret = (XPObjectType)managedSession.FindObject(typeof(XPObjectType), CriteriaOperator.And(new BinaryOperator("TypeName", objectType.FullName), new BinaryOperator("AssemblyName", objectType.AssemblyName)));
 				if (ret == null) {
 					ret = new XPObjectType(managedSession, objectType.AssemblyName, objectType.FullName);
