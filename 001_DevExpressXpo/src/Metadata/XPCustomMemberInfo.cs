@@ -48,7 +48,7 @@ namespace DevExpress.Xpo.Metadata {
         public override XPClassInfo ReferenceType { get { return referenceType == null ? base.ReferenceType : referenceType; } }
         public override string Name { get { return propertyName; } }
         public override bool IsPublic { get { return isPublic; } }
-        public override Type MemberType { get { return propertyType; } }
+        public override Type MemberType { get { return propertyType == null ? referenceType.ClassType : propertyType; } }
         protected override bool CanPersist { get { return isPersistent; } }
         protected virtual IXPCustomPropertyStore GetStore(object theObject) {
             return XPBaseObject.GetCustomPropertyStore(theObject);
