@@ -200,7 +200,7 @@ namespace DPSYNCLib {
                 System.Object syncRoot = this;
                 System.Threading.Monitor.Enter((object)(syncRoot));
                 try {
-                    int count = m_aEventSinkHelpers.Count;
+                    int count = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                     int index = 0;
                     if ((0 < count)) {
                         do  {
