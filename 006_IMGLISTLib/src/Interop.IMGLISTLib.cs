@@ -363,7 +363,7 @@ namespace IMGLISTLib
                 // The count is taken before any removal. Example: with 3 helpers, nSinkHelpers is
                 // 3, and after RemoveAt the list holds 2. The loop breaks at once, so the old
                 // bound is never used to index the shorter list.
-                int nSinkHelpers = m_aEventSinkHelpers.Count;
+                int nSinkHelpers = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int i = 0; i < nSinkHelpers; i++)
                 {
                     _DImgListEvents_SinkHelper helper = (_DImgListEvents_SinkHelper)m_aEventSinkHelpers[i];
@@ -443,7 +443,7 @@ namespace IMGLISTLib
             System.Threading.Monitor.Enter(this);
             try
             {
-                int nSinkHelpers = m_aEventSinkHelpers.Count;
+                int nSinkHelpers = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int i = 0; i < nSinkHelpers; i++)
                 {
                     _DImgListEvents_SinkHelper helper = (_DImgListEvents_SinkHelper)m_aEventSinkHelpers[i];
@@ -513,7 +513,7 @@ namespace IMGLISTLib
             System.Threading.Monitor.Enter(this);
             try
             {
-                int nSinkHelpers = m_aEventSinkHelpers.Count;
+                int nSinkHelpers = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int i = 0; i < nSinkHelpers; i++)
                 {
                     _DImgListEvents_SinkHelper helper = (_DImgListEvents_SinkHelper)m_aEventSinkHelpers[i];
@@ -581,7 +581,7 @@ namespace IMGLISTLib
             System.Threading.Monitor.Enter(this);
             try
             {
-                int nSinkHelpers = m_aEventSinkHelpers.Count;
+                int nSinkHelpers = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int i = 0; i < nSinkHelpers; i++)
                 {
                     _DImgListEvents_SinkHelper helper = (_DImgListEvents_SinkHelper)m_aEventSinkHelpers[i];
@@ -649,7 +649,7 @@ namespace IMGLISTLib
             System.Threading.Monitor.Enter(this);
             try
             {
-                int nSinkHelpers = m_aEventSinkHelpers.Count;
+                int nSinkHelpers = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int i = 0; i < nSinkHelpers; i++)
                 {
                     _DImgListEvents_SinkHelper helper = (_DImgListEvents_SinkHelper)m_aEventSinkHelpers[i];
@@ -716,7 +716,7 @@ namespace IMGLISTLib
             System.Threading.Monitor.Enter(this);
             try
             {
-                int nSinkHelpers = m_aEventSinkHelpers.Count;
+                int nSinkHelpers = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int i = 0; i < nSinkHelpers; i++)
                 {
                     _DImgListEvents_SinkHelper helper = (_DImgListEvents_SinkHelper)m_aEventSinkHelpers[i];
@@ -784,7 +784,7 @@ namespace IMGLISTLib
             System.Threading.Monitor.Enter(this);
             try
             {
-                int nSinkHelpers = m_aEventSinkHelpers.Count;
+                int nSinkHelpers = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int i = 0; i < nSinkHelpers; i++)
                 {
                     _DImgListEvents_SinkHelper helper = (_DImgListEvents_SinkHelper)m_aEventSinkHelpers[i];
@@ -852,7 +852,7 @@ namespace IMGLISTLib
             System.Threading.Monitor.Enter(this);
             try
             {
-                int nSinkHelpers = m_aEventSinkHelpers.Count;
+                int nSinkHelpers = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int i = 0; i < nSinkHelpers; i++)
                 {
                     _DImgListEvents_SinkHelper helper = (_DImgListEvents_SinkHelper)m_aEventSinkHelpers[i];
@@ -919,7 +919,7 @@ namespace IMGLISTLib
             System.Threading.Monitor.Enter(this);
             try
             {
-                int nSinkHelpers = m_aEventSinkHelpers.Count;
+                int nSinkHelpers = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int i = 0; i < nSinkHelpers; i++)
                 {
                     _DImgListEvents_SinkHelper helper = (_DImgListEvents_SinkHelper)m_aEventSinkHelpers[i];
@@ -986,7 +986,7 @@ namespace IMGLISTLib
             System.Threading.Monitor.Enter(this);
             try
             {
-                int nSinkHelpers = m_aEventSinkHelpers.Count;
+                int nSinkHelpers = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int i = 0; i < nSinkHelpers; i++)
                 {
                     _DImgListEvents_SinkHelper helper = (_DImgListEvents_SinkHelper)m_aEventSinkHelpers[i];
@@ -1053,7 +1053,7 @@ namespace IMGLISTLib
             System.Threading.Monitor.Enter(this);
             try
             {
-                int nSinkHelpers = m_aEventSinkHelpers.Count;
+                int nSinkHelpers = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int i = 0; i < nSinkHelpers; i++)
                 {
                     _DImgListEvents_SinkHelper helper = (_DImgListEvents_SinkHelper)m_aEventSinkHelpers[i];
@@ -1120,7 +1120,7 @@ namespace IMGLISTLib
             System.Threading.Monitor.Enter(this);
             try
             {
-                int nSinkHelpers = m_aEventSinkHelpers.Count;
+                int nSinkHelpers = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                 for (int i = 0; i < nSinkHelpers; i++)
                 {
                     _DImgListEvents_SinkHelper helper = (_DImgListEvents_SinkHelper)m_aEventSinkHelpers[i];
