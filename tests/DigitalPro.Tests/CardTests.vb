@@ -1,6 +1,6 @@
 Namespace DigitalPro
 ''' <summary>
-''' Issue 22: File › Load Card (frmLoadCardWiz, with frmLoadCaption for the caption), and Tools ›
+''' File › Load Card (frmLoadCardWiz, with frmLoadCaption for the caption), and Tools ›
 ''' Watch for Images.
 ''' </summary>
 <Collection("Program")> Public Class CardTests

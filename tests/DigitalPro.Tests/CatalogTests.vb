@@ -4,7 +4,7 @@ Imports DigitalPro.imageDB
 
 Namespace DigitalPro
 ''' <summary>
-''' What the catalog tests of issues 4, 17 and 18 share: menu items raised the way the bar manager
+''' What the catalog tests share: menu items raised the way the bar manager
 ''' raises them, the program's own private handlers, waiting on the background threads, and a
 ''' look at the catalog file itself.
 ''' </summary>

@@ -2,7 +2,7 @@ Imports DevExpress.Xpo
 
 Namespace DigitalPro
 ''' <summary>
-''' Issue 19: events and sales logged for images (Image › Log Event for Image(s), frmEvent and
+''' Events and sales logged for images (Image › Log Event for Image(s), frmEvent and
 ''' frmCustomer), deliveries (Tools › Prepare Delivery Memo, frmDelivery) and the reports built
 ''' from the catalog (Catalog › Reports).
 ''' </summary>

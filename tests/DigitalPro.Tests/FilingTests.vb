@@ -2,7 +2,7 @@ Imports System.Reflection
 
 Namespace DigitalPro
 ''' <summary>
-''' Issue 16: filing images into the file cabinet (File Images, Quick File, dropping on a folder),
+''' Filing images into the file cabinet (File Images, Quick File, dropping on a folder),
 ''' the cabinet's own commands, and the Projects bar.
 ''' </summary>
 <Collection("Program")> Public Class FilingTests

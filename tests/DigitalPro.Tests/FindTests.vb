@@ -5,7 +5,7 @@ Imports DigitalPro.imageDB
 
 Namespace DigitalPro
 ''' <summary>
-''' Issue 18: finding images in the catalog (Tools > Find Images, Find Images Taken the same ...),
+''' Finding images in the catalog (Tools > Find Images, Find Images Taken the same ...),
 ''' and the catalog's upkeep (Catalog > Utilities).
 ''' </summary>
 <Collection("Program")> Public Class FindTests

@@ -2,7 +2,7 @@ Imports System.Reflection
 
 Namespace DigitalPro
 ''' <summary>
-''' Issue 15: acting on the images of the light table (priority, rename, delete, rotate, lossless
+''' Acting on the images of the light table (priority, rename, delete, rotate, lossless
 ''' transforms, wallpaper, thumbnails, copy, mail, explore, audio notes), each run from the
 ''' program's own menu items on a folder of sample images.
 ''' </summary>

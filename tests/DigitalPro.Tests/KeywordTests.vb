@@ -4,7 +4,7 @@ Imports DigitalPro.imageDB
 
 Namespace DigitalPro
 ''' <summary>
-''' Issue 17: captions, keywords and categories given from the light table, the trees and the
+''' Captions, keywords and categories given from the light table, the trees and the
 ''' dialogs land in the catalog (and in the file where IPTC sync is on); the vocabulary is kept.
 ''' </summary>
 <Collection("Program")> Public Class KeywordTests

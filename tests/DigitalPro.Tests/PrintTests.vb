@@ -2,7 +2,7 @@ Imports System.Text.RegularExpressions
 
 Namespace DigitalPro
 ''' <summary>
-''' Issue 20: File › Print Proof Sheets (frmPrintDialog, clContactSheet): the preview of a folder's
+''' File › Print Proof Sheets (frmPrintDialog, clContactSheet): the preview of a folder's
 ''' proof sheet and printing it.
 ''' </summary>
 <Collection("Program")> Public Class PrintTests

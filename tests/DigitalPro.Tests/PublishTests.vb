@@ -2,7 +2,7 @@ Imports ICSharpCode.SharpZipLib.Zip
 
 Namespace DigitalPro
 ''' <summary>
-''' Issue 21: File › Publish / Convert Images (frmSubmission) with its zip and web gallery, and the
+''' File › Publish / Convert Images (frmSubmission) with its zip and web gallery, and the
 ''' copyright deposit (frmCopyright).
 ''' </summary>
 <Collection("Program")> Public Class PublishTests

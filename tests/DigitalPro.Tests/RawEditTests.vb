@@ -2,7 +2,7 @@ Imports System.Reflection
 
 Namespace DigitalPro
 ''' <summary>
-''' Issue 23: converting images through frmConvertRaw, and opening images in the configured
+''' Converting images through frmConvertRaw, and opening images in the configured
 ''' external editors.
 ''' </summary>
 <Collection("Program")> Public Class RawEditTests

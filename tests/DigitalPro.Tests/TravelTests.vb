@@ -1,6 +1,6 @@
 Namespace DigitalPro
 ''' <summary>
-''' Issue 24: Travel and Return between the file cabinet (server) and a laptop folder through
+''' Travel and Return between the file cabinet (server) and a laptop folder through
 ''' frmTravel, and cataloguing offline media through frmOffline. Both are Pro features: the
 ''' edition check stays, so the tests open the forms the menu items open behind it.
 ''' </summary>

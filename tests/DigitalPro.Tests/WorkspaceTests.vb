@@ -1,6 +1,6 @@
 Namespace DigitalPro
 ''' <summary>
-''' Issue 25: the statistics window, the workspace (panes, layouts, skin, preview cache), the setup
+''' The statistics window, the workspace (panes, layouts, skin, preview cache), the setup
 ''' wizard and options, help and about, run from the main window's menus.
 ''' </summary>
 <Collection("Program")> Public Class WorkspaceTests
