@@ -1,4 +1,4 @@
-// Stand-in for XPO's XPCollection (a bindable list of persistent objects loaded through 001's XPCollectionHelper); own code written from the callers in 001 and DigitalPro.
+// Stand-in for XPO's XPCollection (a bindable list of persistent objects loaded through XPCollectionHelper in DevExpress.Xpo/src); own code written from the callers in DevExpress.Xpo/src and DigitalPro.
 using System;
 using System.Collections;
 using System.Collections.Generic;

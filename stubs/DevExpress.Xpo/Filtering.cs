@@ -1,4 +1,4 @@
-// Stand-in for DevExpress.Data.Filtering (the criteria model); own code written from the callers in 001 and DigitalPro.
+// Stand-in for DevExpress.Data.Filtering (the criteria model); own code written from the callers in DevExpress.Xpo/src and DigitalPro.
 using System;
 using System.Collections;
 using System.Collections.Generic;

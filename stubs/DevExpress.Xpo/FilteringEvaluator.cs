@@ -1,4 +1,4 @@
-// Stand-in for DevExpress.Data.Filtering.Helpers (in-memory criteria evaluation); own code written from the callers in 001.
+// Stand-in for DevExpress.Data.Filtering.Helpers (in-memory criteria evaluation); own code written from the callers in DevExpress.Xpo/src.
 using System;
 using System.Collections;
 using System.Collections.Generic;

@@ -1,4 +1,4 @@
-// Stand-in for XPO's query generation (BaseQueryGenerator, object select and delete generators, criterion expander); own code written from the callers in 001 (InsertQueryGenerator, UpdateQueryGenerator, SubSelectQueryGenerator).
+// Stand-in for XPO's query generation (BaseQueryGenerator, object select and delete generators, criterion expander); own code written from the callers in DevExpress.Xpo/src (InsertQueryGenerator, UpdateQueryGenerator, SubSelectQueryGenerator).
 using System;
 using System.Collections;
 using System.Collections.Generic;

@@ -1,4 +1,4 @@
-// Stand-in for XPO's metadata (DevExpress.Xpo.Metadata): dictionary, class and member infos read by reflection; own code written from the callers in 001 and DigitalPro.
+// Stand-in for XPO's metadata (DevExpress.Xpo.Metadata): dictionary, class and member infos read by reflection; own code written from the callers in DevExpress.Xpo/src and DigitalPro.
 using System;
 using System.Collections;
 using System.Collections.Generic;

@@ -1,4 +1,4 @@
-// Stand-in for XPO's persistent base classes (XPBaseObject, XPCustomObject, XPObject, XPDelayedProperty, XPObjectType) and their helpers; own code written from the callers in 001 and DigitalPro.
+// Stand-in for XPO's persistent base classes (XPBaseObject, XPCustomObject, XPObject, XPDelayedProperty, XPObjectType) and their helpers; own code written from the callers in DevExpress.Xpo/src and DigitalPro.
 using System;
 using System.Collections;
 using System.Collections.Generic;

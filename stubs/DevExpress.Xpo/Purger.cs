@@ -1,4 +1,4 @@
-// Stand-in for XPO's Purger (removal of soft-deleted rows), built on 001's PurgerObjectRecord, PurgerObjectUid, PurgeFK and PurgeResult; own code.
+// Stand-in for XPO's Purger (removal of soft-deleted rows), built on DevExpress.Xpo/src's PurgerObjectRecord, PurgerObjectUid, PurgeFK and PurgeResult; own code.
 using System;
 using System.Collections;
 using System.Collections.Generic;

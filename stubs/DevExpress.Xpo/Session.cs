@@ -1,4 +1,4 @@
-// Stand-in for XPO's Session, data layers and XpoDefault: loading, saving and deleting objects through 001's generators and helpers; own code written from the callers in 001 and DigitalPro.
+// Stand-in for XPO's Session, data layers and XpoDefault: loading, saving and deleting objects through the generators and helpers in DevExpress.Xpo/src; own code written from the callers in DevExpress.Xpo/src and DigitalPro.
 using System;
 using System.Collections;
 using System.Collections.Generic;

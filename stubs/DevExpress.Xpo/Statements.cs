@@ -1,4 +1,4 @@
-// Stand-in for DevExpress.Xpo.DB (schema and statement model); own code written from the callers in 001.
+// Stand-in for DevExpress.Xpo.DB (schema and statement model); own code written from the callers in DevExpress.Xpo/src.
 using System;
 using System.Collections;
 using System.Collections.Generic;

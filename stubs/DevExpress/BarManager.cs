@@ -1,6 +1,6 @@
 // Stand-in for DevExpress.XtraBars.BarManager (DevExpress WinForms): builds the form's MenuStrip, ToolStrips and
 // StatusStrip from its bars, handles item shortcuts and saves/restores a small XML layout. Written from the
-// calls in 002_DigitalPro.
+// calls in DigitalPro.
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;

@@ -1,6 +1,6 @@
 // Stand-in for DevExpress.XtraBars (DevExpress WinForms): the bar manager builds the form's MenuStrip,
 // ToolStrips and StatusStrip from its bars and their links; items raise ItemClick. Written from the calls
-// in 002_DigitalPro.
+// in DigitalPro.
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;

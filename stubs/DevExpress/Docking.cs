@@ -1,6 +1,6 @@
 // Stand-in for DevExpress.XtraBars.Docking (DevExpress WinForms): captioned dock panels docked at the form's
 // edges, tabbed containers, hidden and floating panels, and a small XML layout. Written from the calls in
-// 002_DigitalPro.
+// DigitalPro.
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;

@@ -1,5 +1,5 @@
 // Stand-in for DevExpress.XtraEditors (DevExpress WinForms): editors built on the matching WinForms controls,
-// holding EditValue and raising EditValueChanged, written from the calls in 002_DigitalPro.
+// holding EditValue and raising EditValueChanged, written from the calls in DigitalPro.
 using System;
 using System.Collections;
 using System.ComponentModel;

@@ -1,5 +1,5 @@
 // Stand-in for DevExpress.XtraEditors.Repository / .Controls / .Mask (DevExpress WinForms): editor settings
-// ("repository items"), editor buttons and their event arguments, written from the calls in 002_DigitalPro.
+// ("repository items"), editor buttons and their event arguments, written from the calls in DigitalPro.
 using System;
 using System.Collections;
 using System.Collections.Generic;

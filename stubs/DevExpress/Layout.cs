@@ -1,6 +1,6 @@
 // Stand-in for DevExpress.XtraLayout (DevExpress WinForms): the layout control keeps the designer bounds of its
 // controls, adds item captions, draws group frames, switches tabbed groups and hides hidden items. Written from
-// the calls in 002_DigitalPro.
+// the calls in DigitalPro.
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;

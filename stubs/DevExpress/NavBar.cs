@@ -1,5 +1,5 @@
 // Stand-in for DevExpress.XtraNavBar (DevExpress WinForms): a navigation pane of groups holding link lists or a
-// control container; links raise LinkClicked and can be hit-tested. Written from the calls in 002_DigitalPro.
+// control container; links raise LinkClicked and can be hit-tested. Written from the calls in DigitalPro.
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;

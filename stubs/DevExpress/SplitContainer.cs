@@ -1,5 +1,5 @@
 // Stand-in for DevExpress.XtraEditors.SplitContainerControl (DevExpress WinForms): two panels with a draggable
-// splitter; PanelVisibility shows one or both. Written from the calls in 002_DigitalPro.
+// splitter; PanelVisibility shows one or both. Written from the calls in DigitalPro.
 using System;
 using System.ComponentModel;
 using System.Drawing;

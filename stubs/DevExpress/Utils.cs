@@ -1,5 +1,5 @@
 // Stand-in for DevExpress.Utils (DevExpress WinForms): shared enums, appearance objects, tool tips,
-// image collection and the wait dialog, written from the calls in 002_DigitalPro.
+// image collection and the wait dialog, written from the calls in DigitalPro.
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
