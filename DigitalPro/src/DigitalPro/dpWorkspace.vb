@@ -99,7 +99,7 @@ Friend Class dpWorkspace
 
             Try
                 dpLog("Begin workspace", "", False)
-                Me.Image = CType(AtalaImage.FromHBitmap(New System.IntPtr(lBitmap)), Atalasoft.Imaging.AtalaImage)
+                Me.Image = AtalaImage.FromHBitmap(New System.IntPtr(lBitmap))
                 dpLog("End Workspace", "", False)
             Catch ex As System.Exception
                 ' A failed conversion is logged, not rethrown, so Me.Image keeps whatever it held
@@ -270,9 +270,8 @@ Friend Class dpWorkspace
                                         dpLog("After ReadScaled of: ", sFileName, False)
                                     Else
 
-                                        Dim az As ResamplingTiffDecoder = New ResamplingTiffDecoder
-                                        Dim ax As AtalaImage = az.ReadInPieces(sFileName, scale)
-                                        ws.Image = ax
+                                        Dim tiffDecoder As New ResamplingTiffDecoder
+                                        ws.Image = tiffDecoder.ReadInPieces(sFileName, scale)
                                         dpLog("After ReadScaled INPIECES of: ", sFileName & " with scale: " & scale.ToString, False)
                                     End If
 
@@ -316,7 +315,7 @@ Friend Class dpWorkspace
                 ' A read that logged errors but produced no valid image ends here with -998.
                 ' Me.Image is left untouched in that case.
                 If dpImaging.IsValid(ws.Image) Then
-                    Me.Image = CType(ws.Image, Atalasoft.Imaging.AtalaImage)
+                    Me.Image = ws.Image
                     Return 0
                 Else
                     Return -998
@@ -353,7 +352,7 @@ Friend Class dpWorkspace
             TF.ProgressiveDecodeSteps = 16
             Dim X As Atalasoft.Imaging.AtalaImage = New AtalaImage(HeaderStream.BaseStream, 0, TF, Nothing)
 
-            If dpImaging.IsValid(X) Then Me.Image = CType(X, AtalaImage) : Return 0 Else Return -102
+            If dpImaging.IsValid(X) Then Me.Image = X : Return 0 Else Return -102
 
         Catch ex As System.Exception
             dpEx(ex, "Failed to open NEF thumb using TIFF for image: " & sFileName, False)
@@ -606,7 +605,7 @@ Friend Class dpWorkspace
                             Dim tImg As AtalaImage = Z.GetThumbnail(fr)
                             dpLog("Got PSD thumbnail for: " & sFullPath, "", False)
 
-                            Me.Image = CType(tImg, AtalaImage)
+                            Me.Image = tImg
                             dpLog("Assigned Image of PSD thumbnail for: " & sFullPath, "", False)
                             If Not Me.Image Is Nothing And dpImaging.IsValid(Me.Image) Then
                                 bLoadThumbnail = True
@@ -1258,9 +1257,9 @@ Friend Class dpWorkspace
             Dim lOpenResult As Integer
 
             Dim NEFMax As Integer = 4090
-            Dim sngNEFRed As Single
-            Dim sngNEFRGB As Single
-            Dim sngNEFBlue As Single
+            Dim sngNEFGreenGain As Single
+            Dim sngNEFBlueGain As Single
+            Dim sngNEFRedGain As Single
             Dim sngNEFAdjust As Single
             Dim sImageModel As String
             Dim iMode As dpImaging.DeMosaicMode
@@ -1289,7 +1288,7 @@ Friend Class dpWorkspace
             End If
             'Determine W.B.
 
-            GetWhiteBalance(sngNEFBlue, sngNEFRed, sngNEFRGB, sngNEFAdjust, tWB)
+            GetWhiteBalance(sngNEFRedGain, sngNEFGreenGain, sngNEFBlueGain, sngNEFAdjust, tWB)
 
             'Versions that are full size can either be loaded
             '  from the intact NEF or the JPEG...
@@ -1428,11 +1427,7 @@ Friend Class dpWorkspace
 
                     End Select
 
-                    ' The gain variables are passed in the same positions that GetWhiteBalance
-                    ' filled them. sngNEFBlue holds the red gain, sngNEFRed the green gain and
-                    ' sngNEFRGB the blue gain, so the values line up with GetNEF's fRED, fGREEN
-                    ' and fBLUE despite the names.
-                    NEFBMP = Me.GetNEF(NEFEXIF, MetaData, CShort(NEFMax), sngNEFBlue, sngNEFRed, sngNEFRGB, iMode, imageProfiles)
+                    NEFBMP = Me.GetNEF(NEFEXIF, MetaData, CShort(NEFMax), sngNEFRedGain, sngNEFGreenGain, sngNEFBlueGain, iMode, imageProfiles)
 
                 Case "NIKON D2X", "NIKON D2XS", "NIKON D3", "NIKON D300"
 
@@ -1476,7 +1471,7 @@ Friend Class dpWorkspace
 
                     End Select
 
-                    NEFBMP = Me.GetNEF(NEFEXIF, MetaData, NEFMax, sngNEFBlue, sngNEFRed, sngNEFRGB, iMode, imageProfiles)
+                    NEFBMP = Me.GetNEF(NEFEXIF, MetaData, NEFMax, sngNEFRedGain, sngNEFGreenGain, sngNEFBlueGain, iMode, imageProfiles)
 
                 Case "NIKON D100", "NIKON D70", "NIKON D70S", "NIKON D50"
 
@@ -1520,7 +1515,7 @@ Friend Class dpWorkspace
 
                     End Select
 
-                    NEFBMP = Me.GetNEF(NEFEXIF, MetaData, NEFMax, sngNEFBlue, sngNEFRed, sngNEFRGB, iMode, imageProfiles)
+                    NEFBMP = Me.GetNEF(NEFEXIF, MetaData, NEFMax, sngNEFRedGain, sngNEFGreenGain, sngNEFBlueGain, iMode, imageProfiles)
 
                 Case "NIKON D1X"
 
@@ -1568,7 +1563,7 @@ Friend Class dpWorkspace
                     End Select
 
 
-                    NEFBMP = Me.GetNEF(NEFEXIF, MetaData, NEFMax, sngNEFBlue, sngNEFRed, sngNEFRGB, iMode, imageProfiles)
+                    NEFBMP = Me.GetNEF(NEFEXIF, MetaData, NEFMax, sngNEFRedGain, sngNEFGreenGain, sngNEFBlueGain, iMode, imageProfiles)
 
                 Case "NIKON D1", "NIKON E5700", "E5700", "E5700.", "E8700", "E8700."
 
@@ -1606,11 +1601,11 @@ Friend Class dpWorkspace
 
 
                     useNeutral = False
-                    NEFBMP = Me.GetNEF(NEFEXIF, MetaData, NEFMax, sngNEFBlue, sngNEFRed, sngNEFRGB, iMode, imageProfiles)
+                    NEFBMP = Me.GetNEF(NEFEXIF, MetaData, NEFMax, sngNEFRedGain, sngNEFGreenGain, sngNEFBlueGain, iMode, imageProfiles)
 
                 Case "CANON EOS-1D", "CANON EOS-1D MARK II", "CANON EOS-1D MARK II N", "CANON EOS-1DS", "CANON EOS 20D", "CANON EOS 5D"
 
-                    NEFBMP = Me.GetNEF(NEFEXIF, MetaData, NEFMax, sngNEFBlue, sngNEFRed, sngNEFRGB, iMode, imageProfiles)
+                    NEFBMP = Me.GetNEF(NEFEXIF, MetaData, NEFMax, sngNEFRedGain, sngNEFGreenGain, sngNEFBlueGain, iMode, imageProfiles)
 
                 Case Else
 
@@ -2173,12 +2168,12 @@ Friend Class dpWorkspace
 
                     Dim b() As Byte
 
-                    ReDim b(CInt(lLength))
+                    ReDim b(lLength)
 
                     Dim FileLength As Integer
-                    FileLength = fs1.Read(b, 0, CInt(lLength))
+                    FileLength = fs1.Read(b, 0, lLength)
 
-                    If FileLength = CInt(lLength) Then
+                    If FileLength = lLength Then
                         s = New MemoryStream(b)
                         Me.Image = New AtalaImage(s)
                         If IsValid(Me.Image) AndAlso Me.Image.Width > 300 AndAlso Me.Image.Height > 300 Then

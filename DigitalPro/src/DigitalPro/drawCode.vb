@@ -23,17 +23,17 @@ Module drawCode
     ''' </summary>
     Public Function drawHist(ByRef ctlImage As WorkspaceViewer, ByVal cRaster As AtalaImage, Optional ByVal Reload As Boolean = True) As String
         Dim lMax, lComp As Integer
-        Dim toOffset, tgOffset, trOffset As Integer
+        Dim iRedOffset, iGreenOffset, iBlueOffset As Integer
         Dim i As Short
         Dim cBlackCanvas As Canvas
-        Dim lC, lA As Long
-        Dim lG As Long
-        Dim lR, iRed, iGreen, iBlue As Integer
+        Dim lRedSum, lBlueSum As Long
+        Dim lGreenSum As Long
+        Dim lBright, iRed, iGreen, iBlue As Integer
         Dim bAverage As Boolean = False
         Dim cWPF As PixelFormat
-        Dim dAverageS As Double
-        Dim dAverageR As Double
-        Dim dAverageG As Double
+        Dim dAverageRed As Double
+        Dim dAverageGreen As Double
+        Dim dAverageBlue As Double
         Try
             Dim rVal As String
             cWPF = cRaster.PixelFormat
@@ -41,28 +41,28 @@ Module drawCode
             ' and 0 feed RData, GData and BlueData.
             Select Case cWPF
                 Case CType(1052676, PixelFormat), CType(397442, PixelFormat)
-                    toOffset = 0
-                    tgOffset = 0
-                    trOffset = 0
+                    iRedOffset = 0
+                    iGreenOffset = 0
+                    iBlueOffset = 0
                 Case Else
-                    toOffset = 2
-                    tgOffset = 1
-                    trOffset = 0
+                    iRedOffset = 2
+                    iGreenOffset = 1
+                    iBlueOffset = 0
             End Select
             ' Static locals keep the histograms between calls. With Reload False the previous
             ' image's data is redrawn and cRaster is not read again.
             Static tBright As New Histogram(cRaster)
             Static BData() As Integer = tBright.GetBrightnessHistogram
-            Static RData() As Integer = tBright.GetChannelHistogram(toOffset)
-            Static GData() As Integer = tBright.GetChannelHistogram(tgOffset)
-            Static BlueData() As Integer = tBright.GetChannelHistogram(trOffset)
+            Static RData() As Integer = tBright.GetChannelHistogram(iRedOffset)
+            Static GData() As Integer = tBright.GetChannelHistogram(iGreenOffset)
+            Static BlueData() As Integer = tBright.GetChannelHistogram(iBlueOffset)
 
             If Reload Then
                 tBright = New Histogram(cRaster)
                 BData = tBright.GetBrightnessHistogram
-                RData = tBright.GetChannelHistogram(toOffset)
-                GData = tBright.GetChannelHistogram(tgOffset)
-                BlueData = tBright.GetChannelHistogram(trOffset)
+                RData = tBright.GetChannelHistogram(iRedOffset)
+                GData = tBright.GetChannelHistogram(iGreenOffset)
+                BlueData = tBright.GetChannelHistogram(iBlueOffset)
             End If
 
             ' Replaced on every call and sized to the viewer, so nothing from the previous plot
@@ -85,25 +85,25 @@ Module drawCode
                 lComp = 0
                 For i = 0 To 255
                     lComp += RData(i)
-                    lR = Math.Min(BData(i), lMax)
+                    lBright = Math.Min(BData(i), lMax)
                     iRed = Math.Min(RData(i), lMax)
                     iGreen = Math.Min(GData(i), lMax)
                     iBlue = Math.Min(BlueData(i), lMax)
                     ' Weighted sums for the averages: 3 pixels at level 100 and 1 at level 200
                     ' give (300 + 200) / 4 = 125.
-                    lC += RData(i) * i
-                    lG += GData(i) * i
-                    lA += BlueData(i) * i
+                    lRedSum += RData(i) * i
+                    lGreenSum += GData(i) * i
+                    lBlueSum += BlueData(i) * i
                     'Need to scale lMax to the scale of the height of the pictureBox.
-                    DrawHistogramLine(ctlImage, cBlackCanvas, lR, Color.White, i, lMax)
+                    DrawHistogramLine(ctlImage, cBlackCanvas, lBright, Color.White, i, lMax)
                     DrawHistogramLine(ctlImage, cBlackCanvas, iRed, Color.Red, i, lMax)
                     DrawHistogramLine(ctlImage, cBlackCanvas, iGreen, Color.Green, i, lMax)
                     DrawHistogramLine(ctlImage, cBlackCanvas, iBlue, Color.Blue, i, lMax)
                 Next
-                dAverageS = lC / lComp
-                dAverageR = lG / lComp
-                dAverageG = lA / lComp
-                rVal = "Average Red: " & Format(dAverageS, "###") & ", " & "Green: " & Format(dAverageR, "###") & ", " & "Blue: " & Format(dAverageG, "###")
+                dAverageRed = lRedSum / lComp
+                dAverageGreen = lGreenSum / lComp
+                dAverageBlue = lBlueSum / lComp
+                rVal = "Average Red: " & Format(dAverageRed, "###") & ", " & "Green: " & Format(dAverageGreen, "###") & ", " & "Blue: " & Format(dAverageBlue, "###")
             Else
                 rVal = ""
             End If

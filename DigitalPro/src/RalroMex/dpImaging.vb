@@ -172,8 +172,7 @@ Friend Class dpImaging
             ' result that comes back without a profile is tagged sRGB.
             If ourProfile IsNot Nothing Then
                 Dim tColor As ColorTransform = New ColorTransform(ourImage.ColorProfile, ourProfile)
-                Dim tIm As Atalasoft.Imaging.AtalaImage = tColor.ConvertColorSpace(ourImage, PixelFormat.Pixel24bppBgr)
-                ourImage = tIm
+                ourImage = tColor.ConvertColorSpace(ourImage, PixelFormat.Pixel24bppBgr)
                 If ourImage.ColorProfile Is Nothing Then
                     ourImage.ColorProfile = ColorProfile.FromSrgb
                 End If
@@ -187,8 +186,7 @@ Friend Class dpImaging
                         PixelFormat.Pixel8bppGrayscale, _
                         PixelFormat.Pixel8bppIndexed
 
-                        Dim tIm As Atalasoft.Imaging.AtalaImage = ourImage.GetChangedPixelFormat(PixelFormat.Pixel24bppBgr)
-                        ourImage = tIm
+                        ourImage = ourImage.GetChangedPixelFormat(PixelFormat.Pixel24bppBgr)
                     Case PixelFormat.Pixel32bppCmyk
                         ' CMYK without an embedded profile is converted pixel by pixel and only
                         ' then labelled AdobeRGB. CMYK with a profile is transformed into
@@ -200,14 +198,12 @@ Friend Class dpImaging
                         Else
 
                             Dim transform As New ColorTransform(ourImage.ColorProfile, dpWorkspace.AdobeRGB)
-                            Dim tIm As AtalaImage = transform.ConvertColorSpace(ourImage, PixelFormat.Pixel24bppBgr)
-                            ourImage = tIm
+                            ourImage = transform.ConvertColorSpace(ourImage, PixelFormat.Pixel24bppBgr)
                         End If
                     ' 48- and 64-bit images drop to 8 bits per channel, and the 64-bit form loses
                     ' its alpha.
                     Case PixelFormat.Pixel48bppBgr, PixelFormat.Pixel64bppBgra
-                        Dim tIm As AtalaImage = ourImage.GetChangedPixelFormat(PixelFormat.Pixel24bppBgr)
-                        ourImage = tIm
+                        ourImage = ourImage.GetChangedPixelFormat(PixelFormat.Pixel24bppBgr)
                 End Select
 
             End If
@@ -219,8 +215,7 @@ Friend Class dpImaging
             Try
                 ' This method seems to work well when there's a color space/indexed color problem
                 If ourImage.PixelFormat <> Atalasoft.Imaging.PixelFormat.Pixel24bppBgr Then
-                    Dim tIm As AtalaImage = ourImage.GetChangedPixelFormat(PixelFormat.Pixel24bppBgr)
-                    ourImage = tIm
+                    ourImage = ourImage.GetChangedPixelFormat(PixelFormat.Pixel24bppBgr)
                 End If
             Catch exp2 As Exception
                 dpEx(exp2, "Converting image to 24-bit", False)
@@ -523,15 +518,14 @@ Friend Class dpImaging
 
         ' get the histograms for all three channels
         Dim iHistogram As Histogram = New Histogram(tImage)
-        ' Channel 0 is blue and channel 2 is red, so iTmax holds the blue average and iTmin the
-        ' red average.
+        ' Channel 0 is blue and channel 2 is red.
         Dim blueHist() As Integer = iHistogram.GetChannelHistogram(0)
         Dim greenHist() As Integer = iHistogram.GetChannelHistogram(1)
         Dim redHist() As Integer = iHistogram.GetChannelHistogram(2)
         ' get the average color values of each channel's histogram
-        Dim iTmax As Integer = dpAverage(blueHist)
-        Dim iTmed As Integer = dpAverage(greenHist)
-        Dim iTmin As Integer = dpAverage(redHist)
+        Dim iBlueAverage As Integer = dpAverage(blueHist)
+        Dim iGreenAverage As Integer = dpAverage(greenHist)
+        Dim iRedAverage As Integer = dpAverage(redHist)
 
         ' Balance the image by sweeping the color balancing sliders 
         ' to the average color values calculated from the histogram
@@ -545,13 +539,13 @@ Friend Class dpImaging
                 ' with Dampen 2, a blue average of 100 and a red average of 120: cThreePercent =
                 ' 100*(20/100/2) = 10 and cOnePercent = 100*(-20/120/2) = -8.33. The middle
                 ' channel stays at 0.
-                cThreePercent = 100 * ((iTmin - iTmax) / iTmax / Dampen)
+                cThreePercent = 100 * ((iRedAverage - iBlueAverage) / iBlueAverage / Dampen)
                 cTwoPercent = 0
-                cOnePercent = 100 * ((iTmax - iTmin) / iTmin / Dampen)
+                cOnePercent = 100 * ((iBlueAverage - iRedAverage) / iRedAverage / Dampen)
             Else
-                cOnePercent = 100 * ((iTmin - iTmax) / iTmax / Dampen)
+                cOnePercent = 100 * ((iRedAverage - iBlueAverage) / iBlueAverage / Dampen)
                 cTwoPercent = 0
-                cThreePercent = 100 * ((iTmax - iTmin) / iTmin / Dampen)
+                cThreePercent = 100 * ((iBlueAverage - iRedAverage) / iRedAverage / Dampen)
             End If
 
         End If
