@@ -412,7 +412,7 @@ Friend Class clImgView
     Public Function SetCell(ByVal cell As Integer, ByRef tmpImage As clImage, ByRef bForce As Boolean, Optional ByVal DoBackground As Boolean = False) As Boolean
 
         Dim errCode As Integer
-        Dim locError As Integer
+        Dim iPriority As Integer
         Dim SavedCursor As System.Windows.Forms.Cursor
 
         Dim ctlImage As New dpWorkspace
@@ -624,20 +624,18 @@ Friend Class clImgView
                         Dim tmpString As New StringBuilder
 
                         If Not tmpImage.Meta Is Nothing Then
-                            ' locError holds the priority here: from Meta when loaded, otherwise
-                            ' from tag 1 read from the file.
-                            locError = tmpImage.Meta.Priority
+                            iPriority = tmpImage.Meta.Priority
                         Else
-                            tmpImage.ReadTag(1, tmpString, "", False)
-                            locError = Val(tmpString.ToString)
+                            tmpImage.ReadTag(dpImgTags.TAG_PRIORITY, tmpString, "", False)
+                            iPriority = Val(tmpString.ToString)
                         End If
 
                         dpLog("SETCELL AFTER READ PRIORITY TAG: ", tmpImage.sFullPath, False)
 
                         ' Only images with a priority get a caption highlight, and their metadata
                         ' is reloaded afterwards.
-                        If locError > 0 Then
-                            PaintHighlight(cell, locError.ToString)
+                        If iPriority > 0 Then
+                            PaintHighlight(cell, iPriority.ToString)
 
                             'Reload the meta data
                             tmpImage.MetaLoad(DP.DPDB.dbSession, False, True, False, False)
@@ -1996,7 +1994,7 @@ Friend Class clImgView
 
                     End Select
 
-                    tImage.WriteTag(2, CInt(Val(sTDegrees.ToString)), "", True, False)
+                    tImage.WriteTag(dpImgTags.TAG_ORIENTATION, CInt(Val(sTDegrees.ToString)), "", True, False)
 
                 Catch ex As Exception
                     dpEx(ex, "Error saving rotated preview: " & TmpFileName, True)

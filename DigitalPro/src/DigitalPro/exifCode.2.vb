@@ -18,7 +18,7 @@ Partial Module exifCode
 			Dim nCT As Short
 			Dim nOritation As Short
 			Dim nS32 As Integer
-			Dim nND As Short
+			Dim nISO As Short
 			Const TMPBufferSize As Int32 = 260
 			Dim nLen As Int32
 			Dim TMPBuffer(TMPBufferSize) As Byte
@@ -26,7 +26,7 @@ Partial Module exifCode
 			Dim nDJCOffset As Integer
 			Dim thisE As eRational
 			Dim sWB As String = ""
-			Dim dATLX As Integer
+			Dim nHue As Integer
 			Dim sString As String = ""
 			Dim i As Integer
 
@@ -167,9 +167,9 @@ Partial Module exifCode
 						End If
 					End If
 				Case EXIF_TAG_ISO '0x8827 ' SHORT
-					lRet = exifShort(ctlEXIF, ifd, nND, -1)
-					eStruct.EXIF.ISO = nND
-				Case &H112 ' SHORT - for some reason, orientaiton and Rotaiton flag have being used interchangably, need this fix for Canon 20D to make all things work)
+					lRet = exifShort(ctlEXIF, ifd, nISO, -1)
+					eStruct.EXIF.ISO = nISO
+				Case EXIF_TAG_ORIENTATION ' SHORT - for some reason, orientaiton and Rotaiton flag have being used interchangably, need this fix for Canon 20D to make all things work)
 					lRet = exifShort(ctlEXIF, ifd, nOritation, -1)
 
 					eStruct.EXIF.Orientation = nOritation
@@ -401,13 +401,13 @@ Partial Module exifCode
 					End If
 
 				Case &H92
-					lRet = exifLong(ctlEXIF, ifd, dATLX)
+					lRet = exifLong(ctlEXIF, ifd, nHue)
 					If lRet Then
 						' Values over 33000 are taken as packed in the upper 16 bits, so 196608 \
 						' 65536 = 3. Only results from 0 to 99 are stored, otherwise Hue keeps its
 						' old value.
-						If dATLX > 33000 Then dATLX = dATLX \ 65536
-						If dATLX >= 0 And dATLX < 100 Then eStruct.EXIF.Hue = dATLX
+						If nHue > 33000 Then nHue = nHue \ 65536
+						If nHue >= 0 And nHue < 100 Then eStruct.EXIF.Hue = nHue
 					End If
 				Case &H95
 					lRet = exifString(ctlEXIF, ifd, eStruct.EXIF.NR)

@@ -129,7 +129,7 @@ Partial Module exifCode
         Static Exifctrl As New DPEXIFLib.DPEXIFCtrl
 
 
-        Dim iRet, iOsiz, iTOsiz As Integer
+        Dim iRet, iOsiz, iTagCode As Integer
         Dim iRetries As Integer
         Dim bGetNext As Boolean
         Dim pnImg As Short
@@ -147,11 +147,11 @@ Partial Module exifCode
                 ' The 1000 cap stops the walk if NextTag never reports the end of the tags.
                 While (bGetNext AndAlso iRetries < 1000)
                     iRetries += 1
-                    iTOsiz = Exifctrl.GetTagCode
+                    iTagCode = Exifctrl.GetTagCode
                     iOsiz = Exifctrl.GetTagType
                     iOsiz = Exifctrl.GetTagSize
                     ' Orientation is EXIF tag 274; a value of 1 means normal, unrotated display.
-                    If (iTOsiz = 274) Then ' Orientation tag = 274
+                    If (iTagCode = EXIF_TAG_ORIENTATION) Then
                         Dim StringView As String
                         Dim dwRead As Integer
                         Dim lpBuff As System.IntPtr

@@ -533,27 +533,27 @@ Partial Module exifCode
             Dim i As Integer = 0
             Dim itc, its, itt As Integer
             Dim tempOffset As Integer
-            If exif.FirstTag(7) Then
+            If exif.FirstTag(IFD_Type.IFD_NIKON_THUMB) Then
                 While bOk AndAlso i < 1000
                     i = i + 1
                     itc = exif.GetTagCode
                     itt = exif.GetTagType
                     its = exif.GetTagSize
-                    If itc = 513 Then
+                    If itc = EXIF_TAG_NIKON_THUMB_OFFSET Then
                         iret = exifLong(exif, IFD_Type.IFD_NIKON_THUMB, tempOffset)
                         ' The tag value is relative to the maker note, so the maker note's file
                         ' offset is added. For example, 1000 plus a MakerNoteOffset of 2000 stores
                         ' 3000.
                         Meta.EXIF.TurboOff = tempOffset + exif.MakerNoteOffset
-                    ElseIf itc = 514 Then
+                    ElseIf itc = EXIF_TAG_NIKON_THUMB_LENGTH Then
                         ' The length is written straight into Meta.EXIF.TurboLen.
                         iret = exifLong(exif, IFD_Type.IFD_NIKON_THUMB, Meta.EXIF.TurboLen)
                     End If
-                    bOk = exif.NextTag(7)
+                    bOk = exif.NextTag(IFD_Type.IFD_NIKON_THUMB)
                 End While
             End If
 
-            If exif.FirstTag(8) Then
+            If exif.FirstTag(IFD_Type.IFD_NIKON_JPEG) Then
                 ' bOK is reset because the first walk ends with it False, and i is reset so each
                 ' IFD gets its own 1000-tag cap.
                 bOk = True
@@ -579,7 +579,7 @@ Partial Module exifCode
                     ElseIf itc = 514 Then
                         iret = exifLong(exif, IFD_Type.IFD_NIKON_JPEG, Meta.EXIF.JPEGLen)
                     End If
-                    bOk = exif.NextTag(8)
+                    bOk = exif.NextTag(IFD_Type.IFD_NIKON_JPEG)
                 End While
             End If
 

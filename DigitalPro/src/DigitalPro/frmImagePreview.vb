@@ -305,7 +305,6 @@ got_paint:
         Dim lErr As Integer
         Dim ourImage As clImage = Nothing
 
-        Dim polaroidRotate As Short
         Dim sCurRot As String
         Dim imagefile As String
         Dim lValue As Integer
@@ -386,13 +385,10 @@ got_paint:
                     End If
                 End If
 
-                ' Change code value for polaroid
-                polaroidRotate = 2
-
                 ' Save setting to Database and summary file
                 lValue = CInt(Val(sCurRot))
                 sValue = ""
-                ourImage.WriteTag(polaroidRotate, lValue, sValue, True)
+                ourImage.WriteTag(dpImgTags.TAG_ORIENTATION, lValue, sValue, True)
             End If
 
             ' Let any other viewers know
@@ -957,7 +953,7 @@ got_paint:
         'Purpose: Turns timer on and off and sets interval
 
         Dim lTimerInteval As Integer
-        lTimerInteval = CInt(Val(GetSetting(DP.SPLicense.RegName, "Settings", "SlideshowTimerAdvance", CType(10, Decimal).ToString)))
+        lTimerInteval = CInt(Val(GetSetting(DP.SPLicense.RegName, "Settings", "SlideshowTimerAdvance", DP_DEFAULT_SLIDESHOW_TIMER_ADVANCE.ToString)))
 
         If bOn Then
             DevExpress.XtraEditors.XtraMessageBox.Show("Turning auto-display timer on. Interval is " & Str(lTimerInteval) & " seconds per image.")

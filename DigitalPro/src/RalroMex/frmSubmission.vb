@@ -157,9 +157,9 @@ CONTINUE_LOOP:
                     Try
                         ' Only a positive numeric priority is carried over, so a blank or zero tag
                         ' leaves the copy untagged.
-                        iRet = oImage.ReadTag(1, sNote, "", False)
+                        iRet = oImage.ReadTag(dpImgTags.TAG_PRIORITY, sNote, "", False)
                         If Val(sNote.ToString()) > 0 Then
-                            iRet = o2.WriteTag(1, CInt(Val(sNote.ToString())), "", True, False)
+                            iRet = o2.WriteTag(dpImgTags.TAG_PRIORITY, CInt(Val(sNote.ToString())), "", True, False)
                         End If
 
                     Catch e As Exception

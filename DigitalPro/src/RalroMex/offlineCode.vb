@@ -155,18 +155,16 @@ Public Module offlineCode
                                 resCode.fMain.fOffline.lblStatus.Text = "Cataloging: " & cImage.sTitle
                                 resCode.fMain.fOffline.Refresh()
 
-                                ' The tags are written into the saved proxy, so they must come
-                                ' after cw.Save. Tag 3 gets "Offline", 4 the serial, 5 the volume
-                                ' name and 6 the path.
+                                ' The tags are written into the saved proxy, so they must come after cw.Save.
                                 cImageOffline.Init(sNewImageFile, True)
-                                cImageOffline.WriteTag(3, 0, "Offline", True, False)
-                                cImageOffline.WriteTag(4, lSN, "", True, False)
-                                cImageOffline.WriteTag(5, 0, sVolumeName, True, False)
+                                cImageOffline.WriteTag(dpImgTags.TAG_PROXY, 0, "Offline", True, False)
+                                cImageOffline.WriteTag(dpImgTags.TAG_VOLSERIAL, lSN, "", True, False)
+                                cImageOffline.WriteTag(dpImgTags.TAG_VOLNAME, 0, sVolumeName, True, False)
                                 ' Drops a drive letter and colon, e.g. "E:\Shoots\a.nef" becomes
                                 ' "\Shoots\a.nef", so the path holds whichever letter the drive
                                 ' gets later. A path without one (/media/...) stays whole.
                                 sTemp2 = If(Mid(cImage.sFullPath, 2, 1) = ":", Microsoft.VisualBasic.Right(cImage.sFullPath, Len(cImage.sFullPath) - 2), cImage.sFullPath)
-                                cImageOffline.WriteTag(6, 0, sTemp2, True, False)
+                                cImageOffline.WriteTag(dpImgTags.TAG_FILEPATH, 0, sTemp2, True, False)
 
                             Catch ex As Exception
                                 dpEx(ex, "Unable to save proxy preview for: " + fInfo.Name, True)
