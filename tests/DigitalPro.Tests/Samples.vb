@@ -81,7 +81,7 @@ Friend Module Samples
         Dim rationals As Integer = dataAt + make.Length + model.Length + dt.Length
         Dim tiff As New MemoryStream
         Dim w As New BinaryWriter(tiff)
-        w.Write(New Byte() {&H49, &H49, &H2A, 0}) : w.Write(CInt(ifd0))
+        w.Write(New Byte() {&H49, &H49, &H2A, 0}) : w.Write(ifd0)
         w.Write(CShort(n0))
         Entry(w, &H10F, 2, make.Length, dataAt)
         Entry(w, &H110, 2, model.Length, dataAt + make.Length)

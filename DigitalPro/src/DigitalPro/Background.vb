@@ -669,7 +669,7 @@ LCreateLT1:
                                         sWhere = "SetCell"
                                         mySetCell.Invoke(LTCode, mySetCellParameters)
                                         sWhere = "PaintGlyphs"
-                                        frmMain.pubImages.PaintGlyphs(myGeneration, CShort(iIndex), tmpImage)
+                                        frmMain.pubImages.PaintGlyphs(myGeneration, iIndex, tmpImage)
                                         sWhere = "UserString"
                                         mySetCellUserString.Invoke(LTCode, mySetCellUserStringParameters)
                                     End SyncLock

@@ -792,7 +792,7 @@ Module PSUtil
                 End If
 
                 ' Restoring first lets a minimised window come up before it is made foreground.
-                winCode.ShowWindow(handle, 9) 'SW_RESTORE
+                winCode.ShowWindow(handle, winCode.SW_RESTORE)
                 winCode.SetForeGroundWindow(handle)
             Catch ex As Exception
                 DP.dpEx(ex, "Failed to activate Photoshop", False)

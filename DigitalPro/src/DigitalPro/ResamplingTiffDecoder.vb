@@ -12,7 +12,7 @@ Namespace DigitalPro
         Friend Overloads Function ReadScaledConvert(ByVal stream As System.IO.Stream, ByVal frameIndex As Integer, ByVal scaleFactor As Double, ByVal progress As Atalasoft.Imaging.ProgressEventHandler) As Atalasoft.Imaging.AtalaImage
             ' Static, so the profile is fetched on the first call and reused for every later call
             ' on this decoder.
-            Static csdCG4 As ColorProfile = DigitalPro.dpWorkspace.AdobeRGB
+            Static adobeRGBProfile As ColorProfile = DigitalPro.dpWorkspace.AdobeRGB
             Try
                 Dim imgResampled As AtalaImage = MyBase.ReadScaled(stream, frameIndex, scaleFactor, progress)
                 If imgResampled Is Nothing Then
@@ -23,7 +23,7 @@ Namespace DigitalPro
                         Return imgResampled
                     Case Else
                         'Convert to 24-bit to best preserve the data
-                        Dim ccpf As New ChangePixelFormatCommand(PixelFormat.Pixel24bppBgr, csdCG4)
+                        Dim ccpf As New ChangePixelFormatCommand(PixelFormat.Pixel24bppBgr, adobeRGBProfile)
                         Dim irPixelFormat As ImageResults = ccpf.Apply(imgResampled)
                         ' When the command hands back the source image itself, it must not be
                         ' disposed, because it is the result.

@@ -37,8 +37,7 @@ Module cardCode
                         "Your card is Volume: " & d.VolumeName & " and holds " & Format(mb, "##,###") & " MBytes" & _
                                       " of which " & Format(nj, "##,###") & " MBytes is available. Your card is possibly empty, do you wish to format it?", "Format Card?", _
                                       MessageBoxButtons.YesNo)
-                        ' 6 is the value of DialogResult.Yes.
-                        If nj = 6 Then
+                        If nj = DialogResult.Yes Then
                             FormatDrive = True
                             ' SHFormatDrive takes a zero-based drive index, so A is 0 and E is 4.
                             Dim iTag As Integer = Asc(d.DriveLetter) - Asc("A")
@@ -48,7 +47,7 @@ Module cardCode
                             ' A second confirmation is required before anything is erased.
                             nj = DevExpress.XtraEditors.XtraMessageBox.Show("Last chance! Are you sure you wish to format the card? Prexisting content will be lost.", "VERY LAST CHANCE TO NOT FORMAT!", _
             MessageBoxButtons.YesNo)
-                            If nj = 6 Then
+                            If nj = DialogResult.Yes Then
                                 Dim handle As IntPtr = fParent.Handle
                                 nj = SHFormatDrive(handle.ToInt32, iTag, iAutoform, iadProp)
                             End If

@@ -245,7 +245,7 @@ Partial Friend Class frmFileDialog
     Private Sub OKButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles OKButton.Click
         Dim bReplace As Boolean
         Dim bCancel As Boolean
-        Dim twain As Integer
+        Dim iAnswer As Integer
         Dim lCount As Integer
         Dim lOpDone As Integer
         Dim lDeleted As Integer
@@ -305,8 +305,8 @@ Partial Friend Class frmFileDialog
         If Not Directory.Exists(twDestFolder) Then GoTo NoFolder
         GoTo DoneCreate
 NoFolder:
-        twain = XtraMessageBox.Show("The folder you specified: " & twDestFolder & " Does not exist.  Do you want to create it?", "Create Folder", MessageBoxButtons.YesNo)
-        If twain = DialogResult.Yes Then
+        iAnswer = XtraMessageBox.Show("The folder you specified: " & twDestFolder & " Does not exist.  Do you want to create it?", "Create Folder", MessageBoxButtons.YesNo)
+        If iAnswer = DialogResult.Yes Then
             DP.dpMkDir(twDestFolder)
             GoTo DoneCreate
         End If
@@ -335,11 +335,11 @@ DoneCreate:
                 sAreYouSure = sAreYouSure & " + " & lCopies.ToString & " additional images "
             End If
             If bCopy Then
-                twain = XtraMessageBox.Show("About to copy: " & sAreYouSure & " to the folder: " & twDestFolder & " Is that okay? ", "Copy?", MessageBoxButtons.YesNo)
+                iAnswer = XtraMessageBox.Show("About to copy: " & sAreYouSure & " to the folder: " & twDestFolder & " Is that okay? ", "Copy?", MessageBoxButtons.YesNo)
             Else
-                twain = XtraMessageBox.Show("About to move: " & sAreYouSure & " to the folder: " & twDestFolder & " Is that okay? ", "Move?", MessageBoxButtons.YesNo)
+                iAnswer = XtraMessageBox.Show("About to move: " & sAreYouSure & " to the folder: " & twDestFolder & " Is that okay? ", "Move?", MessageBoxButtons.YesNo)
             End If
-            If twain <> DialogResult.Yes Then
+            If iAnswer <> DialogResult.Yes Then
                 Me.Cursor = System.Windows.Forms.Cursors.Default
                 Exit Sub
             End If
@@ -419,9 +419,9 @@ DoneCreate:
                         Dim sName As String
                         sName = DP.dpMakeName(twDestFolder, sDestFile)
                         If Not bReplace Then
-                            twain = XtraMessageBox.Show("Destination filename " & sDestFile & " already exists. Do you want " & Diagnostics.FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location).ProductName & " to file your image as " & sName & " and rename any other conflicting files?", "Rename?", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button3)
+                            iAnswer = XtraMessageBox.Show("Destination filename " & sDestFile & " already exists. Do you want " & Diagnostics.FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location).ProductName & " to file your image as " & sName & " and rename any other conflicting files?", "Rename?", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button3)
                             'Existing File
-                            Select Case twain
+                            Select Case iAnswer
                                 Case DialogResult.Yes
                                     bReplace = True
                                 Case DialogResult.No

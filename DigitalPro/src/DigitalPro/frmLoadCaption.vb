@@ -85,15 +85,14 @@ Partial Friend Class frmLoadCaption
         If ctlIPTCEdit.GetImageInfo(False) = True Then   'load the info from the control into
             'local structure
             If bForce = False Then 'check if edit came from user action
-                ' A nonzero "auto_apply_iptc" setting skips the prompt; 6 is the value of
-                ' MsgBoxResult.Yes, so the write goes ahead as if Yes were clicked.
+                ' A nonzero "auto_apply_iptc" setting skips the prompt and goes ahead as if Yes were clicked.
                 If Val(GetSetting(DP.SPLicense.RegName, "Settings", "auto_apply_iptc", "0")) Then
-                    iResponse = 6
+                    iResponse = MsgBoxResult.Yes
                 Else
                     iResponse = DevExpress.XtraEditors.XtraMessageBox.Show("About to update the IPTC captioning information for " & Str(imgBatchCollection.Count) & " files. Do you wish to proceed?", "", MessageBoxButtons.YesNo)
                 End If
             Else
-                iResponse = 6
+                iResponse = MsgBoxResult.Yes
             End If
             If iResponse = MsgBoxResult.Yes Then
 

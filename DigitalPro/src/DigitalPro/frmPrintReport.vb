@@ -16,10 +16,10 @@ Partial Friend Class frmPrintReport
     ''' adds no criterion.
     ''' </summary>
     Private Sub SetDateRange()
-        Dim langrng As DevExpress.Data.Filtering.GroupOperator
+        Dim dateRange As DevExpress.Data.Filtering.GroupOperator
         Dim DateCriteria1 As DevExpress.Data.Filtering.BinaryOperator = Nothing
         Dim DateCriteria2 As DevExpress.Data.Filtering.BinaryOperator = Nothing
-        Dim WeiterOps As DevExpress.Data.Filtering.BinaryOperator()
+        Dim dateOps As DevExpress.Data.Filtering.BinaryOperator()
 
         If Me.chkCalendarFrom.Checked Then
             DateCriteria1 = New DevExpress.Data.Filtering.BinaryOperator("CaptureDate", Me.ctlCalendarFrom.Value, DevExpress.Data.Filtering.BinaryOperatorType.Greater)
@@ -30,7 +30,7 @@ Partial Friend Class frmPrintReport
         End If
 
         ' With neither box checked, the array stays Nothing.
-        WeiterOps = Nothing
+        dateOps = Nothing
         Dim opscnt As Integer = 0
 
         ' From is stored before To, so with both checked opscnt runs 1 then 2 and they fill
@@ -38,19 +38,19 @@ Partial Friend Class frmPrintReport
         If Not (DateCriteria1 Is Nothing) Then
             opscnt += 1
 
-            ReDim Preserve WeiterOps(opscnt)
-            WeiterOps(opscnt - 1) = DateCriteria1
+            ReDim Preserve dateOps(opscnt)
+            dateOps(opscnt - 1) = DateCriteria1
 
         End If
 
         If Not (DateCriteria2 Is Nothing) Then
             opscnt += 1
 
-            ReDim Preserve WeiterOps(opscnt)
-            WeiterOps(opscnt - 1) = DateCriteria2
+            ReDim Preserve dateOps(opscnt)
+            dateOps(opscnt - 1) = DateCriteria2
 
         End If
-        langrng = New DevExpress.Data.Filtering.GroupOperator(DevExpress.Data.Filtering.GroupOperatorType.And, WeiterOps)
+        dateRange = New DevExpress.Data.Filtering.GroupOperator(DevExpress.Data.Filtering.GroupOperatorType.And, dateOps)
 
 
     End Sub

@@ -357,7 +357,6 @@ Partial Friend Class LightTable
         Dim bHasExifData As Boolean
         Dim imType As dpImaging.imageFileType
         Dim cDisplayInfo As dpImaging.DisplayInfo
-        Dim thinDot As String
 
         Try
             dpLog("--------Before SaveChanges in Selection Changed", "", False)
@@ -401,8 +400,6 @@ Partial Friend Class LightTable
                         Try
                             workingImage = frmMain.pubImages.ImgCollection.Item(DPKey(ImgList.GetCellUserData(pdLoadCell)))
                             If (workingImage Is Nothing = True) Then Exit Sub
-
-                            thinDot = workingImage.sFullPath
                         Catch ex As Exception
                             dpEx(ex, "Error displaying cell, please re-display folder.", True)
                         End Try

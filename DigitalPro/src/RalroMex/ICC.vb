@@ -650,7 +650,7 @@ Error_Handler:
         Return 0
     End Function
 
-    Dim ab As DisplayInfo
+    Dim appliedProfiles As DisplayInfo
 
     ' Purpose   : Set the color transform on the EXIF control from the selected profiles
     Public Function iccSetCorrectionTransform(ByRef ctlEXIF As DPEXIFLib.DPEXIFCtrl, ByRef useProfiles As DisplayInfo, ByRef eImageFileType As imageFileType) As Boolean
@@ -670,26 +670,26 @@ Error_Handler:
             ' return means the control accepted it.
             lRetVal = ctlEXIF.SetColorTransform(1, useProfiles.inputProfile, useProfiles.proofProfile, useProfiles.outputProfile)
             If lRetVal <> 0 Then
-                ' ab keeps the profiles of the last transform that was applied, and is emptied
+                ' appliedProfiles keeps the profiles of the last transform that was applied, and is emptied
                 ' whenever none is in force.
-                ab.inputProfile = useProfiles.inputProfile
-                ab.outputProfile = useProfiles.outputProfile
-                ab.proofProfile = useProfiles.proofProfile
+                appliedProfiles.inputProfile = useProfiles.inputProfile
+                appliedProfiles.outputProfile = useProfiles.outputProfile
+                appliedProfiles.proofProfile = useProfiles.proofProfile
 
                 Return True
             Else
-                ab.inputProfile = ""
-                ab.outputProfile = ""
-                ab.proofProfile = ""
+                appliedProfiles.inputProfile = ""
+                appliedProfiles.outputProfile = ""
+                appliedProfiles.proofProfile = ""
                 Return False
             End If
         Else
             ' A first argument of 0 clears any transform, so a later image is not drawn with
             ' profiles chosen for an earlier one.
             lRetVal = ctlEXIF.SetColorTransform(0, "", "", "")
-            ab.inputProfile = ""
-            ab.outputProfile = ""
-            ab.proofProfile = ""
+            appliedProfiles.inputProfile = ""
+            appliedProfiles.outputProfile = ""
+            appliedProfiles.proofProfile = ""
         End If
         Exit Function
 

@@ -213,26 +213,26 @@ Partial Friend Class frmFindImage
         If Not cImages Is Nothing AndAlso cImages.Count > 0 Then
             ' Each stage shows its own wait dialog and disposes it once the stage returns. The
             ' stages run in order: load images, build the document, show the preview.
-            Dim aa As DevExpress.Utils.WaitDialogForm = New WaitDialogForm("Loading " & cImages.Count.ToString & " images into your report.")
-            aa.AutoScale = True
-            aa.Show()
+            Dim waitLoad As DevExpress.Utils.WaitDialogForm = New WaitDialogForm("Loading " & cImages.Count.ToString & " images into your report.")
+            waitLoad.AutoScale = True
+            waitLoad.Show()
 
             rReport.init(cImages, sHead)
-            aa.Dispose()
+            waitLoad.Dispose()
 
-            Dim bb As DevExpress.Utils.WaitDialogForm = New WaitDialogForm("Creating Report document...")
-            bb.AutoScale = True
-            bb.Show()
+            Dim waitCreate As DevExpress.Utils.WaitDialogForm = New WaitDialogForm("Creating Report document...")
+            waitCreate.AutoScale = True
+            waitCreate.Show()
 
             rReport.CreateDocument()
-            bb.Dispose()
+            waitCreate.Dispose()
 
-            Dim cc As DevExpress.Utils.WaitDialogForm = New WaitDialogForm("Generating Report preview...")
-            cc.AutoScale = True
-            cc.Show()
+            Dim waitPreview As DevExpress.Utils.WaitDialogForm = New WaitDialogForm("Generating Report preview...")
+            waitPreview.AutoScale = True
+            waitPreview.Show()
 
             rReport.ShowPreview()
-            cc.Dispose()
+            waitPreview.Dispose()
         Else
             DevExpress.XtraEditors.XtraMessageBox.Show("No images to report on.")
         End If
@@ -454,14 +454,14 @@ Partial Friend Class frmFindImage
     End Sub
 
     Private Sub btnReportLoad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReportLoad.Click
-        Dim rswitch As New OpenFileDialog
-        Dim loadRet As Windows.Forms.DialogResult = rswitch.ShowDialog()
+        Dim dlgOpenReport As New OpenFileDialog
+        Dim loadRet As Windows.Forms.DialogResult = dlgOpenReport.ShowDialog()
         Select Case loadRet
             Case Windows.Forms.DialogResult.OK
                 ' ReportPath changes only when a file is chosen; a cancel leaves the previous
                 ' path.
-                ReportPath = rswitch.FileName
-                rswitch.Dispose()
+                ReportPath = dlgOpenReport.FileName
+                dlgOpenReport.Dispose()
             Case Else
 
         End Select

@@ -123,7 +123,7 @@ Friend Class LoadCard
                     Dim CurrLoadCardArg As String = ""
                     ' The drive argument is optional.
                     If args.Length > 1 AndAlso args(1) <> "" Then
-                        CurrLoadCardArg = CStr(args(1))
+                        CurrLoadCardArg = args(1)
                     End If
                     Dim TargetProc As Process
                     For Each TargetProc In PrevInstancesList

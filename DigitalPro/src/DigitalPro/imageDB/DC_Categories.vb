@@ -47,7 +47,7 @@ Namespace DigitalPro.imageDB
                     ' Strips the five-character "IPTC\" prefix, e.g. "IPTC\News\Sport" gives
                     ' "News\Sport". Reached only after IsIPTC, so the path is never shorter than
                     ' the prefix.
-                    Return FullPath.Substring(5)      ' 5 = Len(IPTC_CATEGORY_PREFIX)
+                    Return FullPath.Substring(Len(IPTC_CATEGORY_PREFIX))
                 Else
                     Return ""
                 End If
