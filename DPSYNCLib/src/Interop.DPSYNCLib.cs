@@ -163,7 +163,7 @@ namespace DPSYNCLib {
             // The connection point is located by the GUID of the event interface; only sinks for
             // that interface can be advised on it.
             this.m_ConnectionPointContainer.FindConnectionPoint(ref eventsGuid, out connectionPoint);
-            this.m_ConnectionPoint = ((System.Runtime.InteropServices.UCOMIConnectionPoint)(connectionPoint));
+            this.m_ConnectionPoint = connectionPoint;
             // The sink list is created together with the connection point, so the two are always
             // set up and torn down as a pair.
             m_aEventSinkHelpers = new System.Collections.ArrayList();
@@ -174,7 +174,7 @@ namespace DPSYNCLib {
                 // The provider instance itself is the lock, so add and remove never interleave on
                 // the connection point or the sink list.
                 System.Object syncRoot = this;
-                System.Threading.Monitor.Enter((object)(syncRoot));
+                System.Threading.Monitor.Enter(syncRoot);
                 try {
                     // The connection point is looked up lazily on the first subscription, and
                     // again after the last handler has been removed and it was released.
@@ -193,12 +193,12 @@ namespace DPSYNCLib {
                     m_aEventSinkHelpers.Add(sinkHelper);
                 }
                 finally {
-                    System.Threading.Monitor.Exit((object)(syncRoot));
+                    System.Threading.Monitor.Exit(syncRoot);
                 }
             }
             remove {
                 System.Object syncRoot = this;
-                System.Threading.Monitor.Enter((object)(syncRoot));
+                System.Threading.Monitor.Enter(syncRoot);
                 try {
                     int count = (m_aEventSinkHelpers == null) ? 0 : m_aEventSinkHelpers.Count;
                     int index = 0;
@@ -231,7 +231,7 @@ namespace DPSYNCLib {
                     }
                 }
                 finally {
-                    System.Threading.Monitor.Exit((object)(syncRoot));
+                    System.Threading.Monitor.Exit(syncRoot);
                 }
             }
         }

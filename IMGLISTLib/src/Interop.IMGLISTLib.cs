@@ -37,18 +37,18 @@ namespace IMGLISTLib
         //     This method implements the OnCellGlyphHit event for event interface DImgListEvents.
         //
         // Parameters:
-        //   Row:
+        //   cell:
         //
-        //   Col:
+        //   position:
         //
-        //   Cancel:
-        public void CellGlyphHit(short Row, short Col, int Cancel)
+        //   userData:
+        public void CellGlyphHit(short cell, short position, int userData)
         {
             // This is null unless the helper was created by add_CellGlyphHit, so on every other
             // helper the event is dropped here.
             if (m_CellGlyphHitDelegate != null)
             {
-                ((m_CellGlyphHitDelegate))(Row, Col, Cancel);
+                ((m_CellGlyphHitDelegate))(cell, position, userData);
             }
         }
 
@@ -58,14 +58,14 @@ namespace IMGLISTLib
         //     DImgListEvents.
         //
         // Parameters:
-        //   IFrameType:
-        public void CellLocalDropTarget(short IFrameType)
+        //   cell:
+        public void CellLocalDropTarget(short cell)
         {
             // This is set only on helpers created by add_CellLocalDropTarget. The control's call
             // is forwarded on that helper and ignored on all others.
             if (m_CellLocalDropTargetDelegate != null)
             {
-                ((m_CellLocalDropTargetDelegate))(IFrameType);
+                ((m_CellLocalDropTargetDelegate))(cell);
             }
         }
 
@@ -73,16 +73,16 @@ namespace IMGLISTLib
         //     This method implements the OnCellLMouseDown event for event interface DImgListEvents.
         //
         // Parameters:
-        //   Row:
+        //   cell:
         //
-        //   Col:
-        public void CellLMouseDown(short Row, short Col)
+        //   flags:
+        public void CellLMouseDown(short cell, short flags)
         {
-            // This is non-null only for a helper made by add_CellLMouseDown. Row and Col are
+            // This is non-null only for a helper made by add_CellLMouseDown. The cell and flags are
             // passed through unchanged.
             if (m_CellLMouseDownDelegate != null)
             {
-                ((m_CellLMouseDownDelegate))(Row, Col);
+                ((m_CellLMouseDownDelegate))(cell, flags);
             }
         }
 
@@ -91,16 +91,16 @@ namespace IMGLISTLib
         //     This method implements the OnDragFile event for event interface DImgListEvents.
         //
         // Parameters:
-        //   Filename:
+        //   srcPath:
         //
-        //   FileFrame:
-        public void DragFile(string Filename, short FileFrame)
+        //   mode:
+        public void DragFile(string srcPath, short mode)
         {
-            // This is set only by add_DragFile. Filename is handed on exactly as received from the
+            // This is set only by add_DragFile. srcPath is handed on exactly as received from the
             // control, including a null string.
             if (m_DragFileDelegate != null)
             {
-                ((m_DragFileDelegate))(Filename, FileFrame);
+                ((m_DragFileDelegate))(srcPath, mode);
             }
         }
 
@@ -109,14 +109,14 @@ namespace IMGLISTLib
         //     This method implements the OnScrollTrack event for event interface DImgListEvents.
         //
         // Parameters:
-        //   iTrackPosition:
-        public void ScrollTrack(short iTrackPosition)
+        //   cell:
+        public void ScrollTrack(short cell)
         {
             // This is set only by add_ScrollTrack. The track position is passed through without
             // range checks.
             if (m_ScrollTrackDelegate != null)
             {
-                ((m_ScrollTrackDelegate))(iTrackPosition);
+                ((m_ScrollTrackDelegate))(cell);
             }
         }
 
@@ -124,17 +124,17 @@ namespace IMGLISTLib
         //     This method implements the OnDropFile event for event interface DImgListEvents.
         //
         // Parameters:
-        //   Index:
+        //   cell:
         //
-        //   Filename:
+        //   filename:
         //
-        //   FileFrame:
-        public void DropFile(short Index, string Filename, short FileFrame)
+        //   mode:
+        public void DropFile(short cell, string filename, short mode)
         {
             // This is set only by add_DropFile. All three arguments reach the handler unchanged.
             if (m_DropFileDelegate != null)
             {
-                ((m_DropFileDelegate))(Index, Filename, FileFrame);
+                ((m_DropFileDelegate))(cell, filename, mode);
             }
         }
 
@@ -143,14 +143,14 @@ namespace IMGLISTLib
         //     DImgListEvents.
         //
         // Parameters:
-        //   iIndex:
-        public void CellFilenameRequest(short iIndex)
+        //   cell:
+        public void CellFilenameRequest(short cell)
         {
             // This is set only by add_CellFilenameRequest. Other helpers receive the same call and
             // do nothing.
             if (m_CellFilenameRequestDelegate != null)
             {
-                ((m_CellFilenameRequestDelegate))(iIndex);
+                ((m_CellFilenameRequestDelegate))(cell);
             }
         }
 
@@ -158,15 +158,15 @@ namespace IMGLISTLib
         //     This method implements the OnCellRMouseUp event for event interface DImgListEvents.
         //
         // Parameters:
-        //   Row:
+        //   cell:
         //
-        //   Col:
-        public void CellRMouseUp(short Row, short Col)
+        //   flags:
+        public void CellRMouseUp(short cell, short flags)
         {
             // This is set only by add_CellRMouseUp.
             if (m_CellRMouseUpDelegate != null)
             {
-                ((m_CellRMouseUpDelegate))(Row, Col);
+                ((m_CellRMouseUpDelegate))(cell, flags);
             }
         }
 
@@ -174,15 +174,15 @@ namespace IMGLISTLib
         //     This method implements the OnCellLMouseUp event for event interface DImgListEvents.
         //
         // Parameters:
-        //   Row:
+        //   cell:
         //
-        //   Col:
-        public void CellLMouseUp(short Row, short Col)
+        //   flags:
+        public void CellLMouseUp(short cell, short flags)
         {
             // This is set only by add_CellLMouseUp.
             if (m_CellLMouseUpDelegate != null)
             {
-                ((m_CellLMouseUpDelegate))(Row, Col);
+                ((m_CellLMouseUpDelegate))(cell, flags);
             }
         }
 
@@ -190,15 +190,15 @@ namespace IMGLISTLib
         //     This method implements the OnCellLMouseDblClk event for event interface DImgListEvents.
         //
         // Parameters:
-        //   iRow:
+        //   cell:
         //
-        //   iCol:
-        public void CellLMouseDblClk(short iRow, short iCol)
+        //   flags:
+        public void CellLMouseDblClk(short cell, short flags)
         {
             // This is set only by add_CellLMouseDblClk.
             if (m_CellLMouseDblClkDelegate != null)
             {
-                ((m_CellLMouseDblClkDelegate))(iRow, iCol);
+                ((m_CellLMouseDblClkDelegate))(cell, flags);
             }
         }
 
@@ -220,13 +220,13 @@ namespace IMGLISTLib
         //     This method implements the OnCellRequest event for event interface DImgListEvents.
         //
         // Parameters:
-        //   iIndex:
-        public void CellRequest(short iIndex)
+        //   cell:
+        public void CellRequest(short cell)
         {
             // This is set only by add_CellRequest.
             if (m_CellRequestDelegate != null)
             {
-                ((m_CellRequestDelegate))(iIndex);
+                ((m_CellRequestDelegate))(cell);
             }
         }
 
@@ -291,10 +291,10 @@ namespace IMGLISTLib
         //     Initializes the connection point and the event sink helpers.
         private void Init()
         {
-            UCOMIConnectionPoint tmp = null;
+            UCOMIConnectionPoint connectionPoint = null;
             // The GUID built from these bytes must equal the interface ID of the event source the
             // control exposes, because FindConnectionPoint looks the connection point up by it.
-            System.Guid tmp2 = new System.Guid(new byte[]
+            System.Guid eventsGuid = new System.Guid(new byte[]
 			{
 				136, 5, 211, 118, 239, 100, 213, 17, 168, 86, 
 				0, 16, 181, 0, 113, 125
@@ -302,8 +302,8 @@ namespace IMGLISTLib
             // If the container has no connection point for that ID, this throws a COM exception.
             // In that case neither field below is set, and the calling add method's finally block
             // still releases the lock.
-            m_ConnectionPointContainer.FindConnectionPoint(ref tmp2, out tmp);
-            m_ConnectionPoint = (UCOMIConnectionPoint)tmp;
+            m_ConnectionPointContainer.FindConnectionPoint(ref eventsGuid, out connectionPoint);
+            m_ConnectionPoint = connectionPoint;
             // Init creates a fresh list every time it runs, so nothing from before a full release
             // is carried over.
             m_aEventSinkHelpers = new ArrayList();
