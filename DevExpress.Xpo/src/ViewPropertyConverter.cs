@@ -98,16 +98,16 @@ namespace DevExpress.Xpo {
 		public ViewPropertiesCollection(XPView owner) {
 			this.owner = owner;
 		}
-		public void Add(ViewProperty sortProperty) {
-			List.Add(sortProperty);
+		public void Add(ViewProperty viewProperty) {
+			List.Add(viewProperty);
 		}
-		public void AddRange(ViewProperty[] sortProperties) {
-			foreach(ViewProperty sortProperty in sortProperties)
-				Add(sortProperty);
+		public void AddRange(ViewProperty[] viewProperties) {
+			foreach(ViewProperty viewProperty in viewProperties)
+				Add(viewProperty);
 		}
-		public void Add(ViewPropertiesCollection sortProperties) {
-			foreach(ViewProperty sortProperty in sortProperties)
-				Add(sortProperty);
+		public void Add(ViewPropertiesCollection viewProperties) {
+			foreach(ViewProperty viewProperty in viewProperties)
+				Add(viewProperty);
 		}
 		/// <summary>
 		/// Inserting attaches this collection's owner so later edits to the item reset that view.
@@ -132,9 +132,9 @@ namespace DevExpress.Xpo {
 		/// </summary>
 		public ViewProperty this[CriteriaOperator expression] {
 			get {
-				foreach(ViewProperty sortProperty in this) 
-					if(Object.Equals(expression, sortProperty.Property))
-						return sortProperty;
+				foreach(ViewProperty viewProperty in this) 
+					if(Object.Equals(expression, viewProperty.Property))
+						return viewProperty;
 			return null;
 			}
 		}

@@ -69,22 +69,22 @@ namespace DevExpress.Xpo.Helpers {
 		public void ClearReferencedObjects() {
 			if(_ReferencedObjects == null) return;
 			// backup
-			IEnumerable enum1 = _ReferencedObjects;
+			IEnumerable referencedObjects = _ReferencedObjects;
 			// The list is detached first; each former target then drops this record from its
 			// referred-by list, keeping both sides in step.
 			_ReferencedObjects = null;
-			foreach(PurgerObjectRecord r in enum1) {
+			foreach(PurgerObjectRecord r in referencedObjects) {
 				r.ReferredByObjects.Remove(this);
 			}
 		}
 		public void ClearReferredByObjects() {
 			if(_ReferredByObjects == null) return;
 			// backup
-			IEnumerable enum1 = _ReferredByObjects;
+			IEnumerable referredByObjects = _ReferredByObjects;
 			// Mirror of ClearReferencedObjects: each referrer drops this record from its
 			// referenced list.
 			_ReferredByObjects = null;
-			foreach(PurgerObjectRecord r in enum1) {
+			foreach(PurgerObjectRecord r in referredByObjects) {
 				r.ReferencedObjects.Remove(this);
 			}
 		}

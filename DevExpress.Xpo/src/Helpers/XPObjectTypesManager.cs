@@ -38,8 +38,7 @@ namespace DevExpress.Xpo.Helpers {
 					XPObjectType baseType = new XPObjectType(managedSession, typeInfo.AssemblyName, typeInfo.FullName);
 					loadedTypes[baseType.TypeClassInfo] = baseType;
 					try {
-						ICollection loadedLoadedTypes = managedSession.GetObjects(typeInfo, null, null, 0, null, false);
-						FillLoadedTypes(loadedLoadedTypes);
+						FillLoadedTypes(managedSession.GetObjects(typeInfo, null, null, 0, null, false));
 					} catch (SchemaCorrectionNeededException) {
 					}
 					typesLoaded = true;
@@ -53,19 +52,19 @@ namespace DevExpress.Xpo.Helpers {
 		/// pass that registers nothing, so records that never become valid are left out.
 		/// </summary>
 		void FillLoadedTypes(ICollection objectTypesList) {
-			ArrayList decoded = new ArrayList(objectTypesList);
+			ArrayList pending = new ArrayList(objectTypesList);
 			ArrayList touched = new ArrayList(objectTypesList.Count);
 			while (true) {
 				bool haveDecoded = false;
-				for (int i = decoded.Count - 1; i >= 0; i--) {
-					XPObjectType decodedType = (XPObjectType)decoded[i];
+				for (int i = pending.Count - 1; i >= 0; i--) {
+					XPObjectType decodedType = (XPObjectType)pending[i];
 					if (!decodedType.IsValidType) {
 						continue;
 					}
 					loadedTypes[decodedType.TypeClassInfo] = decodedType;
 					loadedTypesId[decodedType.Oid] = decodedType;
 					touched.Add(decodedType.TypeClassInfo);
-					decoded.RemoveAt(i);
+					pending.RemoveAt(i);
 					haveDecoded = true;
 				}
 				if (!haveDecoded) {

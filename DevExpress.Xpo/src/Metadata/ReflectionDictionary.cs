@@ -68,17 +68,17 @@ namespace DevExpress.Xpo.Metadata {
 		/// </summary>
 		public override XPClassInfo QueryClassInfo(Type classType) {
 			if(classType == null) return null;
-			object type = classesByType[classType];
-			if(type != null) return type as XPClassInfo;
+			object cached = classesByType[classType];
+			if(cached != null) return cached as XPClassInfo;
 			lock(this) {
-				type = classesByType[classType];
-				if(type != null) return type as XPClassInfo;
+				cached = classesByType[classType];
+				if(cached != null) return cached as XPClassInfo;
 				string classFullTypeName = GetFullName(classType);
 				if(classFullTypeName != null) {
-					object realType = classesByName[classFullTypeName];
+					object registered = classesByName[classFullTypeName];
 					// A different type with the same full name is already registered, so
 					// name-based lookups would become ambiguous.
-					if(realType != null && realType != NoTypeFound) {
+					if(registered != null && registered != NoTypeFound) {
 						throw new InvalidOperationException(Res.GetString("Metadata_SeveralClassesWithSameName", classType.Assembly.FullName, classType.FullName));
 					}
 				}
@@ -96,11 +96,11 @@ namespace DevExpress.Xpo.Metadata {
 		}
 		public override XPClassInfo QueryClassInfo(string assemblyName, string className) {
 			if(className == null) return null;
-			object type = classesByName[className];
-			if(type != null) return type as XPClassInfo;
+			object cached = classesByName[className];
+			if(cached != null) return cached as XPClassInfo;
 			lock(this) {
-				type = classesByName[className];
-				if(type != null) return type as XPClassInfo;
+				cached = classesByName[className];
+				if(cached != null) return cached as XPClassInfo;
 				XPClassInfo cls = ResolveClassInfoByName(assemblyName, className);
 				if(cls == null) {
 					// Add throws if another thread stored the name in between, but the lock and
@@ -117,7 +117,7 @@ namespace DevExpress.Xpo.Metadata {
 	}
 	public class DesignTimeReflection : ReflectionDictionary {
 		IDesignerHost host;
-		Hashtable list = new Hashtable();
+		Hashtable visitedAssemblies = new Hashtable();
 		public DesignTimeReflection(IServiceProvider provider) {
 			this.host = (IDesignerHost)provider.GetService(typeof(IDesignerHost));
 		}
@@ -134,8 +134,8 @@ namespace DevExpress.Xpo.Metadata {
 		bool Init(Assembly assembly) {
 			// Assemblies already visited return their cached result; the false stored before
 			// recursing stops reference cycles from looping.
-			if(list.Contains(assembly)) return (bool)list[assembly];
-			list.Add(assembly, false);
+			if(visitedAssemblies.Contains(assembly)) return (bool)visitedAssemblies[assembly];
+			visitedAssemblies.Add(assembly, false);
 			bool result = false;
 			string xpoAsmName = typeof(IXPSimpleObject).Assembly.GetName().Name;
 			// An assembly counts as relevant if it is the XPO assembly itself or references it,
@@ -156,7 +156,7 @@ namespace DevExpress.Xpo.Metadata {
 					}
 				}
 			}
-			list[assembly] = result;
+			visitedAssemblies[assembly] = result;
 			return result;
 		}
 		public override ICollection Classes {
@@ -186,10 +186,10 @@ namespace DevExpress.Xpo.Metadata {
 					}
 					inited = true;
 					// Scanning starts from the root component's assembly and follows its
-					// references; list is cleared afterwards so the next scan sees fresh
+					// references; visitedAssemblies is cleared afterwards so the next scan sees fresh
 					// assemblies.
 					Init(host.GetType(host.RootComponentClassName).Assembly);
-					list.Clear();
+					visitedAssemblies.Clear();
 					return;
 				}
 				// Without a root component, rescan only the assemblies of classes already known.
@@ -202,7 +202,7 @@ namespace DevExpress.Xpo.Metadata {
 					foreach (Assembly asm in assemblies.Keys) {
 						Init(asm.GetName());
 					}
-					list.Clear();
+					visitedAssemblies.Clear();
 				}
 			}
 		}

@@ -24,8 +24,7 @@ namespace DevExpress.Xpo.Metadata {
 			if(typeAttr == null) {
 				return null;
 			}
-			XPClassInfo refInfo = ownerInfo.Dictionary.QueryClassInfo(XPDataObjectClassInfo.DataObjectsAssembly, typeAttr.Value);
-			return refInfo;
+			return ownerInfo.Dictionary.QueryClassInfo(XPDataObjectClassInfo.DataObjectsAssembly, typeAttr.Value);
 		}
 		/// <summary>
 		/// Reference types win over CLR types; when the name is neither, Type.GetType returns null
@@ -40,8 +39,7 @@ namespace DevExpress.Xpo.Metadata {
 			if(typeAttr == null) {
 				return null;
 			}
-			Type ret = Type.GetType(typeAttr.Value);
-			return ret;
+			return Type.GetType(typeAttr.Value);
 		}
 		public XPDataObjectMemberInfo(XPClassInfo owner, XmlNode node)
 			: this(owner, ExtractPropertyName(node), ExtractPropertyType(owner, node), ExtractReferenceType(owner, node)) {

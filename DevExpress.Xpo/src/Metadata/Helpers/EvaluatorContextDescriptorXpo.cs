@@ -80,8 +80,7 @@ namespace DevExpress.Xpo.Metadata.Helpers {
 					return null;
 				}
 				EvaluatorContextDescriptor descr = collection.GetObjectClassInfo().GetEvaluatorContextDescriptor();
-				CollectionContexts cc = new CollectionContexts(descr, collection);
-				return cc;
+				return new CollectionContexts(descr, collection);
 			}
 		}
 	}

@@ -10,9 +10,9 @@ namespace DevExpress.Xpo.Metadata.Helpers {
             Assembly assembly = null;
             // The trailing comma makes the match cover the whole simple name, so "System" never
             // matches an assembly named "System.Xml".
-            string msCorLibPart = assemblyName + ",";
+            string assemblyPrefix = assemblyName + ",";
             foreach (Assembly ass in AppDomain.CurrentDomain.GetAssemblies()) {
-                if (ass.FullName.StartsWith(msCorLibPart)) {
+                if (ass.FullName.StartsWith(assemblyPrefix)) {
                     assembly = ass;
                     break;
                 }
