@@ -169,8 +169,7 @@ namespace Atalasoft.Imaging.Codec
                 ms.Position = 0;
                 using (var bmp = new Bitmap(ms))
                 {
-                    var img = AtalaImage.FromBitmap(bmp);
-                    return img;
+                    return AtalaImage.FromBitmap(bmp);
                 }
             }
         }

@@ -57,12 +57,12 @@ namespace Atalasoft.Imaging.Codec.Tiff
 
         public static int TypeSize(TiffTagDataType t)
         {
-            switch ((int)t)
+            switch (t)
             {
-                case 1: case 2: case 6: case 7: return 1;
-                case 3: case 8: return 2;
-                case 4: case 9: case 11: case 13: return 4;
-                case 5: case 10: case 12: return 8;
+                case TiffTagDataType.Byte: case TiffTagDataType.Ascii: case TiffTagDataType.SByte: case TiffTagDataType.Undefined: return 1;
+                case TiffTagDataType.Short: case TiffTagDataType.SShort: return 2;
+                case TiffTagDataType.Long: case TiffTagDataType.SLong: case TiffTagDataType.Float: case TiffTagDataType.Ifd: return 4;
+                case TiffTagDataType.Rational: case TiffTagDataType.SRational: case TiffTagDataType.Double: return 8;
                 default: return 1;
             }
         }
@@ -114,12 +114,12 @@ namespace Atalasoft.Imaging.Codec.Tiff
             for (int i = 0; i < e.Count; i++)
             {
                 int p = e.ValueOffset + i * sz;
-                switch ((int)e.Type)
+                switch (e.Type)
                 {
-                    case 3: r[i] = U16(p); break;
-                    case 8: r[i] = (short)U16(p); break;
-                    case 4: case 13: r[i] = U32(p); break;
-                    case 9: r[i] = (int)U32(p); break;
+                    case TiffTagDataType.Short: r[i] = U16(p); break;
+                    case TiffTagDataType.SShort: r[i] = (short)U16(p); break;
+                    case TiffTagDataType.Long: case TiffTagDataType.Ifd: r[i] = U32(p); break;
+                    case TiffTagDataType.SLong: r[i] = (int)U32(p); break;
                     default: r[i] = Data[p]; break;
                 }
             }
@@ -137,26 +137,26 @@ namespace Atalasoft.Imaging.Codec.Tiff
         public object Value(RawEntry e)
         {
             int sz = TypeSize(e.Type), n = e.Count;
-            switch ((int)e.Type)
+            switch (e.Type)
             {
-                case 2:
+                case TiffTagDataType.Ascii:
                     {
                         int len = e.Bytes.Length;
                         while (len > 0 && e.Bytes[len - 1] == 0) len--;
                         return Encoding.GetEncoding(28591).GetString(e.Bytes, 0, len);
                     }
-                case 1: case 7: case 6:
+                case TiffTagDataType.Byte: case TiffTagDataType.Undefined: case TiffTagDataType.SByte:
                     if (n == 1 && e.Type != TiffTagDataType.Undefined) return e.Type == TiffTagDataType.SByte ? (object)(sbyte)e.Bytes[0] : e.Bytes[0];
                     return (byte[])e.Bytes.Clone();
-                case 3:
+                case TiffTagDataType.Short:
                     { var a = new ushort[n]; for (int i = 0; i < n; i++) a[i] = (ushort)U16(e.ValueOffset + 2 * i); return n == 1 ? (object)a[0] : a; }
-                case 8:
+                case TiffTagDataType.SShort:
                     { var a = new short[n]; for (int i = 0; i < n; i++) a[i] = (short)U16(e.ValueOffset + 2 * i); return n == 1 ? (object)a[0] : a; }
-                case 4: case 13:
+                case TiffTagDataType.Long: case TiffTagDataType.Ifd:
                     { var a = new uint[n]; for (int i = 0; i < n; i++) a[i] = U32(e.ValueOffset + 4 * i); return n == 1 ? (object)a[0] : a; }
-                case 9:
+                case TiffTagDataType.SLong:
                     { var a = new int[n]; for (int i = 0; i < n; i++) a[i] = (int)U32(e.ValueOffset + 4 * i); return n == 1 ? (object)a[0] : a; }
-                case 5: case 10:
+                case TiffTagDataType.Rational: case TiffTagDataType.SRational:
                     {
                         var a = new Rational[n];
                         for (int i = 0; i < n; i++)
@@ -166,13 +166,13 @@ namespace Atalasoft.Imaging.Codec.Tiff
                         }
                         return n == 1 ? (object)a[0] : a;
                     }
-                case 11:
+                case TiffTagDataType.Float:
                     {
                         var a = new float[n];
                         for (int i = 0; i < n; i++) { var b = BitConverter.GetBytes(U32(e.ValueOffset + 4 * i)); a[i] = BitConverter.ToSingle(b, 0); }
                         return n == 1 ? (object)a[0] : a;
                     }
-                case 12:
+                case TiffTagDataType.Double:
                     {
                         var a = new double[n];
                         for (int i = 0; i < n; i++)
@@ -260,18 +260,18 @@ namespace Atalasoft.Imaging.Codec.Tiff
                 foreach (var o in arr)
                 {
                     count++;
-                    switch ((int)type)
+                    switch (type)
                     {
-                        case 1: case 6: case 7: ms.WriteByte(System.Convert.ToByte(o)); break;
-                        case 3: case 8: w16(System.Convert.ToInt64(o)); break;
-                        case 4: case 9: case 13: w32(System.Convert.ToInt64(o)); break;
-                        case 5: case 10:
+                        case TiffTagDataType.Byte: case TiffTagDataType.SByte: case TiffTagDataType.Undefined: ms.WriteByte(System.Convert.ToByte(o)); break;
+                        case TiffTagDataType.Short: case TiffTagDataType.SShort: w16(System.Convert.ToInt64(o)); break;
+                        case TiffTagDataType.Long: case TiffTagDataType.SLong: case TiffTagDataType.Ifd: w32(System.Convert.ToInt64(o)); break;
+                        case TiffTagDataType.Rational: case TiffTagDataType.SRational:
                             {
                                 Rational r = o is Rational ? (Rational)o : Rational.FromDouble(System.Convert.ToDouble(o));
                                 w32(r.Numerator); w32(r.Denominator); break;
                             }
-                        case 11: ms.Write(BitConverter.GetBytes(System.Convert.ToSingle(o)), 0, 4); break;
-                        case 12: ms.Write(BitConverter.GetBytes(System.Convert.ToDouble(o)), 0, 8); break;
+                        case TiffTagDataType.Float: ms.Write(BitConverter.GetBytes(System.Convert.ToSingle(o)), 0, 4); break;
+                        case TiffTagDataType.Double: ms.Write(BitConverter.GetBytes(System.Convert.ToDouble(o)), 0, 8); break;
                         default: w32(System.Convert.ToInt64(o)); type = TiffTagDataType.Long; break;
                     }
                 }

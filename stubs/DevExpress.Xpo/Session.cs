@@ -519,8 +519,7 @@ namespace DevExpress.Xpo {
 			Type t = m.MemberType;
 			if(m.ReferenceType != null) t = m.ReferenceType.KeyProperty.MemberType;
 			if(m is ObjectTypeField) t = typeof(int);
-			DBColumn c = new DBColumn(m.MappingField, m.IsKey, null, m.MappingFieldSize, DBColumn.GetColumnType(t));
-			return c;
+			return new DBColumn(m.MappingField, m.IsKey, null, m.MappingFieldSize, DBColumn.GetColumnType(t));
 		}
 	}
 }
