@@ -184,7 +184,8 @@ namespace DevExpress.Xpo.Helpers {
 			base.Remove(theObject);
 
 			IntermediateObject io = GetIntermediateObject(theObject);
-			// The Hash key here is the intermediate object, not the referred object.
+			// Hash is keyed by referred object, so Hash.Remove(io) finds nothing: the link stays mapped until
+			// ClearChangesCache, and adding the object again before then reuses it.
 			if (added != null && added.IndexOf(io) >= 0) {
 				added.Remove(io);
 				Hash.Remove(io);
