@@ -192,10 +192,19 @@ Namespace DigitalPro
         Assert.Equal(1, New SqliteProbe().Count("select count(*) from Images i join Image_IPTC_Data p on i.IPTC = p.OID where i.FullPath = @p and p.City = @p1", a, "Nairobi" & sId))
     End Sub
 
+    ''' <summary>Ticks a node in the tree dialog that an Assign... button of the IPTC editor opens, and applies it.</summary>
+    Private Shared Sub AssignInEditor(ByVal btn As DevExpress.XtraEditors.SimpleButton, ByVal sKey As String)
+        Dim ft As frmTree = CType(OpenModal(Sub() btn.PerformClick(), Function(f) TypeOf f Is frmTree), frmTree)
+        Assert.NotNull(ft)
+        ClickCheck(ft.cTree, sKey)
+        TestApp.OnUI(Sub() BarItemOf(ft.cTree, "btnApply").PerformClick())
+        Assert.True(WaitFor(Function() Not TestApp.OnUI(Function() ft.Visible)))
+    End Sub
+
     ''' <summary>
     ''' The batch caption dialog (beyond the Pro gate of its menu item, opened as that item opens it):
-    ''' a field typed in its IPTC editor goes into each selected image and its catalog row, and a
-    ''' template saved from it holds the field.
+    ''' a field typed in its IPTC editor, and a keyword and an IPTC category ticked through its Assign...
+    ''' buttons, go into each selected image and its catalog row; a template saved from it holds the field.
     ''' </summary>
     <Fact()> Public Sub BatchCaptionWritesTheSelectedImagesAndSavesATemplate()
         Dim sId As String = Guid.NewGuid.ToString("N").Substring(0, 6)
@@ -203,6 +212,10 @@ Namespace DigitalPro
         Dim a As String = Samples.MakeJpeg(Path.Combine(sDir, "a.jpg"), 64, 48, Color.Red, New Date(2006, 5, 1, 10, 30, 0))
         Dim b As String = Samples.MakeJpeg(Path.Combine(sDir, "b.jpg"), 64, 48, Color.Green, New Date(2006, 5, 1, 10, 31, 0))
         Dim c As String = Samples.MakeJpeg(Path.Combine(sDir, "c.jpg"), 64, 48, Color.Blue, New Date(2006, 5, 1, 10, 32, 0))
+        TestApp.OnUI(Sub()
+                         DPDB.CreateKeyword("Reef" & sId, "", False)
+                         DPDB.CreateCategory("Coast" & sId, "IPTC\Coast" & sId, "IPTC", False)
+                     End Sub)
         ShowFolder(sDir)
         SelectFiles(a)
         TestApp.OnUI(Sub() frmMain.pubImages.SelectCells(CShort(CellOf(b)), 1, False))
@@ -217,15 +230,23 @@ Namespace DigitalPro
                              fb.CtlIPTCEdit.lblIPTCCity.Focus()
                              fb.CtlIPTCEdit.lblIPTCCity.Text = "Mombasa" & sId
                          End Sub)
+            AssignInEditor(fb.CtlIPTCEdit.btnKeywords, "Reef" & sId)
+            AssignInEditor(fb.CtlIPTCEdit.btnCategories, "IPTC\Coast" & sId)
             Dim sTemplate As String = Path.Combine(sDir, "coast.xmp")
             AnswerFileDialog(Sub() fb.btnSaveIPTC.PerformClick(), "", sTemplate)
             Assert.True(FileHolds(sTemplate, "Mombasa" & sId))
             TestApp.OnUI(Sub() fb.btnApply.PerformClick())
             Assert.True(WaitFor(Function() FileHolds(a, "Mombasa" & sId) AndAlso FileHolds(b, "Mombasa" & sId)))
             Assert.False(FileHolds(c, "Mombasa" & sId))
+            Assert.Equal(0, KeywordsOf(c))
             Dim sql As String = "select count(*) from Images i join Image_IPTC_Data p on i.IPTC = p.OID where i.FullPath = @p and p.City = @p1"
             Assert.Equal(1, New SqliteProbe().Count(sql, a, "Mombasa" & sId))
             Assert.Equal(1, New SqliteProbe().Count(sql, b, "Mombasa" & sId))
+            For Each f As String In New String() {a, b}
+                Assert.True(FileHolds(f, "Reef" & sId) AndAlso FileHolds(f, "Coast" & sId))
+                Assert.Equal(1, New SqliteProbe().Count("select count(*) from ImageKeywords k join Images i on k.Images = i.OID where i.FullPath = @p and k.Keywords = @p1", f, "Reef" & sId))
+                Assert.Equal(1, New SqliteProbe().Count("select count(*) from ImageCategories c join Images i on c.Images = i.OID where i.FullPath = @p and c.Categories = @p1", f, "IPTC\Coast" & sId))
+            Next
         Finally
             TestApp.OnUI(Sub() fb.btnCancel.PerformClick())
         End Try

@@ -281,6 +281,10 @@ Friend Class ImageMetaData
                         m.SetValue(n, member.GetValue(Me))
                 End Select
             Next
+            ' SetValue leaves the association lists alone: the keywords and categories are added
+            ' to the copy itself, without writing the file or saving.
+            For Each k As Keyword In Keywords : n.AddKeyword(k, False, False) : Next
+            For Each c As Category In Categories : n.AddCategory(c, False, False) : Next
             Return n
         Catch ex As Exception
             dpEx(ex, "Failure Copying Image MetaData to new Structure", True)
