@@ -195,6 +195,32 @@ Namespace DigitalPro
         Assert.Equal(0, UI.Cataloged(sFile).Rotation)
         ' No temporary copy is left beside it.
         Assert.Equal(New String() {sFile}, Directory.GetFiles(sDir, "*.jpg"))
+
+        ' Rotate original to match Thumbnail turns each file as its thumbnail was turned, right or left
+        ' (the left half, red, ends on top after a right turn), and the preview stays portrait with it.
+        Dim sMatchDir As String = TestApp.TestFolder("lossless-match")
+        For Each sTurn As String In New String() {"Right", "Left"}
+            Using b As New Bitmap(64, 32), g As Graphics = Graphics.FromImage(b)
+                g.Clear(Color.Blue) : g.FillRectangle(Brushes.Red, 0, 0, 32, 32)
+                b.Save(Path.Combine(sMatchDir, sTurn & ".jpg"), Imaging.ImageFormat.Jpeg)
+            End Using
+        Next
+        UI.Show(sMatchDir)
+        For Each sTurn As String In New String() {"Right", "Left"}
+            Dim sTurned As String = Path.Combine(sMatchDir, sTurn & ".jpg")
+            UI.SelectFiles(sTurn & ".jpg")
+            UI.Click(fMain.cLightTable, "btnRotate" & sTurn)
+            TestApp.Settle(300)
+            UI.Click(fMain, "btnJPEGMatchOriginal")
+            TestApp.Settle(500)
+            Using b As New Bitmap(New MemoryStream(File.ReadAllBytes(sTurned)))
+                Assert.Equal(New Size(32, 64), b.Size)
+                Assert.Equal(sTurn = "Right", b.GetPixel(16, 4).R > 128)
+            End Using
+            Using b As New Bitmap(New MemoryStream(File.ReadAllBytes(dpImaging.PreviewPath(sTurned))))
+                Assert.True(b.Height > b.Width)
+            End Using
+        Next
     End Sub
 
     <Fact()> Public Sub MiscellaneousActionsReachWallpaperThumbnailsCopyMailAndExplorer()

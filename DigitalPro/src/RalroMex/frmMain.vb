@@ -395,10 +395,11 @@ Partial Friend Class frmMain
                                 ' skipped without a message.
                                 If Val(sRotate.ToString) <> 0 Then
                                     ' Match-Original undoes the stored orientation by applying its
-                                    ' inverse. A tag of 90 is undone with TurnCCW and a tag of 270
-                                    ' with TurnCW. vRot is set here as well, but the preview is
-                                    ' not rotated for this command.
-                                    Select Case Val(sRotate.ToString)
+                                    ' inverse, taking a negative tag modulo 360. A tag of 90 is
+                                    ' undone with TurnCCW and a tag of 270 (or -90) with TurnCW. vRot
+                                    ' is set here as well, but the preview is not rotated for this
+                                    ' command.
+                                    Select Case (CInt(Val(sRotate.ToString)) + 360) Mod 360
                                         Case 90
                                             wValue = JpegTransformType.TurnCCW : vRot = 270
                                         Case 180
@@ -434,10 +435,11 @@ Partial Friend Class frmMain
                                 sTmpPath = dpTempFile(dpExt(vImg.sFullPath), IO.Path.GetDirectoryName(vImg.sFullPath))
 
                                 ' The existing preview is transformed alongside the original only
-                                ' when PreviewOkay passes and the preview file exists. Otherwise
+                                ' when PreviewOkay passes and the preview file exists, and not for
+                                ' Match-Original, whose preview is already turned. Otherwise
                                 ' sPreviewTmpPath stays empty and a fresh preview is generated
                                 ' after the swap.
-                                If PreviewOkay(vImg.sFullPath, Nothing) Then
+                                If Not IS_MATCH_ORIGINAL AndAlso PreviewOkay(vImg.sFullPath, Nothing) Then
                                     If IO.File.Exists(PreviewPath(vImg.sFullPath)) Then
                                         sPreviewTmpPath = dpTempFile(dpExt(PreviewPath(vImg.sFullPath)), IO.Path.GetDirectoryName(PreviewPath(vImg.sFullPath)))
                                     Else
