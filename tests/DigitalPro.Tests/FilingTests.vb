@@ -86,6 +86,15 @@ Namespace DigitalPro
         Assert.Equal(iFiled + 2, gStats.NFiled)
         ' The catalog record went along with the file (which one is first follows the light table's sort).
         Assert.Contains(4, New String() {"Bird_0041.jpg", "Bird_0043.jpg"}.Select(Function(f) UI.Cataloged(Path.Combine(sTarget, f)).Priority))
+        ' The rows keep the files' own paths, so Remove Orphans finds the folder and leaves them.
+        Assert.Equal(Path.Combine(sTarget, "Bird_0041.jpg"), UI.Cataloged(Path.Combine(sTarget, "Bird_0041.jpg")).FullPath)
+        TestApp.MessageAnswer = DialogResult.Yes
+        Try
+            ClickItem("btnCatalogUtilitiesOrphans")
+        Finally
+            TestApp.MessageAnswer = DialogResult.OK
+        End Try
+        Assert.Equal(2, New SqliteProbe().Count("select count(*) from Images where FullPath like @p and GCRecord is null", Path.Combine(sTarget, "Bird_004%")))
     End Sub
 
     <Fact()> Public Sub QuickFileCopiesRenamedByPattern()
@@ -109,6 +118,8 @@ Namespace DigitalPro
 
         ' %P and %# take the first four and the next four characters of the old name.
         Assert.Equal(New String() {"DSC_20210601-083015_0011.jpg", "DSC_20210602-083015_0012.jpg"}, Names(sTarget))
+        Dim sCopy As String = Path.Combine(sTarget, "DSC_20210601-083015_0011.jpg")
+        Assert.Equal(sCopy, UI.Cataloged(sCopy).FullPath)
         Assert.Equal(2, Names(sSource).Length)
         Assert.Equal(2, UI.Shown().Length)
     End Sub

@@ -196,6 +196,8 @@ Namespace DigitalPro
     Private Shared Sub AssignInEditor(ByVal btn As DevExpress.XtraEditors.SimpleButton, ByVal sKey As String)
         Dim ft As frmTree = CType(OpenModal(Sub() btn.PerformClick(), Function(f) TypeOf f Is frmTree), frmTree)
         Assert.NotNull(ft)
+        ' The catalog holds many keywords by now: the node is scrolled into view first.
+        FocusNode(ft.cTree, sKey)
         ClickCheck(ft.cTree, sKey)
         TestApp.OnUI(Sub() BarItemOf(ft.cTree, "btnApply").PerformClick())
         Assert.True(WaitFor(Function() Not TestApp.OnUI(Function() ft.Visible)))

@@ -259,6 +259,14 @@ End Module
 
         Assert.Equal(New String() {"second.jpg", "first.jpg"}, CellTitles())
         Assert.Equal(2, TestApp.OnUI(Function() frmMain.pubImages.GetImageObject(0).Meta.Priority))
+
+        ' A folder first shown by capture date shows its files, none yet cataloged, under their own paths.
+        Dim sNew As String = TestApp.TestFolder("Capture Sorted")
+        Samples.MakeJpeg(Path.Combine(sNew, "first.jpg"), 60, 40, Color.Red, New Date(2020, 1, 1))
+        UiClick(fMain, "btnSortCaptureDate")
+        OpenInCabinet(sNew)
+        Assert.Equal(Path.Combine(sNew, "first.jpg"), TestApp.OnUI(Function() frmMain.pubImages.GetImageObject(0).sFullPath))
+        Assert.True(TestApp.OnUI(Function() frmMain.pubImages.ImgList.HasImage(0)))
     End Sub
 
     ' The light table's own bar sorts work on the catalog data of the images shown.

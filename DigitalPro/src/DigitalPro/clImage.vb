@@ -1120,13 +1120,13 @@ Friend Class clImage
             If Not Meta Is Nothing AndAlso Not Meta.Session.IsNewObject(Meta) Then
                 Try
                     If bCopy Then
-                        Dim oCopy As imageDB.ImageMetaData = Meta.Copy(LCase(sDestination))
+                        Dim oCopy As imageDB.ImageMetaData = Meta.Copy(sDestination)
                         If Not sNewTitle Is Nothing AndAlso sNewTitle <> "" AndAlso Not oCopy Is Nothing Then
                             oCopy.FileTitle = sNewTitle
                             oCopy.MetaSafeSave(True)
                         End If
                     Else
-                        Meta.MoveTo(LCase(sDestination), False)
+                        Meta.MoveTo(sDestination, False)
                         If Not sNewTitle Is Nothing AndAlso sNewTitle <> "" Then Meta.FileTitle = sNewTitle
                         SyncLock DP.MetaSaveLock
                             Meta.MetaSafeSave(True)

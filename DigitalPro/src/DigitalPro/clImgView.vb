@@ -803,6 +803,8 @@ Friend Class clImgView
             End Try
 
             Dim alFullPaths As New ArrayList
+            ' Each normalised path keeps the file's own path, which opens it.
+            Dim htOwnPaths As New Hashtable
 
             Dim aFolderFilesOnlyPaths() As MinFileInfo = Nothing
 
@@ -875,6 +877,7 @@ Friend Class clImgView
                             ' Full paths are normalised with LPath.GetFullPath so they match
                             ' catalog paths normalised the same way.
                             alFullPaths.Add(LPath.GetFullPath(tmpInfo.FullPath))
+                            htOwnPaths(LPath.GetFullPath(tmpInfo.FullPath)) = tmpInfo.FullPath
 
                             maxI = maxI + 1
                             totalI = totalI + 1
@@ -1153,7 +1156,7 @@ Friend Class clImgView
                             While h < alFullPaths.Count
                                 dpLog("DELAY for i: " & h.ToString, "", False)
 
-                                sPath = alFullPaths.Item(h)
+                                sPath = CStr(htOwnPaths(alFullPaths.Item(h)))
 
                                 If IsImageFile(sPath) <> eImageType.dp_ignore Then
                                     iActual = iActual + 1
