@@ -876,8 +876,9 @@ Friend Class clImgView
 
                             ' Full paths are normalised with LPath.GetFullPath so they match
                             ' catalog paths normalised the same way.
-                            alFullPaths.Add(LPath.GetFullPath(tmpInfo.FullPath))
-                            htOwnPaths(LPath.GetFullPath(tmpInfo.FullPath)) = tmpInfo.FullPath
+                            Dim sNormalPath As String = LPath.GetFullPath(tmpInfo.FullPath)
+                            alFullPaths.Add(sNormalPath)
+                            htOwnPaths(sNormalPath) = tmpInfo.FullPath
 
                             maxI = maxI + 1
                             totalI = totalI + 1
