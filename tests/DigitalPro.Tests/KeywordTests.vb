@@ -193,12 +193,14 @@ Namespace DigitalPro
     End Sub
 
     ''' <summary>Ticks a node in the tree dialog that an Assign... button of the IPTC editor opens, and applies it.</summary>
-    Private Shared Sub AssignInEditor(ByVal btn As DevExpress.XtraEditors.SimpleButton, ByVal sKey As String)
+    Private Shared Sub AssignInEditor(ByVal btn As DevExpress.XtraEditors.SimpleButton, ByVal ParamArray sKeys() As String)
         Dim ft As frmTree = CType(OpenModal(Sub() btn.PerformClick(), Function(f) TypeOf f Is frmTree), frmTree)
         Assert.NotNull(ft)
-        ' The catalog holds many keywords by now: the node is scrolled into view first.
-        FocusNode(ft.cTree, sKey)
-        ClickCheck(ft.cTree, sKey)
+        For Each sKey As String In sKeys
+            ' The catalog holds many keywords by now: the node is scrolled into view first.
+            FocusNode(ft.cTree, sKey)
+            ClickCheck(ft.cTree, sKey)
+        Next
         TestApp.OnUI(Sub() BarItemOf(ft.cTree, "btnApply").PerformClick())
         Assert.True(WaitFor(Function() Not TestApp.OnUI(Function() ft.Visible)))
     End Sub
@@ -207,6 +209,8 @@ Namespace DigitalPro
     ''' The batch caption dialog (beyond the Pro gate of its menu item, opened as that item opens it):
     ''' a field typed in its IPTC editor, and a keyword and an IPTC category ticked through its Assign...
     ''' buttons, go into each selected image and its catalog row; a template saved from it holds the field.
+    ''' A second run on one image, with a keyword it holds and a new one, writes each keyword once and
+    ''' keeps the first run's values in its sidecar.
     ''' </summary>
     <Fact()> Public Sub BatchCaptionWritesTheSelectedImagesAndSavesATemplate()
         Dim sId As String = Guid.NewGuid.ToString("N").Substring(0, 6)
@@ -216,16 +220,18 @@ Namespace DigitalPro
         Dim c As String = Samples.MakeJpeg(Path.Combine(sDir, "c.jpg"), 64, 48, Color.Blue, New Date(2006, 5, 1, 10, 32, 0))
         TestApp.OnUI(Sub()
                          DPDB.CreateKeyword("Reef" & sId, "", False)
+                         DPDB.CreateKeyword("Kelp" & sId, "", False)
                          DPDB.CreateCategory("Coast" & sId, "IPTC\Coast" & sId, "IPTC", False)
                      End Sub)
         ShowFolder(sDir)
         SelectFiles(a)
         TestApp.OnUI(Sub() frmMain.pubImages.SelectCells(CShort(CellOf(b)), 1, False))
-        Dim fb As frmBatchCaption = CType(OpenModal(Sub()
-                                                        fMain.fBatchCaption = New frmBatchCaption
-                                                        fMain.fBatchCaption.init()
-                                                        fMain.fBatchCaption.ShowDialog()
-                                                    End Sub, Function(f) TypeOf f Is frmBatchCaption), frmBatchCaption)
+        Dim openDialog As Func(Of frmBatchCaption) = Function() CType(OpenModal(Sub()
+                                                                                    fMain.fBatchCaption = New frmBatchCaption
+                                                                                    fMain.fBatchCaption.init()
+                                                                                    fMain.fBatchCaption.ShowDialog()
+                                                                                End Sub, Function(f) TypeOf f Is frmBatchCaption), frmBatchCaption)
+        Dim fb As frmBatchCaption = openDialog()
         Assert.NotNull(fb)
         Try
             TestApp.OnUI(Sub()
@@ -252,6 +258,23 @@ Namespace DigitalPro
         Finally
             TestApp.OnUI(Sub() fb.btnCancel.PerformClick())
         End Try
+
+        SelectFiles(a)
+        fb = openDialog()
+        Try
+            AssignInEditor(fb.CtlIPTCEdit.btnKeywords, "Reef" & sId, "Kelp" & sId)
+            TestApp.OnUI(Sub() fb.btnApply.PerformClick())
+            Assert.True(WaitFor(Function() FileHolds(a, "Kelp" & sId)))
+        Finally
+            TestApp.OnUI(Sub() fb.btnCancel.PerformClick())
+        End Try
+        Dim sFile As String = System.Text.Encoding.GetEncoding(28591).GetString(File.ReadAllBytes(a))
+        Assert.Equal(1, sFile.Split(New String() {"Reef" & sId}, StringSplitOptions.None).Length - 1)
+        Assert.Equal(1, sFile.Split(New String() {"Coast" & sId}, StringSplitOptions.None).Length - 1)
+        Dim sSidecar As String = Path.ChangeExtension(a, ".xmp")
+        For Each sText As String In New String() {"Mombasa" & sId, "Reef" & sId, "Kelp" & sId}
+            Assert.True(FileHolds(sSidecar, sText), sText)
+        Next
     End Sub
 
     <Fact()> Public Sub DoubleClickOnAKeywordShowsItsImages()

@@ -660,12 +660,12 @@ Friend Class clImage
 
     ''' <summary>
     ''' Writes newMeta as an XMP sidecar beside the image, keeping the other contents of an existing
-    ''' sidecar. In batch mode only the record's non-empty values are written over it. Returns True
-    ''' when the sidecar was written.
+    ''' sidecar. In batch mode oldMeta is written, into which the run's values were merged. Returns
+    ''' True when the sidecar was written.
     ''' </summary>
     Friend Function XMPWriteFile(ByVal oldMeta As imageDB.ImageMetaData, ByVal newMeta As imageDB.ImageMetaData, ByVal bBatch As Boolean, ByVal bSync As Boolean, ByVal ourSession As DevExpress.Xpo.Session) As Boolean
         Try
-            If newMeta Is Nothing Then newMeta = oldMeta
+            If newMeta Is Nothing OrElse (bBatch AndAlso Not oldMeta Is Nothing) Then newMeta = oldMeta
             If newMeta Is Nothing OrElse mvar_FullPath = "" Then Return False
             Dim sSidecar As String = SidecarPath()
             If sSidecar = "" Then sSidecar = System.IO.Path.ChangeExtension(mvar_FullPath, ".xmp")

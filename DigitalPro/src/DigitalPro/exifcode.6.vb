@@ -41,6 +41,7 @@ Partial Module exifCode
                                   Optional ByVal bUpdate As Boolean = False, Optional ByVal eOldMeta As imageDB.ImageMetaData = Nothing)
 
         Try
+            Dim alHeld As New ArrayList
             If bBatchAdd = False OrElse bSync Then
                 Dim bOK As Boolean = mod_ctlexif.IPTCFirstTag
                 Dim iTagCode As Integer
@@ -49,16 +50,22 @@ Partial Module exifCode
                     If iTagCode = 25 Then
                         ' bOK comes from the delete itself, so no NextTag follows a delete.
                         ' Deleting runs unless this is a batch add without sync; a batch add
-                        ' inserts on top of existing keywords.
+                        ' keeps the existing keywords and inserts only those the file lacks.
                         bOK = mod_ctlexif.IPTCDeleteTag
                     Else
                         bOK = mod_ctlexif.IPTCNextTag
                     End If
                 End While
+            Else
+                Dim bOK As Boolean = mod_ctlexif.IPTCFirstTag
+                While bOK
+                    If mod_ctlexif.IPTCGetTagCode = 25 Then alHeld.Add(mod_ctlexif.IPTCGetTagDataVBString)
+                    bOK = mod_ctlexif.IPTCNextTag
+                End While
             End If
             Dim i As Integer
             For Each keyw As imageDB.Keyword In eMeta.Keywords
-                i = mod_ctlexif.IPTCInsertTag(25, keyw.KeywordName)
+                If Not alHeld.Contains(keyw.KeywordName) Then i = mod_ctlexif.IPTCInsertTag(25, keyw.KeywordName)
                 If bUpdate = True Then
                     ' eOldMeta must be supplied when bUpdate is True. Otherwise this throws, the
                     ' error is logged, and the remaining keywords are not inserted.
@@ -73,7 +80,7 @@ Partial Module exifCode
     End Sub
 
     ''' <summary>
-    ''' Same delete-then-insert scheme as IPTCUpdateKeywords, using tag 20 for category paths.
+    ''' Same scheme as IPTCUpdateKeywords, using tag 20 for category paths.
     ''' </summary>
     Public Sub IPTCUpdateCategories(ByVal mod_ctlexif As DPEXIFCtrl, ByVal eMeta As imageDB.ImageMetaData, Optional ByVal bBatchAdd As Boolean = False, Optional ByVal bSync As Boolean = False, _
                                     Optional ByVal bUpdate As Boolean = False, Optional ByVal eOldMeta As imageDB.ImageMetaData = Nothing)
@@ -82,6 +89,7 @@ Partial Module exifCode
 
             dpLog("Updating " & eMeta.Categories.Count.ToString & " categories for image: " & eMeta.FullPath, "", False)
 
+            Dim alHeld As New ArrayList
             If bBatchAdd = False OrElse bSync Then
                 Dim bOK As Boolean = mod_ctlexif.IPTCFirstTag
                 Dim iTagCode As Integer
@@ -93,13 +101,19 @@ Partial Module exifCode
                         bOK = mod_ctlexif.IPTCNextTag
                     End If
                 End While
+            Else
+                Dim bOK As Boolean = mod_ctlexif.IPTCFirstTag
+                While bOK
+                    If mod_ctlexif.IPTCGetTagCode = 20 Then alHeld.Add(mod_ctlexif.IPTCGetTagDataVBString)
+                    bOK = mod_ctlexif.IPTCNextTag
+                End While
             End If
             Dim i As Integer
             For Each cat As imageDB.Category In eMeta.Categories
                 dpLog("Inserting category: " & cat.IPTCCategoryPath & " for image: " & eMeta.FullPath, "", False)
-                ' Empty paths are not written to the file but are still added to eOldMeta when
-                ' bUpdate is True.
-                If Not cat.IPTCCategoryPath Is Nothing AndAlso cat.IPTCCategoryPath <> "" Then
+                ' Empty paths, and in a batch add those the file holds, are not written to the
+                ' file but are still added to eOldMeta when bUpdate is True.
+                If Not cat.IPTCCategoryPath Is Nothing AndAlso cat.IPTCCategoryPath <> "" AndAlso Not alHeld.Contains(cat.IPTCCategoryPath) Then
                     i = mod_ctlexif.IPTCInsertTag(20, cat.IPTCCategoryPath)
                 End If
                 If bUpdate = True Then
