@@ -91,7 +91,7 @@ End Class
     End Function
 
     <Fact()> Public Sub CatalogFolderFromTheCabinetStoresEachImageOfTheTree()
-        Dim sDir As String = TestApp.TestFolder("catalog1")
+        Dim sDir As String = TestApp.TestFolder(Path.Combine("cabinet", "catalog1"))
         Dim a As String = Samples.MakeJpeg(Path.Combine(sDir, "a.jpg"), 64, 48, Color.Red, New Date(2006, 5, 1, 10, 30, 0))
         Directory.CreateDirectory(Path.Combine(sDir, "Day2"))
         Dim b As String = Samples.MakeJpeg(Path.Combine(sDir, "Day2/b.jpg"), 64, 48, Color.Blue, New Date(2006, 5, 2, 11, 0, 0), "Canon", "Canon EOS 20D")
@@ -100,6 +100,10 @@ End Class
         Assert.True(WaitCataloged(a, b))
         Assert.Equal("Canon", MakeOf(b))
         Assert.Equal(New Date(2006, 5, 2, 11, 0, 0), OnNewSession(Function() CType(DPDB.dbSession.FindObject(GetType(ImageMetaData), New BinaryOperator("FullPath", b, BinaryOperatorType.Equal)), ImageMetaData).CaptureDate))
+        ' Each image is linked to the category of its own folder.
+        For Each f As String In New String() {a, b}
+            Assert.Equal(1, New SqliteProbe().Count("select count(*) from ImageCategories c join Images i on c.Images = i.OID where i.FullPath = @p and c.Categories = @p1", f, Path.GetDirectoryName(f)))
+        Next
     End Sub
 
     <Fact()> Public Sub OnlyForceReCatalogReadsAChangedFileAgain()

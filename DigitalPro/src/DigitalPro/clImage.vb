@@ -267,7 +267,7 @@ Friend Class clImage
             If bNew Then
                 Meta.AddFolderCategories()
                 SyncLock DP.MetaSaveLock
-                    Meta.MetaSafeSave(False)
+                    Meta.MetaSafeSave(True)
                 End SyncLock
             End If
             Cataloged = "Yes"
