@@ -211,7 +211,12 @@ namespace Atalasoft.Imaging
         {
             CheckAlive();
             _bitmap.RotateFlip(direction == FlipDirection.Horizontal ? RotateFlipType.RotateNoneFlipX : RotateFlipType.RotateNoneFlipY);
+            var h = Flipped;
+            if (h != null) h(this, EventArgs.Empty);
         }
+
+        // Raised after a flip in place, so that a workspace showing the image redraws it.
+        internal event EventHandler Flipped;
 
         public Graphics GetGraphics()
         {

@@ -35,10 +35,14 @@ namespace Atalasoft.Imaging
                     var h = DisposeImage;
                     if (h != null) h(this, new ImageCancelEventArgs(old));
                 }
+                if (old != null) old.Flipped -= ImageFlipped;
                 _image = value;
+                if (value != null) value.Flipped += ImageFlipped;
                 OnImageChanged();
             }
         }
+
+        private void ImageFlipped(object sender, EventArgs e) { OnImageChanged(); }
 
         protected virtual void OnImageChanged()
         {
