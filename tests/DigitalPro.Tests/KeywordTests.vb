@@ -178,18 +178,40 @@ Namespace DigitalPro
         Dim sId As String = Guid.NewGuid.ToString("N").Substring(0, 6)
         Dim sDir As String = TestApp.TestFolder("props" & sId)
         Dim a As String = Samples.MakeJpeg(Path.Combine(sDir, "a.jpg"), 64, 48, Color.Red, New Date(2006, 5, 1, 10, 30, 0))
+        TestApp.OnUI(Sub()
+                         DPDB.CreateKeyword("Glacier" & sId, "", False)
+                         DPDB.CreateKeyword("Crevasse" & sId, "", False)
+                     End Sub)
         ShowFolder(sDir)
         SelectFiles(a)
         Dim props As frmImageProperties = CType(OpenModal(Sub() ClickItem("btnImagePropertiesIPTC"), Function(f) TypeOf f Is frmImageProperties), frmImageProperties)
         Assert.NotNull(props)
+        AssignInEditor(props.ctlIPTC.btnKeywords, "Glacier" & sId, "Crevasse" & sId)
         TestApp.OnUI(Sub()
                          props.ctlIPTC.lblIPTCCity.Focus()
                          props.ctlIPTC.lblIPTCCity.Text = "Nairobi" & sId
                          props.btnOK.PerformClick()
                      End Sub)
         TestApp.Settle(500)
-        Assert.True(WaitFor(Function() FileHolds(a, "Nairobi" & sId)))
-        Assert.Equal(1, New SqliteProbe().Count("select count(*) from Images i join Image_IPTC_Data p on i.IPTC = p.OID where i.FullPath = @p and p.City = @p1", a, "Nairobi" & sId))
+        Assert.True(WaitFor(Function() FileHolds(a, "Nairobi" & sId) AndAlso FileHolds(a, "Crevasse" & sId)))
+        Dim sql As String = "select count(*) from Images i join Image_IPTC_Data p on i.IPTC = p.OID where i.FullPath = @p and p.City = @p1"
+        Assert.Equal(1, New SqliteProbe().Count(sql, a, "Nairobi" & sId))
+
+        ' The City emptied and a keyword un-ticked leave the file, its sidecar and the catalog.
+        props = CType(OpenModal(Sub() ClickItem("btnImagePropertiesIPTC"), Function(f) TypeOf f Is frmImageProperties), frmImageProperties)
+        AssignInEditor(props.ctlIPTC.btnKeywords, "Crevasse" & sId)
+        TestApp.OnUI(Sub()
+                         props.ctlIPTC.lblIPTCCity.Focus()
+                         props.ctlIPTC.lblIPTCCity.Text = ""
+                         props.btnOK.PerformClick()
+                     End Sub)
+        Assert.True(WaitFor(Function() Not FileHolds(a, "Crevasse" & sId)))
+        For Each f As String In New String() {a, Path.ChangeExtension(a, ".xmp")}
+            Assert.True(FileHolds(f, "Glacier" & sId) AndAlso Not FileHolds(f, "Nairobi" & sId), f)
+        Next
+        Assert.True(FileHolds(Path.ChangeExtension(a, ".xmp"), "<photoshop:City />"))
+        Assert.Equal(0, New SqliteProbe().Count(sql, a, "Nairobi" & sId))
+        Assert.Equal(1, KeywordsOf(a))
     End Sub
 
     ''' <summary>Ticks a node in the tree dialog that an Assign... button of the IPTC editor opens, and applies it.</summary>
@@ -202,7 +224,8 @@ Namespace DigitalPro
             ClickCheck(ft.cTree, sKey)
         Next
         TestApp.OnUI(Sub() BarItemOf(ft.cTree, "btnApply").PerformClick())
-        Assert.True(WaitFor(Function() Not TestApp.OnUI(Function() ft.Visible)))
+        ' The editor fills its list once ShowDialog has returned, which clears Modal.
+        Assert.True(WaitFor(Function() Not TestApp.OnUI(Function() ft.Visible OrElse ft.Modal)))
     End Sub
 
     ''' <summary>

@@ -502,6 +502,9 @@ proc_exit:
                         End If
                     Else
                         TagElement.InnerText = sDataValue
+                        ' An emptied field is an empty element; an empty text node would be saved
+                        ' as indenting whitespace and read back as the value.
+                        If TagElement.InnerText = "" Then TagElement.IsEmpty = True
                         UsedTagElement = TagElement
                     End If
                 Next

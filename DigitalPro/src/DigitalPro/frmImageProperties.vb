@@ -128,7 +128,9 @@ Namespace DigitalPro
         Private Sub btnOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOK.Click
             Try
                 If Not pImage Is Nothing AndAlso ctlIPTC.GetImageInfo(True) Then
-                    pImage.WriteIPTC(pImage.Meta, exifCode.gNewEstruct, True, True, False, True)
+                    ' The editor edits pImage.Meta itself: it is written whole, as one image's edit
+                    ' (not a batch add), so un-ticked keywords and categories and emptied fields go.
+                    pImage.WriteIPTC(pImage.Meta, pImage.Meta, False, True, False, True)
                 End If
                 ctlIPTC.WriteLists()
                 Me.DialogResult = System.Windows.Forms.DialogResult.OK
