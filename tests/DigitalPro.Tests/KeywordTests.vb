@@ -181,6 +181,7 @@ Namespace DigitalPro
         TestApp.OnUI(Sub()
                          DPDB.CreateKeyword("Glacier" & sId, "", False)
                          DPDB.CreateKeyword("Crevasse" & sId, "", False)
+                         fMain.treeKeywords.RefreshTree()
                      End Sub)
         ShowFolder(sDir)
         SelectFiles(a)
@@ -196,6 +197,9 @@ Namespace DigitalPro
         Assert.True(WaitFor(Function() FileHolds(a, "Nairobi" & sId) AndAlso FileHolds(a, "Crevasse" & sId)))
         Dim sql As String = "select count(*) from Images i join Image_IPTC_Data p on i.IPTC = p.OID where i.FullPath = @p and p.City = @p1"
         Assert.Equal(1, New SqliteProbe().Count(sql, a, "Nairobi" & sId))
+        ' The Keywords pane shows the image's new keywords at once.
+        Dim keys As cSmartTree = Tree(True)
+        Assert.Equal(1, TestApp.OnUI(Function() CInt(keys.TreeControl.FindNodeByKeyID("Crevasse" & sId).Tag)))
 
         ' The City emptied and a keyword un-ticked leave the file, its sidecar and the catalog.
         props = CType(OpenModal(Sub() ClickItem("btnImagePropertiesIPTC"), Function(f) TypeOf f Is frmImageProperties), frmImageProperties)
@@ -212,6 +216,22 @@ Namespace DigitalPro
         Assert.True(FileHolds(Path.ChangeExtension(a, ".xmp"), "<photoshop:City />"))
         Assert.Equal(0, New SqliteProbe().Count(sql, a, "Nairobi" & sId))
         Assert.Equal(1, KeywordsOf(a))
+        Assert.Equal(0, TestApp.OnUI(Function() CInt(keys.TreeControl.FindNodeByKeyID("Crevasse" & sId).Tag)))
+
+        ' A City typed and cancelled is dropped: reopened, the dialog shows none, and its OK writes none.
+        props = CType(OpenModal(Sub() ClickItem("btnImagePropertiesIPTC"), Function(f) TypeOf f Is frmImageProperties), frmImageProperties)
+        TestApp.OnUI(Sub()
+                         props.ctlIPTC.lblIPTCCity.Focus()
+                         props.ctlIPTC.lblIPTCCity.Text = "Mombasa" & sId
+                         props.btnCancel.PerformClick()
+                     End Sub)
+        props = CType(OpenModal(Sub() ClickItem("btnImagePropertiesIPTC"), Function(f) TypeOf f Is frmImageProperties), frmImageProperties)
+        Assert.Equal("", TestApp.OnUI(Function() props.ctlIPTC.lblIPTCCity.Text))
+        AssignInEditor(props.ctlIPTC.btnKeywords, "Glacier" & sId)
+        TestApp.OnUI(Sub() props.btnOK.PerformClick())
+        Assert.True(WaitFor(Function() Not FileHolds(a, "Glacier" & sId)))
+        Assert.False(FileHolds(a, "Mombasa" & sId))
+        Assert.Equal(0, New SqliteProbe().Count(sql, a, "Mombasa" & sId))
     End Sub
 
     ''' <summary>Ticks a node in the tree dialog that an Assign... button of the IPTC editor opens, and applies it.</summary>

@@ -131,6 +131,8 @@ Namespace DigitalPro
                     ' The editor edits pImage.Meta itself: it is written whole, as one image's edit
                     ' (not a batch add), so un-ticked keywords and categories and emptied fields go.
                     pImage.WriteIPTC(pImage.Meta, pImage.Meta, False, True, False, True)
+                    resCode.fMain.treeCategories.SetImages(frmMain.pubImages.mSelectedImages)
+                    resCode.fMain.treeKeywords.SetImages(frmMain.pubImages.mSelectedImages)
                 End If
                 ctlIPTC.WriteLists()
                 Me.DialogResult = System.Windows.Forms.DialogResult.OK
@@ -138,6 +140,19 @@ Namespace DigitalPro
             Catch ex As Exception
                 DP.dpEx(ex, "Saving image properties", True)
             End Try
+        End Sub
+
+        ''' <summary>
+        ''' Closed other than by OK, the image's record and its IPTC and XMP records are read again
+        ''' from the catalog, so that what was typed into them is dropped.
+        ''' </summary>
+        Private Sub frmImageProperties_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+            If pImage Is Nothing OrElse Me.DialogResult = System.Windows.Forms.DialogResult.OK Then Exit Sub
+            With pImage.Meta
+                If Not .IPTC Is Nothing Then .IPTC.Reload()
+                If Not .XMP Is Nothing Then .XMP.Reload()
+                .Reload()
+            End With
         End Sub
     End Class
 End Namespace
