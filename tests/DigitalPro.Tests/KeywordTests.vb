@@ -185,7 +185,8 @@ Namespace DigitalPro
                      End Sub)
         ShowFolder(sDir)
         SelectFiles(a)
-        Dim props As frmImageProperties = CType(OpenModal(Sub() ClickItem("btnImagePropertiesIPTC"), Function(f) TypeOf f Is frmImageProperties), frmImageProperties)
+        Dim openProps As Func(Of frmImageProperties) = Function() CType(OpenModal(Sub() ClickItem("btnImagePropertiesIPTC"), Function(f) TypeOf f Is frmImageProperties), frmImageProperties)
+        Dim props As frmImageProperties = openProps()
         Assert.NotNull(props)
         AssignInEditor(props.ctlIPTC.btnKeywords, "Glacier" & sId, "Crevasse" & sId)
         TestApp.OnUI(Sub()
@@ -202,7 +203,7 @@ Namespace DigitalPro
         Assert.Equal(1, TestApp.OnUI(Function() CInt(keys.TreeControl.FindNodeByKeyID("Crevasse" & sId).Tag)))
 
         ' The City emptied and a keyword un-ticked leave the file, its sidecar and the catalog.
-        props = CType(OpenModal(Sub() ClickItem("btnImagePropertiesIPTC"), Function(f) TypeOf f Is frmImageProperties), frmImageProperties)
+        props = openProps()
         AssignInEditor(props.ctlIPTC.btnKeywords, "Crevasse" & sId)
         TestApp.OnUI(Sub()
                          props.ctlIPTC.lblIPTCCity.Focus()
@@ -219,13 +220,13 @@ Namespace DigitalPro
         Assert.Equal(0, TestApp.OnUI(Function() CInt(keys.TreeControl.FindNodeByKeyID("Crevasse" & sId).Tag)))
 
         ' A City typed and cancelled is dropped: reopened, the dialog shows none, and its OK writes none.
-        props = CType(OpenModal(Sub() ClickItem("btnImagePropertiesIPTC"), Function(f) TypeOf f Is frmImageProperties), frmImageProperties)
+        props = openProps()
         TestApp.OnUI(Sub()
                          props.ctlIPTC.lblIPTCCity.Focus()
                          props.ctlIPTC.lblIPTCCity.Text = "Mombasa" & sId
                          props.btnCancel.PerformClick()
                      End Sub)
-        props = CType(OpenModal(Sub() ClickItem("btnImagePropertiesIPTC"), Function(f) TypeOf f Is frmImageProperties), frmImageProperties)
+        props = openProps()
         Assert.Equal("", TestApp.OnUI(Function() props.ctlIPTC.lblIPTCCity.Text))
         AssignInEditor(props.ctlIPTC.btnKeywords, "Glacier" & sId)
         TestApp.OnUI(Sub() props.btnOK.PerformClick())
