@@ -143,6 +143,7 @@ Public Class ActiveMemory
                     Exit Function
                 End If
                 c = Marshal.StringToHGlobalAnsi(sPrivateDataKey)
+                Marshal.FreeHGlobal(c)
 
                 i = amValidateVendorKey(ourState, sPublicDataKey)
                 ' Any nonzero result counts as valid. Zero falls through to closing the handle.
@@ -250,7 +251,7 @@ Public Class ActiveMemory
             ReadCard = s
         Catch ex As Exception
             dpEx(ex, "Failed to read info from card", False)
-            ReadCard = False
+            ReadCard = ""
         End Try
 
     End Function
@@ -307,7 +308,10 @@ Public Class ActiveMemory
     ''' </summary>
     Function Close() As Boolean
         Try
-            amClose(ourState)
+            If Not ourState.Equals(IntPtr.Zero) Then
+                amClose(ourState)
+                ourState = IntPtr.Zero
+            End If
             Close = True
         Catch ex As Exception
             dpEx(ex, "Unable to close Active Memory", False)
