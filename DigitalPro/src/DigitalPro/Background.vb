@@ -29,7 +29,7 @@ Friend Module Background
     Private backLoadCardThreadStart As ThreadStart
     Private backWriteMetaDataThread As Thread 'thread to write meta data when image info has changed. This is low priority
     ''' <summary>
-    ''' Manual-reset events. Each worker resets its own event before waiting and again after waking.
+    ''' Manual-reset events. Each worker resets its own event after waking.
     ''' </summary>
     Public zBackNeedPreviews As New ManualResetEvent(False)
     Public zBackNeedCatalog As New ManualResetEvent(False)
@@ -65,7 +65,7 @@ Friend Module Background
     ''' Cells already filled from a preview file, keyed by Short cell index. Emptied whenever the
     ''' generation changes.
     ''' </summary>
-    Private CellsOkay As New SortedList
+    Private CellsOkay As SortedList = SortedList.Synchronized(New SortedList)
     Private cPaintCells As ArrayList
     ''' <summary>
     ''' Cell and generation the display pass is working on. Both stay -1 until the first pass
@@ -376,7 +376,6 @@ LCreateLT1:
             Try
                 If threadDead() Then Exit Sub
                 If m_LoadImageDesired Is Nothing OrElse m_LoadImageDesired = "" OrElse m_LoadImageDesired = m_LoadImageCurrent Then
-                    zBackNeedLoad.Reset()  'Nothing to do so we go back to you
                     If Not threadDead() Then zBackNeedLoad.WaitOne() Else Exit Sub  'If we are scheduled to die, do it now!
                     If Not threadDead() Then zBackNeedLoad.Reset() Else Exit Sub  'If we are scheduled to die, do it now!
                 Else
@@ -395,11 +394,11 @@ LCreateLT1:
                     m_LoadImage.AutoDispose = False
                     DispInfo.outputType = "Monitor"
                     myImage = New clImage
-                    myImage.Init(m_LoadImageDesired, True)
                     ' The requested name is copied before the load. If another image is requested
                     ' while this one loads, the result below is not published and the loop goes on
                     ' to the new name.
                     sMyName = m_LoadImageDesired
+                    myImage.Init(sMyName, True)
                     If threadDead() Then Exit Sub  'If we are scheduled to die, do it now!
                     iItems = myImage.LoadFile(m_LoadImage, -1, dpImaging.imageType.dp_image_full, DispInfo, False, False, Nothing, False)
                     If threadDead() Then Exit Sub  'If we are scheduled to die, do it now!
@@ -417,6 +416,10 @@ LCreateLT1:
                         ' zBackLoaded is a manual-reset event, so it stays set after this. This
                         ' loop never resets it.
                         zBackLoaded.Set()
+                    ElseIf iItems <> 0 AndAlso sMyName = m_LoadImageDesired Then
+                        DP.dpLog("Failed to load image: ", sMyName, True)
+                        m_LoadImageCurrent = ""
+                        Interlocked.CompareExchange(Of String)(m_LoadImageDesired, "", sMyName)
                     End If
                 End If
             Catch ex As System.Threading.ThreadAbortException
@@ -458,7 +461,6 @@ LCreateLT1:
             Try
                 info = New cellinfo
                 If cPaintCells Is Nothing OrElse cPaintCells.Count <= 0 Then
-                    zBackNeedPaintCells.Reset()  'Nothing to do so we go back to you
                     zBackNeedPaintCells.WaitOne()
                     zBackNeedPaintCells.Reset()  'Nothing to do so we go back to you
                 Else
@@ -547,7 +549,6 @@ LCreateLT1:
                     DP.dpLog("Error in background set dynamic cell #: ", iCell.ToString, True)
                 End If
             End If
-            tmpStatusImage = New dpWorkspace
             If NeedPaint Then
                 Try
                     Dim iIndex2 As Short
@@ -597,6 +598,7 @@ LCreateLT1:
                     If m_LightTableGeneration > myGeneration Then
                         Exit Sub
                     End If
+                    tmpStatusImage = New dpWorkspace
                     ' Sources are tried in this order: a preview the caller just built, then the
                     ' preview file on disk at full scale, then a thumbnail. Only the disk-preview
                     ' path sets bSaveCell and records the cell in CellsOkay, so the display pass
@@ -674,7 +676,9 @@ LCreateLT1:
                                         mySetCellUserString.Invoke(LTCode, mySetCellUserStringParameters)
                                     End SyncLock
                                     If bSaveCell Then
-                                        If Not CellsOkay.ContainsKey(iIndex) Then CellsOkay.Add(iIndex, tmpImage)
+                                        SyncLock CellsOkay.SyncRoot
+                                            If Not CellsOkay.ContainsKey(iIndex) Then CellsOkay.Add(iIndex, tmpImage)
+                                        End SyncLock
                                     End If
 
                                     Dim sWhere2 As String = "SetStatus"
@@ -1018,6 +1022,9 @@ LCreateLT1:
                                                         End If
                                                     Catch ex As Exception
                                                         DP.dpEx(ex, "Cell failure. Continuing.", False)
+                                                    Finally
+                                                        If hmybmp <> 0 Then WinCode.DeleteObject(hmybmp)
+                                                        hmybmp = 0
                                                     End Try
                                                 End If
                                                 ' Every image not painted from a preview file is
@@ -1090,10 +1097,9 @@ LCreateLT1:
         Do While 1 = 1
             Try
                 d3 = New dpImageInfo
-                ' Reset, wait, reset: the thread blocks until backgroundCreatePreviewThread sets
+                ' Wait, reset: the thread blocks until backgroundCreatePreviewThread sets
                 ' the event after queuing work.
                 If cFolders Is Nothing OrElse cFolders.Count <= 0 Then
-                    zBackNeedPreviews.Reset()  'Nothing to do so we go back to you
                     zBackNeedPreviews.WaitOne()
                     zBackNeedPreviews.Reset()  'Nothing to do so we go back to you
                 Else
@@ -1154,9 +1160,9 @@ LCreateLT1:
                                                 ' checks, so the cell's current thumbnail is
                                                 ' replaced by the fresh preview.
                                                 backgroundSetCell(d3.iCell, m_LightTableGeneration, tthumb2, tmpwk, False, True)
-                                                tmpwk.Dispose()
                                             End If
                                         End If
+                                        If Not tmpwk Is Nothing Then tmpwk.Dispose()
                                     Catch
                                     End Try
                                 End If
@@ -1277,10 +1283,9 @@ LCreateLT1:
         Do While 1 = 1
             Try
                 dpFolder.sFileName = ""
-                ' Same reset, wait, reset pattern as the preview thread.
+                ' Same wait, reset pattern as the preview thread.
                 ' backgroundCreateCatalogThread sets the event after queuing a folder.
                 If cCatalogFolders Is Nothing OrElse cCatalogFolders.Count <= 0 Then
-                    zBackNeedCatalog.Reset()  'Nothing to do so we go back to you
                     zBackNeedCatalog.WaitOne()
                     zBackNeedCatalog.Reset()  'Nothing to do so we go back to you
                 Else
@@ -1330,7 +1335,9 @@ LCreateLT1:
                                         ' Subfolder entries inherit the parent's flags, with
                                         ' iGeneration one higher than the parent's.
                                         dinfo.iGeneration = dpFolder.iGeneration + 1
-                                        cCatalogFolders.Add(dinfo)
+                                        SyncLock cCatalogFolders.SyncRoot
+                                            cCatalogFolders.Add(dinfo)
+                                        End SyncLock
                                     Next
                                 End If
                             Catch ex As Exception
@@ -1354,6 +1361,7 @@ LCreateLT1:
                                         End If
                                         backSetStatus("", "", "Cataloged: " + fcinfo.Name, True, False)
                                     Catch ex As Exception
+                                        DP.dpEx(ex, "Failed to catalog image: " + fcinfo.FullName, False)
                                     End Try
                                 End If
                             Catch ex As Exception
@@ -1616,6 +1624,7 @@ LCreateLT1:
                                     If bWriteEXIF = False Then
                                         'a file type we cannot tag, so just move or copy it
                                         tmpEXIF.Close()
+                                        sloadNext = sTarget
                                         Dim bLoadSuccessful As Boolean
                                         Dim strError As String
                                         bLoadSuccessful = False
@@ -1623,7 +1632,7 @@ LCreateLT1:
 
                                         Try
                                             DP.dpLog("Before CopyTo/MoveTo of: " + fbInfo.FullName, "", True)
-                                            If Not CopyImages Then
+                                            If Not CopyImages AndAlso Not BackupImages Then
                                                 System.IO.File.Move(bkInfo.sFullPath, sTarget)
                                             Else
                                                 System.IO.File.Copy(bkInfo.sFullPath, sTarget, False)
