@@ -27,6 +27,7 @@ Class compareCaptureDate
 
             ' Images without metadata sort last whichever direction is chosen.
             If I1.Meta Is Nothing Then
+                If I2.Meta Is Nothing Then Return 0
                 Return 1
             ElseIf I2.Meta Is Nothing Then
                 Return -1
