@@ -31,6 +31,7 @@ Class compareFileDate
             ' Images without metadata sort last in either direction, since this check comes before
             ' the direction is applied.
             If I1.Meta Is Nothing Then
+                If I2.Meta Is Nothing Then Return 0
                 Return 1
             ElseIf I2.Meta Is Nothing Then
                 Return -1
