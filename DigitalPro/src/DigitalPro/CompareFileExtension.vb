@@ -28,6 +28,7 @@ Class compareFileExtension
 
             ' Metadata is loaded only so that images without it are placed last.
             If I1.Meta Is Nothing Then
+                If I2.Meta Is Nothing Then Return 0
                 Return 1
             ElseIf I2.Meta Is Nothing Then
                 Return -1
