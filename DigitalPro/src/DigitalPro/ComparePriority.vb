@@ -24,13 +24,13 @@ Class comparePriority
 
             ' An image without metadata sorts after the other one.
             If I1.Meta Is Nothing Then
-                Return 1
+                Return If(I2.Meta Is Nothing, 0, 1)
             End If
             If I2.Meta Is Nothing Then
                 Return -1
             End If
 
-            If (I1.Meta.SortPriority = 10 And I2.Meta.SortPriority = 10) Then
+            If ((I1.Meta.SortPriority = 0 OrElse I1.Meta.SortPriority = 10) AndAlso (I2.Meta.SortPriority = 0 OrElse I2.Meta.SortPriority = 10)) Then
                 Return 0
             End If
 
