@@ -209,10 +209,10 @@ Partial Module DP
         Maximum
     End Enum
 
-    Public Declare Function GetProfileInt Lib "Kernel" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal nDefault As Short) As Short
-    Public Declare Function GetProfileString Lib "Kernel" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Short) As Short
-    Public Declare Function WriteProfileString Lib "Kernel" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpString As String) As Short
-    Public Declare Function GetPrivateProfileInt Lib "Kernel" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal nDefault As Short, ByVal lpFileName As String) As Short
+    Public Declare Function GetProfileInt Lib "kernel32" Alias "GetProfileIntA" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal nDefault As Short) As Short
+    Public Declare Function GetProfileString Lib "kernel32" Alias "GetProfileStringA" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Short) As Short
+    Public Declare Function WriteProfileString Lib "kernel32" Alias "WriteProfileStringA" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpString As String) As Short
+    Public Declare Function GetPrivateProfileInt Lib "kernel32" Alias "GetPrivateProfileIntA" (ByVal lpAppName As String, ByVal lpKeyName As String, ByVal nDefault As Short, ByVal lpFileName As String) As Short
     ''' <summary>
     ''' ANSI entry points. lpReturnedString must be a preallocated buffer of at least nSize
     ''' characters, and the return value is the number of characters copied.
@@ -432,7 +432,7 @@ Partial Module DP
                     oItem = tmpCollect.Item(tmpCollect.count)
                     oItem = Nothing
                 End If
-                frmMain.pubImages.ImgCollection.Remove(tmpCollect.count)
+                tmpCollect.Remove(tmpCollect.count)
             End While
         Else
             tmpCollect.RemoveAll()
@@ -577,7 +577,12 @@ Partial Module DP
         If sFolder = "" OrElse Not System.IO.Directory.Exists(sFolder) Then
             sTemp = System.IO.Path.GetTempFileName()
         Else
-            sTemp = System.IO.Path.Combine(sFolder, System.IO.Path.GetFileName(System.IO.Path.GetTempFileName))
+            Dim sSysTemp As String = System.IO.Path.GetTempFileName
+            sTemp = System.IO.Path.Combine(sFolder, System.IO.Path.GetFileName(sSysTemp))
+            Try
+                System.IO.File.Delete(sSysTemp)
+            Catch ex As Exception
+            End Try
         End If
         If sSuffix = "" Then
             Return sTemp
@@ -897,6 +902,7 @@ L0:
             SaveSetting(SPLicense.RegName, "Settings", "Skin", SkinName)
             mvar_SkinName = SkinName
             fMain.FixLAF()
+            Return True
         Catch ex As Exception
             dpEx(ex, "Unable to set skin to: " & SkinName, False)
         End Try
@@ -1127,7 +1133,7 @@ L0:
     Public Function dpColor(ByVal iRed As Short, ByVal iGreen As Short, ByVal iBlue As Short) As UInteger
         Dim sColor As System.Drawing.Color
         sColor = New System.Drawing.Color
-        System.Drawing.Color.FromArgb(iRed, iGreen, iBlue, 0)
+        sColor = System.Drawing.Color.FromArgb(0, iRed, iGreen, iBlue)
         Return System.Convert.ToUInt32(sColor.ToArgb)
     End Function
     ''' <summary>
@@ -1186,8 +1192,8 @@ L0:
     ''' </summary>
     Public Function dpSafeDelete(ByVal sPreviewPath As String) As Boolean
         If System.IO.File.Exists(sPreviewPath) Then
+            If PreviewInUse = sPreviewPath Then Return False
             Try
-                If PreviewInUse = sPreviewPath Then Return False
                 PreviewInUse = sPreviewPath
                 Dim oInfo As New System.IO.FileInfo(sPreviewPath)
                 If oInfo.Length > 6000000 Then
