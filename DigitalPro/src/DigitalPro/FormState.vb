@@ -66,7 +66,7 @@ Module FormState
         stFileDialog.iFormat = CInt(Val(GetSetting(RegName, "Settings", "FormatIndex", "-1")))
         stFileDialog.lDPI = CInt(Val(GetSetting(RegName, "Settings", "DPI", "300")))
         stFileDialog.lPixels = CInt(Val(GetSetting(RegName, "Settings", "Scale", "2000")))
-        stFileDialog.iDestOption = CInt(Val(GetSetting(RegName, "Settings", "TransientSettings", "FileDestination")))
+        stFileDialog.iDestOption = CInt(Val(GetSetting(RegName, "TransientSettings", "FileDestination")))
 
         ' The submission is not restored; every load starts with an empty string.
         stFileDialog.sSubmission = ""
