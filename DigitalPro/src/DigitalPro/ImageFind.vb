@@ -31,7 +31,7 @@ Friend Class ModifiedDateComparer
         If info1 Is info2 Then Return 0
 
         If TypeOf info1 Is System.IO.DirectoryInfo OrElse TypeOf info2 Is System.IO.DirectoryInfo Then
-            dpLog("Asked to compare directories", CType(info1, System.IO.DirectoryInfo).FullName, False)
+            dpLog("Asked to compare directories", If(TypeOf info1 Is System.IO.DirectoryInfo, CType(info1, System.IO.DirectoryInfo), CType(info2, System.IO.DirectoryInfo)).FullName, False)
             Return 0
         End If
         Dim m_FileInfo1 As MinFileInfo = CType(info1, MinFileInfo)
@@ -81,7 +81,7 @@ Friend Class CreateDateComparer
         End If
 
         If TypeOf info1 Is System.IO.DirectoryInfo OrElse TypeOf info2 Is System.IO.DirectoryInfo Then
-            dpLog("Asked to compare Directories: " & CType(info1, System.IO.DirectoryInfo).FullName, "", False)
+            dpLog("Asked to compare Directories: " & If(TypeOf info1 Is System.IO.DirectoryInfo, CType(info1, System.IO.DirectoryInfo), CType(info2, System.IO.DirectoryInfo)).FullName, "", False)
             Return 0
         End If
         Dim m_FileInfo1 As MinFileInfo = CType(info1, MinFileInfo)
@@ -196,12 +196,12 @@ End Class
 
 Class ImageFind
     Public Shared Function FindDateToday(ByVal fromCollection As XPCollection) As XPCollection
-        Return FindByDateRange(fromCollection, New Date(Now.Year, Now.Month, Now.Day), True, New Date(Now.Year, Now.Month, Now.Day), True)
+        Return FindByDateRange(fromCollection, New Date(Now.Year, Now.Month, Now.Day), True, New Date(Now.Year, Now.Month, Now.Day).AddDays(1), False)
     End Function
 
     Public Shared Function FindDateYesterday(ByVal fromCollection As XPCollection) As XPCollection
-        Dim d = New Date(Now.Ticks).AddDays(-1)
-        Return FindByDateRange(fromCollection, d, True, d, True)
+        Dim d = New Date(Now.Year, Now.Month, Now.Day).AddDays(-1)
+        Return FindByDateRange(fromCollection, d, True, d.AddDays(1), False)
     End Function
 
     Public Shared Function FindDateThisWeek(ByVal fromCollection As XPCollection) As XPCollection
@@ -232,15 +232,16 @@ Class ImageFind
 
     Public Shared Function FindDateThisYear(ByVal fromCollection As XPCollection) As XPCollection
         Dim currentDate = New Date(Now.Ticks)
-        ' Stepping back DayOfYear days keeps the time of day. On 10 February (DayOfYear 41) at
-        ' 14:00 the lower bound is 31 December of the previous year at 14:00.
-        Return FindByDateRange(fromCollection, currentDate.AddDays(-1 * currentDate.DayOfYear), True, currentDate, True)
+        ' The lower bound is midnight on 1 January of the current year, and the range runs
+        ' to now, both inclusive.
+        Return FindByDateRange(fromCollection, New Date(currentDate.Year, 1, 1), True, currentDate, True)
     End Function
 
     Public Shared Function FindDateLastYear(ByVal fromCollection As XPCollection) As XPCollection
         Dim currentDate = New Date(Now.Ticks)
-        ' On 10 February the range runs from 406 days back to 41 days back, both inclusive.
-        Return FindByDateRange(fromCollection, currentDate.AddDays(-1 * (currentDate.DayOfYear + 365)), True, currentDate.AddDays(-1 * currentDate.DayOfYear), True)
+        ' The range runs from midnight on 1 January of last year up to, but not including,
+        ' midnight on 1 January of this year.
+        Return FindByDateRange(fromCollection, New Date(currentDate.Year - 1, 1, 1), True, New Date(currentDate.Year, 1, 1), False)
     End Function
 
     Public Shared Function FindDateByImage(ByVal fromCollection As XPCollection, ByVal eData As ImageMetaData, ByVal Tolerance As TimeSpan) As XPCollection
