@@ -144,6 +144,7 @@ Partial Class LightTable
                 If dbResponse = DialogResult.Cancel Then
                     bValue = False
                 End If
+                fWarning.Dispose()
             End If
 
             If bValue Then
@@ -173,13 +174,14 @@ Partial Class LightTable
     Private Sub btnRotateLeft_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles subRotate.ItemClick, btnRotateLeft.ItemClick, btnRotateRight.ItemClick
         Try
             ' A Nothing tag converts to 0, so the parent subRotate item rotates nothing. Any
-            ' exception is discarded and Finally restores the cursor.
+            ' exception is reported and Finally restores the cursor.
             Dim iRotateDirection As Integer = e.Item.Tag
             If iRotateDirection Then
                 Me.Cursor = Cursors.WaitCursor
                 frmMain.pubImages.RotateSelected(iRotateDirection)
             End If
         Catch ex2 As Exception
+            DP.dpEx(ex2, "Failed to rotate images", True)
         Finally
             Me.Cursor = Cursors.Default
         End Try
@@ -300,11 +302,13 @@ Partial Class LightTable
     Private Sub BarSubItem1_PaintMenuBar(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.BarCustomDrawEventArgs) Handles subLayout.PaintMenuBar
         Dim brushBlue As System.Drawing.SolidBrush = New SolidBrush(Color.Blue)
         e.Graphics.FillRectangle(brushBlue, e.Bounds)
+        brushBlue.Dispose()
 
         ' The gradient runs from fully transparent at the top to blue at the bottom, over the
         ' solid blue fill.
         Dim linGradient As Drawing2D.LinearGradientBrush = New Drawing2D.LinearGradientBrush(e.Bounds, System.Drawing.Color.FromArgb(0, 0, 0, 0), System.Drawing.Color.Blue, Drawing2D.LinearGradientMode.Vertical)
         e.Graphics.FillRectangle(linGradient, e.Bounds)
+        linGradient.Dispose()
         'we've done our backdrop
 
         Dim objBarItem As DevExpress.XtraBars.BarItem
@@ -330,7 +334,12 @@ Partial Class LightTable
         ' "Layout menu".
         sParsedCaption = objBarItem.Caption.Replace("&", "") & " menu"
 
-        e.Graphics.DrawString(sParsedCaption, New System.Drawing.Font("Verdana", 11, System.Drawing.FontStyle.Bold), New SolidBrush(Color.White), RectF, sformat)
+        Dim fontCaption As System.Drawing.Font = New System.Drawing.Font("Verdana", 11, System.Drawing.FontStyle.Bold)
+        Dim brushWhite As System.Drawing.SolidBrush = New SolidBrush(Color.White)
+        e.Graphics.DrawString(sParsedCaption, fontCaption, brushWhite, RectF, sformat)
+        fontCaption.Dispose()
+        brushWhite.Dispose()
+        sformat.Dispose()
         ' Undo the rotation so later painting on this Graphics is not drawn upside down.
         e.Graphics.ResetTransform()
         ' Marking the event handled stops the default menu bar painting from drawing over this
