@@ -698,6 +698,7 @@ Module PSUtil
                 oResults = PSApp.ExecuteAction(PSApp.CharIDToTypeID("Opn "), oDesc, Photoshop.PsDialogModes.psDisplayAllDialogs)
             Catch ex As Exception
                 DP.dpEx(ex, "Failed getting sample image settings", True)
+                Return oResults2
             End Try
 
 
