@@ -37,7 +37,7 @@ Public Module Shoots
 
                     For Each litem In gShoots.ItemLinks
                         ' Windows folder names ignore case, so the caption match ignores case too.
-                        If LCase(litem.Item.Caption) = LCase(fTempInfo.Name) Then
+                        If LCase(litem.Item.Caption) = LCase(System.IO.Path.GetFileNameWithoutExtension(fTempInfo.FullName)) Then
                             Return litem.Item
                         End If
                     Next
