@@ -84,7 +84,7 @@ Class Stats
             For Each adir In shootdirs
                 If dpUtil.Files.DirectoryValid(adir.FullName) Then
                     gStats.AddShoot(False)
-                    gStats.AddUnfiled(UBound(shootdirs) - LBound(shootdirs) + 1, False)
+                    gStats.AddUnfiled(adir.GetFiles().Length, False)
                 End If
             Next
         End If
@@ -100,7 +100,7 @@ Class Stats
             For Each adir In subdirs
                 If dpUtil.Files.DirectoryValid(adir.FullName) Then
                     gStats.AddSubmission(False)
-                    gStats.AddActive(UBound(subdirs) - LBound(subdirs) + 1, False)
+                    gStats.AddActive(adir.GetFiles().Length, False)
                 End If
             Next
         End If
