@@ -66,6 +66,8 @@ Public Module Submissions
         If Not (Directory.Exists(sDirName)) Then
             'create directory
             dInfo = Directory.CreateDirectory(sDirName)
+        Else
+            dInfo = New DirectoryInfo(sDirName)
         End If
 
         'add this project to the group
