@@ -157,7 +157,7 @@ Partial Public Class cSmartTree
                         newname = utility.InputBox("Enter the name for the new keyword: ", "New Keyword Name", "NewKey", True)
                         If newname = "" Then Return
 
-                        Dim testkey As imageDB.Keyword = DPDB.dbSession.FindObject(GetType(imageDB.Category), New DevExpress.Data.Filtering.BinaryOperator("FullPath", newname, DevExpress.Data.Filtering.BinaryOperatorType.Equal))
+                        Dim testkey As imageDB.Keyword = DPDB.dbSession.FindObject(GetType(imageDB.Keyword), New DevExpress.Data.Filtering.BinaryOperator("KeywordName", newname, DevExpress.Data.Filtering.BinaryOperatorType.Equal))
                         ' When a match is found, NewItem stays Nothing, so nothing is created and
                         ' no node gets focus, though the tree still reloads.
                         If testkey IsNot Nothing Then 'This keyword exists
