@@ -28,7 +28,7 @@ Module cardCode
                     If CLng(d.AvailableSpace) + 1000000 > CLng(d.TotalSize) Then
 
                         'Info on the drive
-                        FormatDrive = True
+                        FormatDrive = False
                         ' Sizes are shown in decimal megabytes, and integer division truncates
                         ' them.
                         mb = CLng(d.TotalSize) \ 1000000
