@@ -129,6 +129,8 @@ Friend Class clGPS
                 End While
             Catch ex As Exception
                 dpEx(ex, "Failure reading Track Log", True)
+            Finally
+                LogFile.Close()
             End Try
 
         End If
