@@ -155,13 +155,16 @@ Friend Class clICache
                     wsTemp.Image = tImage.ImageClone()
                     If Not dpImaging.IsValid(wsTemp.Image) Then
                         DP.dpLog("Failed to clone image tImage in BackCacheImage", "", True)
+                        wsTemp.Dispose()
                         Return False
                     End If
                 Else
+                    wsTemp.Dispose()
                     Return False
                 End If
             Catch ex As Exception
                 dpEx(ex, "Failed to clone image for caching", False)
+                wsTemp.Dispose()
                 Return False
             End Try
 
@@ -190,7 +193,7 @@ Friend Class clICache
                 o = PreviewCache.Item(cacheName)
                 If o Is Nothing Then
                     ' Add: first time so store it
-                    StoreImage(wsTemp, sImagePath, iImageType, iQuality)
+                    If StoreImage(wsTemp, sImagePath, iImageType, iQuality) = -102 Then Return False
                     If Not dpImaging.IsValid(wsTemp.Image) Then
                         DP.dpLog("---- Invalid Image in Cache AFTER FIRST Store: " & sImagePath, "", False)
                     Else
@@ -204,7 +207,7 @@ Friend Class clICache
                 ' Only store page if new image is higher quality OR it has been force stored
                 If bForce Or iQuality < cacheElem.iQuality Then
                     ' the element was found so make sure we keep the new one
-                    StoreImage(wsTemp, sImagePath, iImageType, iQuality)
+                    If StoreImage(wsTemp, sImagePath, iImageType, iQuality) = -102 Then Return False
                     If Not dpImaging.IsValid(wsTemp.Image) Then
                         DP.dpLog("---- Invalid Image in Cache AFTER SECOND Store: " & sImagePath, "", False)
                     Else
@@ -257,7 +260,7 @@ Friend Class clICache
         End While
 
         If lDeleteElemFound Then
-            DeleteImage(cacheElemToDelete.CachedPath)
+            dpSafeDelete(cacheElemToDelete.CachedPath)
             PreviewCache.Remove(cacheElemToDelete.sName)
         End If
 
@@ -293,6 +296,7 @@ Friend Class clICache
 
         Catch ex As Exception
             DP.dpEx(ex, "Error in Cache Background Store routine", False)
+            iError = -102
             Return iError
         End Try
 
@@ -309,13 +313,13 @@ Friend Class clICache
                     ele.iQuality = iQuality
                 Case Else
                     Select Case ctlImage.Image.Height
-                        Case -199
+                        Case Is <= 199
                             ' eight image
                             ele.iQuality = dpImaging.imageType.dp_image_thumb_any
-                        Case -399
+                        Case Is <= 399
                             ' quarter image
                             ele.iQuality = dpImaging.imageType.dp_image_thumb_large
-                        Case -2399
+                        Case Is <= 2399
                             ' half image
                             ele.iQuality = dpImaging.imageType.dp_image_half
                         Case Else
