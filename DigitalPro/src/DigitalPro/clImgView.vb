@@ -239,7 +239,7 @@ Friend Class clImgView
         Dim timeMod As Date
 
         sCaption = MakeCaption(cell, tmpimage)
-        sExtraCaption = ""
+        sExtraCaption = sCaption
 
         ' File system values are used only when there is no catalog modified time and at least two
         ' caption lines are shown.
@@ -363,6 +363,7 @@ Friend Class clImgView
             dpLog("==SetBitmap #: " & cell.ToString & " to: " & lBM.ToString, "", False)
             SafeSetCell(CShort(cell), lBM, sCaption, liData, "")
             winCode.DeleteObject(lBM)
+            pImageBM.Dispose()
         Catch ex As Exception
             dpEx(ex, "Error setting bitmap for cell: " & cell.ToString, True)
         End Try
@@ -1017,7 +1018,7 @@ Friend Class clImgView
 
                             ' The trailing separator keeps the Like pattern inside this folder.
                             ' "C:\Photos" becomes "C:\Photos\%", which matches C:\Photos\a.jpg but
-                            ' not C:\Photos2\a.jpg. Files in subfolders still match.
+                            ' not C:\Photos2\a.jpg. Files in subfolders are left out by the query below.
                             If Right(sDir, 1) <> System.IO.Path.DirectorySeparatorChar Then
                                 sDir = sDir & System.IO.Path.DirectorySeparatorChar
                             End If
@@ -1034,7 +1035,7 @@ Friend Class clImgView
                         If iTotal > 0 Then
                             ' With no image files there is no catalog query. The capture branch
                             ' below then fails inside its Try, and only the log shows it.
-                            p_Images = New DevExpress.Xpo.XPCollection(DP.DPDB.dbSession, GetType(imageDB.ImageMetaData), New DevExpress.Data.Filtering.BinaryOperator("FullPath", sPath, DevExpress.Data.Filtering.BinaryOperatorType.Like), psortFiles)
+                            p_Images = New DevExpress.Xpo.XPCollection(DP.DPDB.dbSession, GetType(imageDB.ImageMetaData), New DevExpress.Data.Filtering.GroupOperator(DevExpress.Data.Filtering.GroupOperatorType.And, New DevExpress.Data.Filtering.BinaryOperator("FullPath", sPath, DevExpress.Data.Filtering.BinaryOperatorType.Like), New DevExpress.Data.Filtering.NotOperator(New DevExpress.Data.Filtering.BinaryOperator("FullPath", sPath & System.IO.Path.DirectorySeparatorChar & "%", DevExpress.Data.Filtering.BinaryOperatorType.Like))), psortFiles)
                         Else
                             p_Images = Nothing
                         End If
@@ -1536,7 +1537,7 @@ Friend Class clImgView
                         imagesIndex = imagesIndex + 1
                         Exit For
 
-                    ElseIf tMeta.FileCreated >= fInfo.CreationTime Then
+                    ElseIf tMeta.FileModifiedUTC >= fInfo.LastWriteTimeUtc Then
                         pImage.Cataloged = "No"
                         Exit For
 
@@ -1551,7 +1552,7 @@ Friend Class clImgView
                         imagesIndex = imagesIndex + 1
                         Exit For
 
-                    ElseIf tMeta.FileCreated <= fInfo.CreationTime Then
+                    ElseIf tMeta.FileModifiedUTC <= fInfo.LastWriteTimeUtc Then
                         pImage.Cataloged = "No"
                         Exit For
 
@@ -1996,6 +1997,9 @@ Friend Class clImgView
                                 sTDegrees = New StringBuilder(Str(tImage.Meta.Rotation - 90))
                             End If
 
+                        Case 180
+                            sTDegrees = New StringBuilder(Str((tImage.Meta.Rotation + 180) Mod 360))
+
                     End Select
 
                     tImage.WriteTag(dpImgTags.TAG_ORIENTATION, CInt(Val(sTDegrees.ToString)), "", True, False)
@@ -2009,6 +2013,7 @@ Friend Class clImgView
                 hBmp = HBitmap(tmpImage)
                 tmpImage.Image.Dispose()
                 tmpImage.Dispose()
+                tmpImage = New dpWorkspace
 
                 ' The cell's user data is the key, so the image is fetched again from the cell
                 ' rather than from the selection entry.
@@ -2832,10 +2837,6 @@ errHandler:
                 Static m As Reflection.MethodInfo = t.GetMethod("SetCellGlyph")
 
                 Static o(m.GetParameters().Length - 1) As Object
-                o(0) = iCell
-                o(1) = iOnOff
-                o(2) = eGlyph
-                o(3) = eGlyph
 
                 If MyGeneration >= 0 AndAlso Not CheckLTGeneration(MyGeneration) Then
                     Exit Sub
@@ -2843,6 +2844,10 @@ errHandler:
 
                 If ImgList.Visible Then
                     SyncLock frmMain.pubImages.ImgList
+                        o(0) = iCell
+                        o(1) = iOnOff
+                        o(2) = eGlyph
+                        o(3) = eGlyph
                         m.Invoke(ImgList, o)
                     End SyncLock
                 Else
@@ -3006,7 +3011,8 @@ errHandler:
                 End If
 
                 If confirmAns = DialogResult.Cancel Then
-                    Return False
+                    confirmDeleteMode.Dispose()
+                    Return True
                 End If
 
                 If confirmDeleteMode.radioViewAndFile.Checked Then
@@ -3089,11 +3095,11 @@ errHandler:
 
                         DP.dpLog("Delete Selected: After DELETE FILE", "", False)
 
-                        targetImage.DeleteSideCars(bRecycle)
+                        If displayMode = "Folder" OrElse bRemove Then targetImage.DeleteSideCars(bRecycle)
 
                         ' With Raw+JPEG pairing on, the raw twin is removed along with the JPEG,
                         ' recycled or deleted according to bRecycle.
-                        If DP.dpSettings_Renamed.bJPEGRaw Then
+                        If DP.dpSettings_Renamed.bJPEGRaw AndAlso (displayMode = "Folder" OrElse bRemove) Then
                             Dim strRaw As String
 
                             strRaw = targetImage.HasRaw(False)
@@ -3120,7 +3126,7 @@ errHandler:
 
                     DP.dpLog("Delete Selected: Before DELETE META", "", False)
 
-                    If Not targetImage.Meta Is Nothing Then
+                    If Not targetImage.Meta Is Nothing AndAlso Not tRecord Is Nothing AndAlso tRecord.sFullPath = targetImage.sFullPath Then
                         targetImage.Meta.CleanDelete(True)
                     End If
 
