@@ -48,8 +48,11 @@ Partial Friend Class ctlFileCabinet
                 ' If the file is missing, CustomDriveList keeps whatever it held before.
                 If System.IO.File.Exists(LoadFile) Then
                     Dim r As TextReader = New StreamReader(LoadFile)
-                    CustomDriveList = xs.Deserialize(r)
-                    r.Close()
+                    Try
+                        CustomDriveList = xs.Deserialize(r)
+                    Finally
+                        r.Close()
+                    End Try
                 Else
                 End If
             Catch ex As Exception
@@ -191,7 +194,7 @@ Partial Friend Class ctlFileCabinet
                 Case FileHereCaption
                     ' This cast assumes the parent form is a frmMain. Any other parent throws here
                     ' and lands in the Catch below.
-                    CType(Me.ParentForm, frmMain).LaunchFrmFileDialog("", Nothing)
+                    CType(Me.ParentForm, frmMain).LaunchFrmFileDialog(e.Node.Path, Nothing)
                 Case PrintSFLCaption
                     dpOffice.officePrintSFL(e.Node.Path)
             End Select
@@ -309,6 +312,7 @@ Partial Friend Class ctlFileCabinet
                         Directory.Move(strDir, Path.Combine(DestFolder, Path.GetFileName(strDir)))
                     Catch ex As Exception
                         DP.dpEx(ex, "Unable to move directory: " + strDir + " to: " + DestFolder, True)
+                        Continue For
                     End Try
 
                     Dim xpColFolderImages As DevExpress.Xpo.XPCollection = DP.DPDB.ListFolder(strDir)
