@@ -69,7 +69,7 @@ Partial Public Class ctlIPTCEditor
 					'                   If any other control on the form has this tab index, set the focus to it
 					If Me.Controls(I).TabIndex = tIndex And Me.Controls(I).TabIndex < 20 Then
 						If TypeOf Me.Controls(I) Is System.Windows.Forms.Label Or TypeOf Me.Controls(I) Is System.Windows.Forms.TextBox Then
-							EditControl(Me.Controls(I), txtEdit.Text)
+							Me.Controls(I).Focus()
 						Else
 							Me.Controls(I).Focus()
 						End If
@@ -266,9 +266,9 @@ Partial Public Class ctlIPTCEditor
 		' return without changing anything.
 		Static dy As Boolean
 
+		If dy Then Exit Sub
+		dy = True
 		Try
-			If dy Then Exit Sub
-			dy = True
 			If dControl.SelectedIndex >= 0 Then
 				If TypeOf dControl Is System.Windows.Forms.ComboBox Then
 					' "...add to list" is a marker item. The new term replaces it at the same
@@ -281,6 +281,7 @@ Partial Public Class ctlIPTCEditor
 								sAddTerm = dControl.Text
 							Else
 								DevExpress.XtraEditors.XtraMessageBox.Show("Please enter a term or phrase you want to add to the list.")
+								Exit Sub
 							End If
 						End If
 						I = dControl.SelectedIndex
@@ -421,8 +422,9 @@ Partial Public Class ctlIPTCEditor
 
 		Try
 			treeXMP.Nodes.Clear()
+			If pImage Is Nothing Then pImage = mImage
 
-			If Not pImage Is Nothing Then
+			If Not pImage Is Nothing AndAlso Not pImage.Meta Is Nothing Then
 				' LoadXMP is called only when no raw XMP is held yet. If it returns False, the
 				' tree stays empty.
 				If Not pImage.Meta.XMP.RawData Is Nothing OrElse pImage.LoadXMP() Then
@@ -440,7 +442,7 @@ Partial Public Class ctlIPTCEditor
 			SetUserInterfaceXMP(newEstruct, bBatch)
 
 		Catch ex As Exception
-			dpEx(ex, "Unable to load XMP data for image: " & pImage.sFullPath, False)
+			dpEx(ex, "Unable to load XMP data for image: " & If(pImage Is Nothing, "", pImage.sFullPath), False)
 		End Try
 
 		' Binding the controls can raise change events, so the edited flags are cleared last. That
@@ -519,6 +521,7 @@ Partial Public Class ctlIPTCEditor
 					ctlIPTCDateTime.Visible = True
 				ElseIf newEstruct.EXIF IsNot Nothing AndAlso newEstruct.EXIF.DateTime <> "" Then
 					ctlIPTCDateTime.DateTime = dpMakeDate(newEstruct.EXIF.DateTime)
+					ctlIPTCDateTime.Visible = True
 				Else
 					ctlIPTCDateTime.Visible = False
 				End If
