@@ -240,10 +240,10 @@ Partial Public Class ctlIPTCEditor
                 If Me.ctlEdited.TabIndex <> 19 Then
                     For iKeyIndex = 0 To iEnd
                         If Me.Controls(iKeyIndex).TabIndex = iNextTab And Me.Controls(iKeyIndex).TabIndex < 20 Then
-                            ' Labels and plain text boxes are edited through the shared inline
-                            ' box. Any other control only receives focus.
+                            ' Every control, labels and plain text boxes included, only receives
+                            ' focus.
                             If TypeOf Me.Controls(iKeyIndex) Is Label Or TypeOf Me.Controls(iKeyIndex) Is TextBox Then
-                                EditControl(Me.Controls(iKeyIndex), Me.txtEdit.Text)
+                                Me.Controls(iKeyIndex).Focus()
 
                             Else
                                 Me.Controls(iKeyIndex).Focus()
@@ -463,6 +463,7 @@ Partial Public Class ctlIPTCEditor
                 End If
             End If
         Catch eX As Exception
+            dpEx(eX, "Failed loading IPTC template", True)
         End Try
     End Sub
 
@@ -487,6 +488,7 @@ Partial Public Class ctlIPTCEditor
                 SaveToXMPFile(dlgSave.FileName)
             End If
         Catch eX As Exception
+            dpEx(eX, "Failed saving IPTC template", True)
         End Try
     End Sub
 
@@ -528,7 +530,7 @@ Partial Public Class ctlIPTCEditor
             End If
 
         Catch eX As Exception
-            dpEx(eX, "Error loading from XMP file: " & sFileName, False)
+            dpEx(eX, "Error loading from XMP file: " & sFileName, True)
 
         Finally
             ' The panel is flagged as edited even if the load failed partway.
