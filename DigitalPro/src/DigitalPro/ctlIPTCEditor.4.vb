@@ -35,8 +35,9 @@ Partial Public Class ctlIPTCEditor
 
             xmp.WriteToXMP(Me.newEstruct, doc)
             doc.Save(sFileName)
+            Return True
         Catch ex As Exception
-            DP.dpEx(ex, "Error saving to XMP file: " & sFileName, False)
+            DP.dpEx(ex, "Error saving to XMP file: " & sFileName, True)
         End Try
 
 
@@ -104,6 +105,7 @@ Partial Public Class ctlIPTCEditor
         For i = 0 To lstIPTCKeywords.Items.Count - 1
             iniCode.iniKeySet(sFileName, "IPTC_Info", "Keyword" & i.ToString, CStr(lstIPTCKeywords.Items(i)))
         Next
+        iniCode.iniKeySet(sFileName, "IPTC_Info", "Keyword" & lstIPTCKeywords.Items.Count.ToString, "")
     End Function
 #End Region
 
@@ -441,10 +443,14 @@ Partial Public Class ctlIPTCEditor
         ' A value typed into the lookup that is not in its list becomes a new Scene in the shared
         ' database session and is added to the XMP data.
         Me.newEstruct.XMP.AddScene(New imageDB.Scene(DP.DPDB.dbSession, e.DisplayValue.ToString()), True, False)
+        e.Handled = True
+        bEdited = True
     End Sub
 
     Private Sub lookupEditSubject_ProcessNewValue(ByVal sender As System.Object, ByVal e As DevExpress.XtraEditors.Controls.ProcessNewValueEventArgs) Handles lookupEditSubject.ProcessNewValue
         Me.newEstruct.XMP.AddSubject(New imageDB.SubjectCode(DP.DPDB.dbSession, e.DisplayValue.ToString()), True, False)
+        e.Handled = True
+        bEdited = True
     End Sub
 
 
