@@ -2,7 +2,7 @@ Namespace DigitalPro
 Module device
 
    Structure DISK_GEOMETRY
-       Dim Cylinders As Decimal
+       Dim Cylinders As Int64
        Dim MediaType As Int32
        Dim TracksPerCylinder As Int32
        Dim SectorsPerTrack As Int32
