@@ -183,9 +183,8 @@ Friend Class dpMeta
 
             If Not XMPDocument Is Nothing Then
                 Dim mvar_xmpString As String = XMPDocument.OuterXml
-                ' Encoding.ASCII replaces every non-ASCII character with "?". For example, "café"
-                ' is stored as "caf?".
-                XMPData = System.Text.Encoding.ASCII.GetBytes(mvar_xmpString)
+                ' The XMP text is buffered as UTF-8 bytes, so non-ASCII characters are kept.
+                XMPData = System.Text.Encoding.UTF8.GetBytes(mvar_xmpString)
             End If
         Catch ex As Exception
             DP.dpEx(ex, "Unable to get XMP data from filename: " + mvar_FileName, False)
@@ -342,9 +341,8 @@ Friend Class dpMeta
         '  to the collection just after reading it from the original jpg or tiff file.
         If Not mvar_tiffDirectory Is Nothing AndAlso Not XMPDocument Is Nothing Then
             Dim mvar_xmpString As String = XMPDocument.OuterXml
-            ' The same ASCII encoding applies here, so non-ASCII captions or keywords reach tag
-            ' 700 as "?".
-            Dim mvar_xmpDataBlock() As Byte = System.Text.Encoding.ASCII.GetBytes(mvar_xmpString)
+            ' The same UTF-8 encoding applies here, so captions and keywords reach tag 700 intact.
+            Dim mvar_xmpDataBlock() As Byte = System.Text.Encoding.UTF8.GetBytes(mvar_xmpString)
             mvar_tiffDirectory.Tags.Add(New Atalasoft.Imaging.Metadata.TiffTag(700, mvar_xmpDataBlock, TiffTagDataType.Byte))
         End If
 
@@ -399,6 +397,7 @@ Friend Class dpMeta
                             ' file onto the original path.
                             tmpFS.Close()
                             System.IO.File.Move(mvar_targetFile, sFname)
+                            Return True
 
                         Catch ex As Exception
                             DP.dpEx(ex, "Failed to save TIFF data to: " + mvar_targetFile, False)
@@ -540,14 +539,19 @@ Friend Class dpMeta
         If Not EXIFTags Is Nothing Then
 
             'Dimensions should be in the Exif header(s)
-            Dim newWidth As Short
-            Dim newHeight As Short
+            Dim newWidth As Object
+            Dim newHeight As Object
+            Dim dimType As TiffTagDataType = TiffTagDataType.Short
 
-            ' Option Strict Off lets Integer convert to Short implicitly, but the conversion is
-            ' still checked. A width or height above 32767 raises OverflowException, and nothing
-            ' in this method catches it.
-            newWidth = width
-            newHeight = height
+            ' Sizes that fit in 16 bits are stored as Short; larger sizes are stored as Long.
+            If width > Short.MaxValue OrElse height > Short.MaxValue Then
+                newWidth = width
+                newHeight = height
+                dimType = TiffTagDataType.Long
+            Else
+                newWidth = CShort(width)
+                newHeight = CShort(height)
+            End If
 
             Dim tFound As ExifTag
             Dim tFound1 As ExifTag
@@ -559,9 +563,8 @@ Friend Class dpMeta
             If tFound1 Is Nothing Then tFound1 = EXIFTags.LookupTag(ExifTagID.PixelYDimension, ExifTagIfd.Primary)
 
             If tFound Is Nothing Then
-                ' Missing dimension tags are created in the Exif IFD as Short, so the size stays
-                ' within the 16-bit range noted above.
-                tFound = New ExifTag(ExifTagID.PixelXDimension, ExifTagIfd.Exif, newWidth, TiffTagDataType.Short)
+                ' Missing dimension tags are created in the Exif IFD with the type chosen above.
+                tFound = New ExifTag(ExifTagID.PixelXDimension, ExifTagIfd.Exif, newWidth, dimType)
                 EXIFTags.Add(tFound)
                 blnChanged = True
             Else
@@ -576,7 +579,7 @@ Friend Class dpMeta
             End If
 
             If tFound1 Is Nothing Then
-                tFound1 = New ExifTag(ExifTagID.PixelYDimension, ExifTagIfd.Exif, newHeight, TiffTagDataType.Short)
+                tFound1 = New ExifTag(ExifTagID.PixelYDimension, ExifTagIfd.Exif, newHeight, dimType)
                 EXIFTags.Add(tFound1)
                 blnChanged = True
             Else
