@@ -37,36 +37,36 @@ Friend Class dpRaw
             Next
             Dim i1 As Integer = 65
             Dim v As Char = mvar_NEFD1.Chars(i1)
-            For i As Integer = (i1 + 1) To (i1 + 1 + 123)
-                ' Each segment adds a rounded rise to the entry at i1. For example, i = i1 + 124
-                ' adds CInt(124 / 2.4118) = 51.
+            For i As Integer = (i1 + 1) To (i1 + 123)
+                ' Each segment adds a rounded rise to the entry at i1. For example, i = i1 + 123
+                ' adds CInt(123 / 2.4118) = 51.
                 mvar_NEFD1 = mvar_NEFD1.Append(Chr(Asc(v) + CInt((i - i1) / 2.411764705882353)), 1)
             Next
             i1 = i1 + 123
             v = mvar_NEFD1.Chars(i1)
-            For i As Integer = (i1 + 1) To (i1 + 1 + 125)
+            For i As Integer = (i1 + 1) To (i1 + 125)
                 mvar_NEFD1 = mvar_NEFD1.Append(Chr(Asc(v) + CInt((i - i1) / 3.4722222222222223)), 1)
             Next
             i1 = i1 + 125
             v = mvar_NEFD1.Chars(i1)
-            For i As Integer = (i1 + 1) To (i1 + 1 + 132)
+            For i As Integer = (i1 + 1) To (i1 + 132)
                 mvar_NEFD1 = mvar_NEFD1.Append(Chr(Asc(v) + CInt((i - i1) / 5.739130434782608)), 1)
             Next
             i1 = i1 + 132
             ' mvar_NEFD1 is already non-null here, so reading through NEFD1 does not rerun
             ' InitRamps.
             v = NEFD1.Chars(i1)
-            For i As Integer = (i1 + 1) To (i1 + 1 + 272)
+            For i As Integer = (i1 + 1) To (i1 + 272)
                 mvar_NEFD1 = mvar_NEFD1.Append(Chr(Asc(v) + CInt((i - i1) / 8.0)), 1)
             Next
             i1 = i1 + 272
             v = mvar_NEFD1.Chars(i1)
-            For i As Integer = (i1 + 1) To (i1 + 1 + 431)
+            For i As Integer = (i1 + 1) To (i1 + 431)
                 mvar_NEFD1 = mvar_NEFD1.Append(Chr(Asc(v) + CInt((i - i1) / 11.972222222222221)), 1)
             Next
             i1 = i1 + 431
             v = mvar_NEFD1.Chars(i1)
-            For i As Integer = (i1 + 1) To (i1 + 1 + 648)
+            For i As Integer = (i1 + 1) To (i1 + 648)
                 mvar_NEFD1 = mvar_NEFD1.Append(Chr(Asc(v) + CInt((i - i1) / 30.857142857142858)), 1)
             Next
             i1 = i1 + 648
