@@ -14,9 +14,9 @@ Namespace DigitalPro.dpUtil
         <StructLayout(LayoutKind.Sequential)> _
         Private Structure SECURITY_ATTRIBUTES
 
-            Public Const nLength As Integer = 12
+            Public nLength As Integer
 
-            Public lpSecurityDescriptor As Integer
+            Public lpSecurityDescriptor As IntPtr
             Public bInheritHandle As Integer
 
         End Structure
@@ -68,6 +68,7 @@ Namespace DigitalPro.dpUtil
             End If
 
             lpFileMappigAttributes = New SECURITY_ATTRIBUTES()
+            lpFileMappigAttributes.nLength = Marshal.SizeOf(GetType(SECURITY_ATTRIBUTES))
 
             ' A handle of -1 asks Windows for page-file backing instead of a disk file. Filename
             ' is the mapping object's name, and if that name already exists the existing mapping
