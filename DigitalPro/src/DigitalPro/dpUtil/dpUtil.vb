@@ -113,13 +113,13 @@ Friend Class LoadCard
             Else
 
             End If
-            If (Not PrevInstancesList Is Nothing) AndAlso args.Length = 0 Then
+            If (Not PrevInstancesList Is Nothing) AndAlso (args.Length = 0 OrElse args(0) = "") Then
                 Dim resp As DialogResult = New DialogResult
                 resp = XtraMessageBox.Show("There is already another instance of DigitalPro running. Do you wish to switch to it?", "Second Instance of DigitalPro", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End
             End If
             If args.Length > 0 AndAlso args(0) = "/LoadCard" Then
-                If Not PrevInstancesList Is Nothing Then
+                If Not PrevInstancesList Is Nothing AndAlso PrevInstancesList.Count > 0 Then
                     Dim CurrLoadCardArg As String = ""
                     ' The drive argument is optional.
                     If args.Length > 1 AndAlso args(1) <> "" Then
@@ -398,9 +398,13 @@ Friend Class Files
                 Exit Function
             End If
 
-            If System.IO.Path.GetDirectoryName(Path).Length > 13 Then
+            Dim sParent As String = System.IO.Path.GetDirectoryName(Path)
+            If Not sParent Is Nothing AndAlso System.IO.Path.IsPathRooted(sParent) Then
+                sParent = sParent.Substring(System.IO.Path.GetPathRoot(sParent).Length)
+            End If
+            If Not sParent Is Nothing AndAlso sParent.Length > 13 Then
                 ' 13 is the length of "SYSTEM VOLUME", compared without regard to case.
-                If UCase(System.IO.Path.GetDirectoryName(Path).Substring(0, 13)) = "SYSTEM VOLUME" Then
+                If UCase(sParent.Substring(0, 13)) = "SYSTEM VOLUME" Then
                     DirectoryValid = False
                     Exit Function
                 End If
