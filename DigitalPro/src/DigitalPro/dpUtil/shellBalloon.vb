@@ -12,6 +12,7 @@ Friend Class ShellBalloon
     Private m_BalloonText As String
     Private m_BalloonTitle As String
     Private Shared HandlerOkay As Boolean = False
+    Private Shared ImageOkay As Boolean = False
 
     Friend Sub New(ByVal BalloonType As String, ByVal BalloonText As String, ByVal BalloonTitle As String)
         m_BalloonText = BalloonText
@@ -24,6 +25,7 @@ Friend Class ShellBalloon
                 ' same handler.
                 AddHandler NotifyIcon.Click, AddressOf Me.NotifyIconClickHandler
                 AddHandler NotifyIcon.BalloonUserClick, AddressOf Me.NotifyIconClickHandler
+                HandlerOkay = True
             End If
         Catch ex As Exception
             DP.dpEx(ex, "Failed to add handler for balloon click", False)
@@ -37,7 +39,10 @@ Friend Class ShellBalloon
 
 
             ' Show selects index 0, so this image must be first in the list.
-            NotifyIcon.ImageList.Add(objImage)
+            If Not ImageOkay Then
+                NotifyIcon.ImageList.Add(objImage)
+                ImageOkay = True
+            End If
         Catch ex As Exception
             DP.dpEx(ex, "Failed to initialized shell notify Balloon", False)
         End Try
