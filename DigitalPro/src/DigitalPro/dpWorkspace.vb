@@ -102,9 +102,10 @@ Friend Class dpWorkspace
                 Me.Image = AtalaImage.FromHBitmap(New System.IntPtr(lBitmap))
                 dpLog("End Workspace", "", False)
             Catch ex As System.Exception
-                ' A failed conversion is logged, not rethrown, so Me.Image keeps whatever it held
-                ' before. Callers must check the image rather than rely on an exception.
+                ' A failed conversion is logged and then rethrown, so callers do not go on with
+                ' whatever Me.Image held before.
                 dpEx(ex, "Failed to create image workspace for NEF file.", False)
+                Throw
             End Try
             Return
 
@@ -172,8 +173,9 @@ Friend Class dpWorkspace
 
                             ' This is the last resort for this branch. The decoder stream is
                             ' closed first, then GDI+ reads the file by name.
-                            Dim b As New Bitmap(sFileName)
-                            Me.Image = AtalaImage.FromBitmap(b)
+                            Using b As New Bitmap(sFileName)
+                                Me.Image = AtalaImage.FromBitmap(b)
+                            End Using
 
                             Return 0
                         Catch ex2 As System.Exception
@@ -184,6 +186,7 @@ Friend Class dpWorkspace
 
                 Catch ex As System.Exception
                     dpEx(ex, "Failed using TIFF/NEF reader on: " & sFileName, False)
+                    Return -119
                 Finally
                     If Not strmImage Is Nothing Then
                         strmImage.Close()
@@ -206,6 +209,7 @@ Friend Class dpWorkspace
                         Dim bFast As Boolean = False
                         Try
                             Dim tFile As String = IO.Path.GetTempFileName
+                            IO.File.Delete(tFile)
 
                             If dpImaging.TIFFReadRegion Then
                                 'Regional read, scaled to the display quality
@@ -692,7 +696,9 @@ Friend Class dpWorkspace
                                     ' EXIF orientation 8 is turned by -90.
                                     Case 8
                                         ApplyCommand(New ImageProcessing.Transforms.RotateCommand(-90))
-                                    Case 2, 6
+                                    Case 6
+                                        ApplyCommand(New ImageProcessing.Transforms.RotateCommand(90))
+                                    Case 2
                                         ApplyCommand(New ImageProcessing.Transforms.RotateCommand(0))
                                     Case Else
                                 End Select
@@ -1216,7 +1222,7 @@ Friend Class dpWorkspace
 
                 Return -10
             Catch ex2 As System.Exception
-                dpEx(ex, "Failed in imgbitmap load of: " & sFileName, False)
+                dpEx(ex2, "Failed in imgbitmap load of: " & sFileName, False)
                 Return -20
             End Try
         End Try
