@@ -42,11 +42,18 @@ Partial Module exifCode
 
 					Try
 						lRet = exifRationalLoad(ctlEXIF, ifd, thisE)
-						eStruct.EXIF.lShutter.Numerator = 1
 						' The APEX shutter value is stored as a power of two, so the exposure
-						' becomes 1 / 2^(N/D). For example, 7/1 gives 1/128 s. If the load or the
-						' maths throws, the shutter is set to 0/1.
-						eStruct.EXIF.lShutter.Denominator = Math.Pow(2, thisE.Numerator / thisE.Denominator)
+						' becomes 1 / 2^(N/D), or 2^(-N/D) / 1 when N/D is negative. For example,
+						' 7/1 gives 1/128 s. If the load or the maths throws, the shutter is set
+						' to 0/1.
+						Dim dTv As Double = thisE.Numerator / thisE.Denominator
+						If dTv >= 0 Then
+							eStruct.EXIF.lShutter.Numerator = 1
+							eStruct.EXIF.lShutter.Denominator = Math.Pow(2, dTv)
+						Else
+							eStruct.EXIF.lShutter.Numerator = Math.Pow(2, -dTv)
+							eStruct.EXIF.lShutter.Denominator = 1
+						End If
 
 					Catch ex As Exception
 						eStruct.EXIF.lShutter.Numerator = 0
