@@ -210,7 +210,7 @@ Partial Module exifCode
 
         Select Case sIn
             Case 0 : Return "Un-Identified"
-            Case 1 : Return "Center-weighted"
+            Case 1 : Return "Average"
             Case 2 : Return "Ave. Center-weighted"
             Case 3 : Return "Spot"
             Case 4 : Return "Multi-Spot"
@@ -235,7 +235,7 @@ Partial Module exifCode
         LSB = sIn And &H2FFS '767
         sLower = ovr And LSB
         MSB = &HFF00S '-256
-        Return CType((sIn And sLower) * &H100S, Short) + CType((sIn And MSB) \ &H100S, Short)
+        Return ((sIn And sLower) << 8) Or ((sIn >> 8) And &HFFS)
 
     End Function
 
@@ -334,7 +334,7 @@ Partial Module exifCode
             End If
         ElseIf ((rOne > 10000) And rTwo < -10000) Or ((rOne < -10000) And rTwo > 10000) Then
             'Second, one above the other
-            If (Math.Abs(rOne) - Math.Abs(rTwo)) < 10 Then
+            If Math.Abs(Math.Abs(rOne) - Math.Abs(rTwo)) < 10 Then
                 rOne = -1
                 rTwo = 1
             End If
@@ -427,11 +427,11 @@ Partial Module exifCode
         ' South and west references make the coordinate negative, so latitude 45.5 with ref "S" is
         ' sent as lat=-45.5.
         If LCase(Trim(eStruct.GPS.sGPSLatRef)) = "s" Then sBrowse &= "-"
-        sBrowse &= eStruct.GPS.GPSLatitude.ToString
+        sBrowse &= eStruct.GPS.GPSLatitude.ToString(System.Globalization.CultureInfo.InvariantCulture)
 
         sBrowse &= "&lon="
         If LCase(Trim(eStruct.GPS.sGPSLongRef)) = "w" Then sBrowse &= "-"
-        sBrowse &= CStr(eStruct.GPS.GPSLongitude)
+        sBrowse &= eStruct.GPS.GPSLongitude.ToString(System.Globalization.CultureInfo.InvariantCulture)
 
         webBrowseURL(sBrowse)
 
@@ -491,7 +491,7 @@ Partial Module exifCode
             Case ExposureProgram.EP_Shutter : Return "Shutter priority"
             Case ExposureProgram.EP_Action : Return "Action program"
             Case ExposureProgram.EP_Portrait : Return "Portrait program"
-            Case ExposureProgram.EP_Creative : Return "Landscape program"
+            Case ExposureProgram.EP_Creative : Return "Creative program"
             Case ExposureProgram.CanonAuto : Return "Auto"
             Case ExposureProgram.CanonBW : Return "Black & White"
             Case Else : Return ""
@@ -519,7 +519,7 @@ Partial Module exifCode
         Try
 
             If DP.dpIsNEF(eMeta.FullPath) Then
-                IPTCWriteFile(eMeta, eMeta, eMeta.FullPath, bBatch, bSync)
+                WriteMetaDataToFile = IPTCWriteFile(eMeta, eMeta, eMeta.FullPath, bBatch, bSync)
                 If eMeta.SideCar Then oTmp.XMPWriteFile(eMeta, eMeta, bBatch, bSync, ourSession)
             ElseIf DP.dpIsTIFF(eMeta.FullPath) Then
                 Dim mta As DigitalPro.dpMeta = Nothing
@@ -527,17 +527,18 @@ Partial Module exifCode
                     mta = New dpMeta(oTmp)
                     mta.GetStandardTags()
                     mta.UpdateStandardTags(eMeta)
-                    mta.SafeSave(True)
+                    WriteMetaDataToFile = mta.SafeSave(True)
                     mta.Close()
+                    mta = Nothing
                 Catch exi As Exception
                     DP.dpEx(exi, "Failed to update iptc for tiff file: " & eMeta.FullPath, False)
                     Exit Function
                 Finally
-                    mta.Close()
+                    If mta IsNot Nothing Then mta.Close()
                 End Try
 
             Else
-                IPTCWriteFile(eMeta, eMeta, eMeta.FullPath, bBatch, bSync)
+                WriteMetaDataToFile = IPTCWriteFile(eMeta, eMeta, eMeta.FullPath, bBatch, bSync)
                 If eMeta.SideCar Then oTmp.XMPWriteFile(eMeta, eMeta, bBatch, bSync, ourSession)
             End If
 
@@ -651,11 +652,13 @@ Partial Module exifCode
                 ' under 9,000,000 bytes, and the original is left untouched.
                 If iCap.Length < 0.9 * iInfo.Length Then
                     dpLog("Panic: Created Runt captioned file from: " & sFileName, , True)
+                    If File.Exists(sVAC) Then File.Delete(sVAC)
                     IPTCWriteFile = False 'We know exif is okay
                     Exit Function
                 End If
             Catch ex As Exception
                 dpEx(ex, "Not able to modify IPTC info for: " & sFileName & " with exc: " & ex.ToString)
+                If File.Exists(sVAC) Then File.Delete(sVAC)
                 Return False
             Finally
                 ' This Finally closes the control before the copy step, so the original is
