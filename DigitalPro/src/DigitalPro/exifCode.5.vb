@@ -254,7 +254,7 @@ Partial Module exifCode
             tmpString = " " + displayNormalRational(eStruct.EXIF.lShutter) + "s, at f/" + displayRational(eStruct.EXIF.lFStop) + tmpJoiner + "E.Comp:" + displayRational(eStruct.EXIF.lEComp) + tmpJoiner + displayRational(eStruct.EXIF.lFocal) + "mm" + tmpJoiner _
              + "WB: " + eStruct.EXIF.WB + Str(eStruct.EXIF.WBAdj) + "."
             tmpString = tmpString + tmpJoiner + "ISO: " + Format(eStruct.EXIF.NikonISO, "") + tmpJoiner + "Tone: " + eStruct.EXIF.Tone + tmpJoiner + "Sharp: " _
-             + eStruct.EXIF.Sharpen + tmpJoiner + "Camera: " + eStruct.EXIF.Model + "on: " + eStruct.EXIF.DateTime
+             + eStruct.EXIF.Sharpen + tmpJoiner + "Camera: " + eStruct.EXIF.Model + " on: " + eStruct.EXIF.DateTime
             Return tmpString
         Else
             Return "No Shooting Data."
@@ -323,11 +323,11 @@ Partial Module exifCode
         offset = tTZ.GetUtcOffset(vDateOrig)
 
         If offset.Ticks < 0 Then
-            ' Only whole hours are kept, because \ 60 drops the minutes: +05:30 gives "+0500". A
+            ' Hours and minutes are both kept: +05:30 gives "+0530". A
             ' zero offset takes the "+" branch and gives "+0000".
-            sTime = sTime + "-" + Format(((Math.Abs(CLng(offset.TotalMinutes)) \ 60) * 100), "0000")
+            sTime = sTime + "-" + Format(((Math.Abs(CLng(offset.TotalMinutes)) \ 60) * 100) + (Math.Abs(CLng(offset.TotalMinutes)) Mod 60), "0000")
         Else
-            sTime = sTime + "+" + Format(((Math.Abs(CLng(offset.TotalMinutes)) \ 60) * 100), "0000")
+            sTime = sTime + "+" + Format(((Math.Abs(CLng(offset.TotalMinutes)) \ 60) * 100) + (Math.Abs(CLng(offset.TotalMinutes)) Mod 60), "0000")
         End If
         eStruct.IPTC.Creation_Time = sTime
         Return True
@@ -349,6 +349,7 @@ noGo:
 
         ' With bSync True every field write is skipped, and only keywords and categories are
         ' processed.
+        Dim bOk As Boolean = True
         If Not bSync Then
 
             Try
@@ -369,6 +370,7 @@ noGo:
                 UpdateString(oldEStruct.IPTC.Category, newEStruct.IPTC.Category, bBatchAdd, bUpdate)
             Catch ex As System.Exception
                 DP.dpEx(ex, "Failure setting initial IPTC tags", True)
+                bOk = False
             End Try
 
             ' Each group has its own Try, so a failure is logged and the following groups still
@@ -378,6 +380,7 @@ noGo:
                 UpdateString(oldEStruct.IPTC.Special_Instructions, newEStruct.IPTC.Special_Instructions, bBatchAdd, bUpdate)
             Catch ex As System.Exception
                 DP.dpEx(ex, "Failure setting Special instruction tag", True)
+                bOk = False
             End Try
 
 
@@ -411,6 +414,7 @@ noGo:
                 End If
             Catch ex As System.Exception
                 DP.dpEx(ex, "Failure date & time IPTC tags", True)
+                bOk = False
             End Try
 
             Try
@@ -442,6 +446,7 @@ noGo:
                 UpdateString(oldEStruct.IPTC.Caption_Writer, newEStruct.IPTC.Caption_Writer, bBatchAdd, bUpdate)
             Catch ex As System.Exception
                 DP.dpEx(ex, "Failure setting user supplied IPTC tags", True)
+                bOk = False
             End Try
 
 
@@ -472,7 +477,9 @@ noGo:
             IPTCUpdateCategories(mod_ctlexif, newEStruct, bBatchAdd, bSync, bUpdate, oldEStruct)
         Catch ex As System.Exception
             DP.dpEx(ex, "Failure updating Keywords and Categories IPTC tags", True)
+            bOk = False
         End Try
+        Return bOk
 
     End Function
 
