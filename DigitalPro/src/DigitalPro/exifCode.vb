@@ -437,7 +437,7 @@ Partial Module exifCode
                     Dim xmpData As clXMP = New clXMP(sFilePath)
                     xmpData.ReadIntoMeta(tmpImage, tmpImage.Meta.XMP.RawData)
                     Try
-                        tmpImage.MetaSave(True)
+                        If Not bNoSave Then tmpImage.MetaSave(True)
                     Catch ex As Exception
                         DP.dpEx(ex, "Failed to save EXIF data!", False)
                     End Try
@@ -567,7 +567,7 @@ Partial Module exifCode
         Dim tmpStr As String = ""
         Dim bRes As Boolean
 
-        ' Any exception ends the IPTC walk silently, and tags parsed before it stay in eStruct.
+        ' Any exception ends the IPTC walk and is logged, and tags parsed before it stay in eStruct.
         Try
             Dim bFirst As Boolean = True
             ' Read all tags from previous tag
@@ -586,6 +586,7 @@ Partial Module exifCode
                 bRes = ctlEXIF.IPTCNextTag
             End While
         Catch ex As Exception
+            DP.dpEx(ex, "Failure to read IPTC tags for image: " & eStruct.FullPath, False)
         End Try
 
     End Function
