@@ -301,8 +301,8 @@ Partial Friend Module exifCode
         ' A string over a million characters is discarded; sString becomes empty and 0 is
         ' returned.
         If Len(sTemp) > 1000000 Then
-            sTemp = ""
             DP.dpLog("Found really long exif string, with: ", Len(sTemp).ToString, True)
+            sTemp = ""
         End If
         ' 0xFF characters become null characters. Trim removes only spaces, so those nulls stay in
         ' sString.
