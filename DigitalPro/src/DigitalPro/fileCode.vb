@@ -248,8 +248,16 @@ L0:
 Leave:
         Exit Sub
 L0:
+        closeListStream(objFileStream)
         DevExpress.XtraEditors.XtraMessageBox.Show("Can't create the file: " + sFileFullPath + ". Please make sure it is writable and you don't have it open in an editor.")
         GoTo Leave
+    End Sub
+
+    Private Sub closeListStream(ByVal oStream As IO.Stream)
+        Try
+            If oStream IsNot Nothing Then oStream.Close()
+        Catch ex As Exception
+        End Try
     End Sub
 
     ''' <summary>
