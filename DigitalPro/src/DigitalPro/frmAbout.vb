@@ -11,6 +11,7 @@ Namespace DigitalPro
         Private Shared m_InitializingDefInstance As Boolean
 
         Private Const KEY_ALL_ACCESS As Integer = &H2003F
+        Private Const KEY_READ As Integer = &H20019
         Private Const HKEY_LOCAL_MACHINE As Integer = &H80000002
         Private Const ERROR_SUCCESS As Short = 0
         Private Const REG_SZ As Short = 1
@@ -180,7 +181,7 @@ SysInfoErr:
             '
             ' Open RegKey Under KeyRoot {HKEY_LOCAL_MACHINE...}
             '
-            rc = RegOpenKeyEx(KeyRoot, KeyName, 0, KEY_ALL_ACCESS, hKey)
+            rc = RegOpenKeyEx(KeyRoot, KeyName, 0, KEY_READ, hKey)
 
             ' Any non-zero return is an error code, because ERROR_SUCCESS is 0.
             If rc Then
@@ -241,6 +242,7 @@ GetKeyError:
             ' owner.
             Dim frmCr As New frmCredits
             frmCr.ShowDialog(Me)
+            frmCr.Dispose()
 
         End Sub
     End Class
