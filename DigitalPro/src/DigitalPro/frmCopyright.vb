@@ -186,12 +186,17 @@ Partial Public Class frmCopyright
 						sumZIPsize = 0
 						logFile = System.IO.Path.Combine(Me.CopyrightFolder, submissionFileBase & ".log")
 
+						fs = Nothing
 						fs = New System.IO.FileStream(submitFile, System.IO.FileMode.CreateNew)
 						fsLog = New System.IO.FileStream(logFile, System.IO.FileMode.CreateNew)
 						swLog = New System.IO.StreamWriter(fsLog)
 						swLog.Write("Copyright Submission files for: " & SPLicense.UserName & " on: " & Now().ToShortDateString & vbCrLf)
 						ZipNO_CopyImages = New ICSharpCode.SharpZipLib.Zip.ZipOutputStream(fs)
 					Catch ex As Exception
+						If Not fs Is Nothing Then
+							fs.Close()
+							System.IO.File.Delete(submitFile)
+						End If
 						dpEx(ex, "Failed to create Zip file: " & submitFile, True)
 						Return
 					End Try
