@@ -60,8 +60,9 @@ Partial Friend Class frmEvent
 
     Private Sub btnCustomer_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCustomer.Click
         Try
-            Dim x As New frmCustomer
-            x.ShowDialog()
+            Using x As New frmCustomer
+                x.ShowDialog()
+            End Using
             ' Picks up customers added or changed in the customer dialog.
             CustomerList.Reload()
         Catch ex As Exception
