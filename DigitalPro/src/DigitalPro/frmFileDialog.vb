@@ -213,8 +213,8 @@ Partial Friend Class frmFileDialog
             lSequenceNumber = Val(sSeqNumber.ToString)
             lSequenceNumberLength = Len(sSeqNumber.ToString)
             If lSequenceNumberLength = 0 Then lSequenceNumberLength = 4
-            txtFilingCode.Text = sFilingCode.ToString
             Dim OldOptRenamePrefixCheck As Boolean = optRenamePattern.Checked
+            txtFilingCode.Text = sFilingCode.ToString
             ' A folder with its own prefix (neither empty nor the default) switches to prefix
             ' renaming. Otherwise pattern renaming is kept if it was checked, and None is chosen
             ' if not.
@@ -296,6 +296,7 @@ Partial Friend Class frmFileDialog
         Dim twDestFolder As String = pGetDest()
         If twDestFolder = "" Then
             XtraMessageBox.Show("No destination selected. Please select an appropriate filing destination.", "Destination", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Me.Cursor = System.Windows.Forms.Cursors.Default
             Exit Sub
         End If
         ' With neither move nor copy checked, the destination-existence check is skipped.
@@ -394,7 +395,7 @@ DoneCreate:
                                 imgPreview.Meta.EXIF.DateTime = DateTimeFile.CreationTime
                             End If
                             sRename = fileCode.fileNamePattern(txtImageRename.Text, imgPreview.Meta, imgPreview.sFullPath)
-                            sRename = sRename & "." & DP.dpExt(imgPreview.sFullPath)
+                            If sRename <> "" Then sRename = sRename & "." & DP.dpExt(imgPreview.sFullPath)
                             If sRename <> "" Then
                                 sDestFile = Path.Combine(twDestFolder, sRename)
                             Else
