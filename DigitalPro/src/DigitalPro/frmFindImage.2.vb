@@ -366,10 +366,9 @@ Partial Friend Class frmFindImage
             End If
 
 
-            ' SelectedNode.Path is read before the checkbox test, so a tree with no selected node
-            ' fails the whole search even when folder filtering is off.
-            searchFolderPath = SearchFolder.SelectedNode.Path
+            ' SelectedNode.Path is read only when folder filtering is on.
             If chkSearchFolder.Checked Then
+                searchFolderPath = SearchFolder.SelectedNode.Path
                 ' If the folder no longer exists, the folder filter is dropped silently and the
                 ' search runs across all folders.
                 If Directory.Exists(searchFolderPath) Then
@@ -626,7 +625,7 @@ Partial Friend Class frmFindImage
             gridImagesControl.MainView = gridImages
             showc = False
         Else
-            gridImages.Assign(gvCard, False)
+            gvCard.Assign(gridImages, False)
 
             gridImagesControl.MainView = gvCard
             showc = True
@@ -642,7 +641,8 @@ Partial Friend Class frmFindImage
         Dim groupStyle As New ViewStyle("Image")
 
         If Not showc Then
-            Dim col2 As DevExpress.XtraGrid.Columns.GridColumn = gridThumbs.Columns.AddField("FullPath")
+            ' Static adds the path column only on the first switch to thumbnails.
+            Static col2 As DevExpress.XtraGrid.Columns.GridColumn = gridThumbs.Columns.AddField("FullPath")
             col2.VisibleIndex = 0
 
             gridImagesControl.MainView = gridThumbs
