@@ -485,7 +485,7 @@ got_paint:
                     ' Do select of either image being previewed if the image
                     ' is selected.
 
-                    If 0 AndAlso ctlCompareViewer.Focus Then
+                    If ctlCompareViewer.Focused Then
                         ' Do not do anything ... do normal key handling
                         eventArgs.Handled = False
                     Else
@@ -574,6 +574,8 @@ got_paint:
                     Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 
                     ZoomToActual()
+                    btnZoomActual.Caption = "Unzoom"
+                    Zoomed = True
 
                     Me.Cursor = System.Windows.Forms.Cursors.Default
 
@@ -581,6 +583,7 @@ got_paint:
 
         Catch ex As System.Exception
 
+            Me.Cursor = System.Windows.Forms.Cursors.Default
             dpEx(ex, "Error handling keydown in preview form")
 
         End Try
@@ -1456,6 +1459,7 @@ got_paint:
 
         Catch e1 As Exception
 
+            Me.Cursor = System.Windows.Forms.Cursors.Default
             dpEx(e1, "Failed to Zoom image")
             Zoomed = False
 
