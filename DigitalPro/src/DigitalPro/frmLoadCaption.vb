@@ -174,6 +174,7 @@ Partial Friend Class frmLoadCaption
 
                 If AM.init(CardPath) = True Then
                     dpLog("opened Active Memory (for writing) on drive: ", CardPath, True)
+                    Try
                     If AM.WriteCard() Then
                         ' Reset before the message box so the wait cursor is not shown while it is
                         ' open.
@@ -182,8 +183,10 @@ Partial Friend Class frmLoadCaption
                     Else
                         MsgBox("The card you have selected does not support Active Memory.")
                     End If
+                    Finally
                     ' Closed only when init succeeded.
                     AM.Close()
+                    End Try
                 Else
                     dpLog("unable to open Active Memory on drive: ", CardPath, True)
                 End If
