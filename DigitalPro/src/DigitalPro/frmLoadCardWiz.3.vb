@@ -490,6 +490,7 @@ Partial Friend Class frmLoadCardWiz
     Private Sub DoneLoading(ByVal sText As String, ByVal Count As Integer)
         LCFinished = True
         dpLoadProcessing = False
+        Dim bWasCancelled As Boolean = bLoadCancel
         bLoadCancel = False
         Background.BackgroundLoadCard.CancelLoad = False
 
@@ -518,7 +519,7 @@ Partial Friend Class frmLoadCardWiz
             dpEx(ex, "Unable to print statistics", False)
         End Try
 
-        If bLoadCancel Then Exit Sub
+        If bWasCancelled Then Exit Sub
         Dim bFormat As Boolean = False
         ' If FormatCard returns True and express mode is on, the form closes. In every other case
         ' the completion page is shown. The balloon appears only when FormatCard returns False and
