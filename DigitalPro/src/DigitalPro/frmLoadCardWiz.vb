@@ -255,6 +255,8 @@ AddDL:
             End If
         Catch excep As System.Exception
             dpEx(excep, "Failed to open drive for active memory", False)
+        Finally
+            ourAM.Close()
         End Try
         Return False
     End Function
