@@ -41,9 +41,11 @@ Partial Friend Class frmMain
         Try
             If comImagePreview.Image.Width <= 0 Then
                 XtraMessageBox.Show("Please show an image in the preview window first.")
+                Exit Sub
             End If
         Catch ex As Exception
             XtraMessageBox.Show("Please show an image in the preview window first.")
+            Exit Sub
         End Try
         ' The table is Static, but every entry is rewritten on each click, so its earlier contents
         ' never matter.
@@ -109,6 +111,7 @@ Partial Friend Class frmMain
     Private Sub btnImageBatchCaption_ItemClick(ByVal sender As Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btnImagePropertiesBatch.ItemClick
         ' Only the Pro edition gets the dialog, and a new instance is made on each click.
         If SPLicense.IsPro Then
+            If fBatchCaption IsNot Nothing Then fBatchCaption.Dispose()
             fBatchCaption = New frmBatchCaption
             fBatchCaption.init()
             fBatchCaption.ShowDialog()
@@ -166,6 +169,7 @@ Partial Friend Class frmMain
         Dim pgSetUpDialog As New System.Windows.Forms.PageSetupDialog()
         On Error Resume Next
         With pgSetUpDialog
+            .PageSettings = New System.Drawing.Printing.PageSettings()
             .ShowDialog()
         End With
     End Sub
@@ -271,6 +275,7 @@ Partial Friend Class frmMain
                         bShowAll = False
                     End If
                 End If
+                frmTag.Dispose()
             End If
             If bShowAll Then pubImages.DisplayPriority(False)
         Else
