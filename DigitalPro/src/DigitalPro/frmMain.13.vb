@@ -166,6 +166,7 @@ Partial Class frmMain
 
                 ' An image with no metadata sorts after one that has it, so images lacking a
                 ' capture date collect at the end of an ascending sort.
+                If ix.Meta Is Nothing And iy.Meta Is Nothing Then Return 0
                 If ix.Meta Is Nothing Then Return 1
                 If iy.Meta Is Nothing Then Return -1
                 dateX = ix.Meta.CaptureDate
@@ -517,6 +518,8 @@ Partial Class frmMain
                     comImagePreview.ColorManage = True
 
                     fMain.comImagePreview.DisplayProfile = Atalasoft.Imaging.ColorManagement.ColorProfile.GetProfileFromScreen()
+
+                    If Not fImagePreview Is Nothing Then fImagePreview.ctlImageViewer.ColorManage = True
 
             End Select
 
