@@ -437,7 +437,7 @@ Partial Friend Class frmMain
         '
         'btnLightTableCaption4
         '
-        Me.btnLightTableCaption4.Caption = "4 lines (Title, Date, Size & Shooting Data"
+        Me.btnLightTableCaption4.Caption = "4 lines (Title, Date, Size && Shooting Data)"
         Me.btnLightTableCaption4.GroupIndex = 6
         Me.btnLightTableCaption4.Id = 283
     End Sub
