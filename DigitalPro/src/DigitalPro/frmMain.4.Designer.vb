@@ -28,7 +28,7 @@ Partial Friend Class frmMain
         Me.btnHelpIndex.CategoryGuid = New System.Guid("7b94475c-a6ea-4b87-b630-7a5ecdd415f5")
         Me.btnHelpIndex.Id = 260
         Me.btnHelpIndex.ImageIndex = 5
-        Me.btnHelpIndex.ItemShortcut = New DevExpress.XtraBars.BarShortcut(System.Windows.Forms.Keys.F1)
+        Me.btnHelpIndex.ItemShortcut = New DevExpress.XtraBars.BarShortcut((CType((System.Windows.Forms.Keys.Shift Or System.Windows.Forms.Keys.F1), System.Windows.Forms.Keys)))
         Me.btnHelpIndex.Name = "btnHelpIndex"
         '
         'barVideoMenu
