@@ -231,7 +231,7 @@ Partial Friend Class frmMain
                                         ' last written 40 days ago is offered for deletion and one
                                         ' written 10 days ago is just listed.
                                         If dbdir2.LastWriteTime.Add(span) < Now() Then
-                                            retVal = DevExpress.XtraEditors.XtraMessageBox.Show(Me, "DigitalPro is set to delete your automatic backups after " + Format(backupiter) + "days. (These are the backups made when loading your digital film cards. Is it okay to delete backup folder: " + dbdir2.Name + ". You can change the interval in Tools->Options. Set it to 0 to turn off automatic deletion.", "DigitalPro Backup Auto-Deletion Confirmation.", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
+                                            retVal = DevExpress.XtraEditors.XtraMessageBox.Show(Me, "DigitalPro is set to delete your automatic backups after " + Format(backupiter) + "days. (These are the backups made when loading your digital film cards. Is it okay to delete backup folder: " + dbdir2.Name + ". You can change the interval in Tools->Options. Set it to 0 to turn off automatic deletion.", "DigitalPro Backup Auto-Deletion Confirmation.", MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1)
                                             If retVal = DialogResult.Yes Then
                                                 Try
                                                     ' The database record is removed before the folder
