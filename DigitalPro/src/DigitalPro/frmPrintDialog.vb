@@ -142,7 +142,7 @@ Err_:
 
                     With PrintTemplateArray(UBound(PrintTemplateArray))
                         .Name_Renamed = iniGet(sFile, "Name", "(un-named)")
-                        .Description = iniGet(sFile, "Name", "(un-described)")
+                        .Description = iniGet(sFile, "Description", .Name_Renamed)
                         ' Val returns 0 for text that does not start with a number, so a bad value
                         ' reads as 0 rather than the default. For example, "two" becomes 0 and "3
                         ' rows" becomes 3.
