@@ -310,7 +310,9 @@ Friend Class frmReport
             'size of image
             rPictureBox.Image = tmpBox.Image.ToBitmap
         Else
-            rPictureBox.Image = (New Atalasoft.Imaging.AtalaImage(100, 100, Atalasoft.Imaging.PixelFormat.Pixel24bppBgr, Color.Transparent)).ToBitmap
+            Using blankImage As New Atalasoft.Imaging.AtalaImage(100, 100, Atalasoft.Imaging.PixelFormat.Pixel24bppBgr, Color.Transparent)
+                rPictureBox.Image = blankImage.ToBitmap
+            End Using
         End If
 
     End Sub
