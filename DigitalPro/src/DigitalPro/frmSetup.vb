@@ -126,9 +126,7 @@ Partial Friend Class frmSetup
         ' fails and the location falls back to the per-user application data path.
         Try
             'Check Multi Settings:
-            IIf(Me.chkDisplayFCOnly.Checked, _
-            dpUtil.FC.Multi = "False", _
-            dpUtil.FC.Multi = "True")
+            If Me.chkDisplayFCOnly.Checked Then dpUtil.FC.Multi = "False" Else dpUtil.FC.Multi = "True"
             'Determine Image folder location and set that as the filing location:
             If Directory.Exists(Me.lblImageFolder.Text) Then
                 dpUtil.FC.Location = Me.lblImageFolder.Text
@@ -175,6 +173,7 @@ Partial Friend Class frmSetup
             ImageFolderName = "Photos"
         Else : ImageFolderName = Me.txtFolderName.Text
         End If
+        Try
         'Create the new Folder:
         parentFolder = System.IO.Path.Combine(Me.lblParentFolder.Text, ImageFolderName)
         ' CreateDirectory does nothing for a folder that already exists, so rerunning the wizard
@@ -191,6 +190,10 @@ Partial Friend Class frmSetup
             If Me.chkFolderPlants.Checked Then Directory.CreateDirectory(System.IO.Path.Combine(parentFolder, "Plants"))
         'Save the setting for setting the fc to the right location:
         dpUtil.FC.Location = parentFolder
+        Catch ex As Exception
+            XtraMessageBox.Show("Could not create image folder: " & ex.Message)
+            e.Cancel = True
+        End Try
         End If
 
     End Sub
