@@ -79,7 +79,7 @@ Partial Friend Class frmSubmission
 
         ' The name is taken from the file name, the same value the caller put in sName.
         nRet = iniKeySet(sFileName, "DigitalPro", "Name", System.IO.Path.GetFileNameWithoutExtension(sFileName))
-        nRet = iniKeySet(sFileName, "DigitalPro", "Description", "")
+        nRet = iniKeySet(sFileName, "DigitalPro", "Description", oUserSave.sDescription)
         ' CShort of a Boolean gives -1 for True and 0 for False, so boolean flags are stored as
         ' "-1" or "0".
         nRet = iniKeySet(sFileName, "DigitalPro", "BatchFlag", VB.Format(CShort(oUserSave.bBatch), ""))
