@@ -413,7 +413,7 @@ Namespace DigitalPro.imageDB
         Private Sub Initialize()
             With Me
                 If (.lGPSAltitude Is Nothing) Then : .lGPSAltitude = New exifCode.eRational : End If
-                .lGPSAltitude.Numerator = 0 : .lGPSAltitude.Denominator = 1
+                .lGPSAltitude_N = 0 : .lGPSAltitude_D = 1
                 If (.lGPSLattitude Is Nothing) Then : .lGPSLattitude = New exifCode.GPSInfo : End If
                 If (.lGPSLattitude.Degrees Is Nothing) Then : .lGPSLattitude.Degrees = New exifCode.eRational : End If
                 .lGPSLattitude.Degrees.Numerator = 0 : .lGPSLattitude.Degrees.Denominator = 1
@@ -429,7 +429,7 @@ Namespace DigitalPro.imageDB
                 If (.lGPSLongitude.Seconds Is Nothing) Then : .lGPSLongitude.Seconds = New exifCode.eRational : End If
                 .lGPSLongitude.Seconds.Numerator = 0 : .lGPSLongitude.Seconds.Denominator = 1
                 If (.lGPSAltitude Is Nothing) Then : .lGPSAltitude = New exifCode.eRational : End If
-                .lGPSAltitude.Numerator = 0 : .lGPSAltitude.Denominator = 1
+                .lGPSAltitude_N = 0 : .lGPSAltitude_D = 1
             End With
         End Sub
         ''' <summary>
@@ -461,7 +461,7 @@ Namespace DigitalPro.imageDB
                 End If
                 .lGPSLongitude.Minutes.Denominator = 100000
 
-                .lGPSAltitude.Numerator = CInt(.GPSAltitude)
+                .lGPSAltitude_N = CInt(.GPSAltitude)
 
             End With
         End Sub
