@@ -74,7 +74,7 @@ Public Module nefCode
             iSample3 = iGreen
             iSample4 = iRed
             For iPatch = 0 To PATCHES_PER_ROW - 1
-                For iPixel = 0 To PATCH_WIDTH - 1
+                For iPixel = 0 To PATCH_WIDTH \ 2 - 1
                     iPixelIndex = lStart + lOffset + iPatch * PATCH_WIDTH * 3 \ 2 + iPixel * 3
                     ' The value must stay within 0-255. With blue 0 the last patch gives 252;
                     ' anything larger overflows the Byte and jumps to TheError.
@@ -84,7 +84,7 @@ Public Module nefCode
                     nefbuf(iPixelIndex + 1) = iSample2 \ 16
                     nefbuf(iPixelIndex + 2) = iSample2 * 16 And &HFF
                 Next
-                For iPixel = 0 To PATCH_WIDTH - 1
+                For iPixel = 0 To PATCH_WIDTH \ 2 - 1
                     iPixelIndex = lStart + lOffset + (rowBytes + iPatch * PATCH_WIDTH * 3 \ 2) + iPixel * 3
                     nefbuf(iPixelIndex) = iSample3
                     nefbuf(iPixelIndex + 1) = iSample4 \ 16
