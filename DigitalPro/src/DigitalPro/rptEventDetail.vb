@@ -94,6 +94,7 @@ Friend Class rptEventDetail
         'XrLabel6
         '
         Me.XrLabel6.Location = New System.Drawing.Point(347, 0)
+        Me.XrLabel6.DataBindings.Add(New DevExpress.XtraReports.UI.XRBinding("Text", Nothing, "EventType"))
         Me.XrLabel6.Name = "XrLabel6"
         Me.XrLabel6.Size = New System.Drawing.Size(88, 21)
         Me.XrLabel6.Text = "XrLabel6"
@@ -106,6 +107,7 @@ Friend Class rptEventDetail
         'XrLabel5
         '
         Me.XrLabel5.Location = New System.Drawing.Point(467, 0)
+        Me.XrLabel5.DataBindings.Add(New DevExpress.XtraReports.UI.XRBinding("Text", Nothing, "EventDescription"))
         Me.XrLabel5.Name = "XrLabel5"
         Me.XrLabel5.Size = New System.Drawing.Size(278, 21)
         Me.XrLabel5.Text = "XrLabel5"
@@ -205,6 +207,7 @@ Friend Class rptEventDetail
     End Sub
     Friend Sub SetCollection(ByVal tCollection As DevExpress.Xpo.XPCollection)
         xCollection = tCollection
+        Me.DataSource = tCollection
     End Sub
 
 
@@ -218,6 +221,7 @@ Friend Class rptEventDetail
         tLabel = CType(sender, DevExpress.XtraReports.UI.XRLabel)
         Dim tImgOID As Integer
         Dim tImg As imageDB.ImageMetaData = Nothing
+        tLabel.Text = String.Empty
         Try
             ' The column name must match the path listed in xCollection.DisplayableProperties.
             tImgOID = Convert.ToInt32(GetCurrentColumnValue("ImageUsed.OID"))
@@ -228,8 +232,8 @@ Friend Class rptEventDetail
             tLabel.Text = tImg.FileTitle
         Catch ex As Exception
             DP.dpEx(ex, "Failed to find image name for event list report", False)
-            ' tImg is set only if the lookup returned an object; otherwise the label keeps
-            ' whatever text it already had.
+            ' tImg is set only if the lookup returned an object; otherwise the label stays
+            ' blank.
             If tImg IsNot Nothing Then tLabel.Text = tImg.FileTitle
 
         End Try
