@@ -577,6 +577,7 @@ Public Module winCode
             ' call failed.
             lngReturnVal = SystemParametersInfo(SPI_SETDESKWALLPAPER, Convert.ToUInt16(0), strFileName, SPIF_SENDWININICHANGE Or SPIF_UPDATEINIFILE)
             If lngReturnVal Then
+                SetWallpaper = True
             Else
                 DP.dpError("Failed to set Wallpaper")
             End If
@@ -605,12 +606,10 @@ SetWallPaperErr:
         Try
             Select Case sPathType
                 Case "My Documents"
-                    winCode.SHGetFolderPath(0, CSIDL_PERSONAL, 1, 0, vPath)
-                    Return vPath
+                    winCode.SHGetFolderPath(0, CSIDL_PERSONAL, 0, 0, vPath)
                 Case "Application Data"
                     ' This is the all-users folder; the application name is appended further down.
-                    winCode.SHGetFolderPath(0, winCode.CSIDL_COMMON_APPDATA, 1, 0, vPath)
-                    Return vPath
+                    winCode.SHGetFolderPath(0, winCode.CSIDL_COMMON_APPDATA, 0, 0, vPath)
                 Case "My Pictures"
                     Try
                         ' The shell is not asked for this folder. The setup dialog is shown, and
