@@ -770,7 +770,7 @@ Error_Handler:
                 Dim sFileName As String = dpTempFile("icm", Path.GetDirectoryName(estruct.FullPath))
                 ip.Save(sFileName)
 
-                If iLength <> 0 Then
+                If File.Exists(sFileName) Then
                     Return sFileName
                 Else
                     Return ""
