@@ -39,6 +39,7 @@ Friend Class clCanon
     ''' </summary>
     Private Shared canonOK As Boolean = False
 
+    Private Shared ReadOnly initLock As New Object
     Private Shared CanonLoadRaw As String = "CANONLOADRAW"
     Private Shared CanonLoadMeta As String = "CANONLOADMETA"
 
@@ -135,6 +136,7 @@ Friend Class clCanon
                 lRetVal = CDSDK.RCGetBaseImageDataPropertyCount(lhImage, propertyCount)
 
                 If lRetVal <> 0 Then
+                    CDSDK.RCEnumBaseImageDataPropertyRelease(lhImage)
                     dpLog("Canon SDK failed to load Raw image: " & sFileName, "", True)
                     Return False
                 End If
@@ -345,6 +347,7 @@ Friend Class clCanon
         structVersionInfo.Size = Len(structVersionInfo)
 
         ' Once the SDK has started, repeated calls return True without starting it again.
+        SyncLock initLock
         If canonOK = False Then
             Try
                 ' Initialize the SDK.
@@ -370,6 +373,7 @@ Friend Class clCanon
             'we are already OK.
             Return True
         End If
+        End SyncLock
 	End Function
 
     ''' <summary>
@@ -394,12 +398,12 @@ Friend Class clCanon
     End Sub
     ''' <summary>
     ''' Assembles a little-endian 32-bit value from bytes 0 to 3, for example {1, 2, 0, 0} gives 1 +
-    ''' 2*256 = 513. The sum is Integer arithmetic, so a byte 3 of &amp;H80 or more overflows; the
-    ''' exception is logged and the function returns 0.
+    ''' 2*256 = 513. A byte 3 of &amp;H80 or more gives a negative value, as for a signed 32-bit
+    ''' integer.
     ''' </summary>
     Friend Shared Function MakeInteger(ByVal pBuf() As Byte) As Integer
         Try
-            Return pBuf(0) + 256 * pBuf(1) + 65536 * pBuf(2) + 16777216 * pBuf(3)
+            Return CInt(pBuf(0)) Or (CInt(pBuf(1)) << 8) Or (CInt(pBuf(2)) << 16) Or (CInt(pBuf(3)) << 24)
         Catch ex As Exception
             dpEx(ex, "Error creating canon integer", False)
         End Try
@@ -430,8 +434,9 @@ Friend Class clCanon
             fStr = pBuf(0) & pBuf(1) & pBuf(2) & pBuf(3)
 
 
-            fValue = CType(fStr, Single)
+            fValue = System.BitConverter.ToSingle(pBuf, 0)
             XtraEditors.XtraMessageBox.Show("Got Single of: " + fValue.ToString)
+            Return fValue
 
         Catch ex As Exception
             dpEx(ex, "Failed to make single precision result from Canon Meta data", False)
