@@ -14,6 +14,11 @@ namespace Word
         {
             get { return documents; }
         }
+
+        /// <summary>Word closes; the stand-in has nothing open to close or save.</summary>
+        public void Quit(object SaveChanges = null)
+        {
+        }
     }
 
     public class Documents
@@ -27,6 +32,11 @@ namespace Word
 
     public class Bookmark
     {
+    }
+
+    public enum WdSaveOptions
+    {
+        wdDoNotSaveChanges = 0
     }
 
     public enum WdViewType

@@ -51,6 +51,13 @@ Module dpOffice
             End If
             officePrintTree(oWordDoc2, sFolder, 0)
         Catch ex As Exception
+            If oWordApp2 IsNot Nothing Then
+                Try
+                    oWordApp2.Quit(Word.WdSaveOptions.wdDoNotSaveChanges)
+                Catch
+                End Try
+                FreeCOM(oWordApp2)
+            End If
             dpEx(ex, "Creating SFL", True)
         End Try
     End Sub
