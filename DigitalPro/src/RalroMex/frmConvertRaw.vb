@@ -118,7 +118,7 @@ Partial Friend Class frmConvertRaw
             Return 0
         End If
 
-        If chkFirstImage.Checked Then
+        If chkSampleImage.Checked Then
             pConvert.bUseSampleImage = True
         Else
             pConvert.bUseSampleImage = False
@@ -303,6 +303,7 @@ Partial Friend Class frmConvertRaw
         DP.SetDefault(txtOtherFolder)
         DP.SetDefault(txtSubFolder)
         DP.SetDefault(txtWidth)
+        MyBase.OnClosing(e)
     End Sub
 
     Private Sub pgWelcome_HelpButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pgWelcome.HelpButtonClick
