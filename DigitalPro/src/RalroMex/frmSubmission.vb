@@ -97,6 +97,7 @@ Partial Friend Class frmSubmission
                     If pSettings.SubmitRaw = "RawOnly" AndAlso oImage.IsRaw() Then
                         'do nothing
                     ElseIf pSettings.SubmitRaw = "RawOnly" Then
+                        oStr = ""
                         GoTo CONTINUE_LOOP
                     End If
                     lblProgress.Text = "Copying " & oImage.sTitle
