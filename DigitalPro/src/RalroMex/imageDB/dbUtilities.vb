@@ -106,7 +106,7 @@ Namespace DigitalPro.imageDB
                             mySize = zXMI.MappingFieldSize
                             myString = zXMI.GetValue(CType(forObject, DevExpress.Xpo.XPBaseObject))
                             ' Len of Nothing is 0, so unset strings are skipped.
-                            If Len(myString) > mySize Then
+                            If mySize >= 0 AndAlso Len(myString) > mySize Then
                                 Dim myOldLen As Integer
                                 myOldLen = Len(myString)
                                 myStringProper = Left(myString, mySize)
