@@ -298,6 +298,9 @@ Friend Class ImageMetaData
     ''' <param name="sDestination">Path to point the new image to.  Default is "" for in-place actions</param>
     Friend Function Copy(Optional ByVal sDestination As String = "") As ImageMetaData
         Dim tmd As ImageMetaData = Me.MemberwiseClone()
+        tmd.dIPTCData = New XPDelayedProperty()
+        tmd.dGPSData = New XPDelayedProperty()
+        tmd.dXMPData = New XPDelayedProperty()
         ' MemberwiseClone is shallow, so the IPTC, GPS and XMP children are copied to keep the
         ' clone from sharing those aggregated rows with the source.
         If Not IPTC Is Nothing Then tmd.IPTC = IPTC.Copy()
@@ -482,7 +485,7 @@ Friend Class ImageMetaData
 
     End Sub
     Friend Sub RemoveKeyword(ByRef cKeyword As Keyword, Optional ByVal bWrite As Boolean = True, Optional ByVal bSave As Boolean = True)
-        For Each ckey As Keyword In Keywords
+        For Each ckey As Keyword In New System.Collections.ArrayList(Keywords)
             ' Matching is by KeywordName, so every entry with that name is removed, and each
             ' removal saves and writes separately.
             If ckey.KeywordName = cKeyword.KeywordName Then
@@ -522,13 +525,15 @@ Friend Class ImageMetaData
     End Function
 
     Private Sub UpdateKeywordsInImage(ByVal tKeyword As Keyword)
+        Dim dpexif As DPEXIFLib.DPEXIFCtrl = Nothing
         Try
 
             Dim lRet As Integer
-            Dim dpexif As DPEXIFLib.DPEXIFCtrl = New DPEXIFLib.DPEXIFCtrlClass
+            dpexif = New DPEXIFLib.DPEXIFCtrlClass
             lRet = dpexif.Open(FullPath)
             If lRet = 0 Then
                 dpLog("Unable to open image: " & FullPath & " for changing keywords.")
+                Return
             End If
 
             ' The whole keyword list of this record is written to the file, not just tKeyword.
@@ -536,6 +541,11 @@ Friend Class ImageMetaData
             exifCode.IPTCSaveFile(dpexif, FullPath)
         Catch ex As Exception
             dpEx(ex, "Failed to update Keywords in image: " & FullPath)
+        Finally
+            If Not dpexif Is Nothing Then
+                dpexif.Close()
+                FreeCOM(dpexif)
+            End If
         End Try
     End Sub
 
