@@ -34,6 +34,7 @@ Public Module offlineCode
             ' "offline" folder under the working directory is used, and it is created if missing.
             If sTemp <> "" And IO.Directory.Exists(sTemp) Then
                 dpSettings_Renamed.sOfflineDir = sTemp
+                Return True
             Else
                 sTemp = IO.Path.Combine(dpSettings_Renamed.sWorkingDir, "offline") ''' default location
                 If IO.Directory.Exists(sTemp) Then
