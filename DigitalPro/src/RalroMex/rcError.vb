@@ -8,8 +8,8 @@ Namespace DigitalPro
 Module rcError
 
     ' errors
-    Public Const cdERROR_ISSPECIFIC_MASK = &H8000000
-    Public Const cdERROR_COMPONENTID_MASK = &H7F80000
+    Public Const cdERROR_ISSPECIFIC_MASK = &H80000000
+    Public Const cdERROR_COMPONENTID_MASK = &H7F000000
     Public Const cdERROR_RESERVED_MASK = &HF0000
     Public Const cdERROR_ERRORID_MASK = &HFFFF
 
@@ -151,8 +151,8 @@ Module rcEvent
 
     '   Defines of Event notice ID from canon device.
 
-    Public Const cdEVENT_ISSPECIFIC_MASK = &H8000000
-    Public Const cdEVENT_RESERVED_MASK = &H7F80000
+    Public Const cdEVENT_ISSPECIFIC_MASK = &H80000000
+    Public Const cdEVENT_RESERVED_MASK = &H7FF00000
     Public Const cdEVENT_SEVERITY_MASK = &HF0000
     Public Const cdEVENT_EVENTID_MASK = &HFFFF
 
