@@ -472,7 +472,9 @@ Friend Class dpImaging
         Catch exp As Exception
             dpEx(exp, "Error color managing light table", False)
         End Try
-        Return tWorkspace.Image.ToBitmap().GetHbitmap().ToInt64
+        Using bmp As System.Drawing.Bitmap = tWorkspace.Image.ToBitmap()
+            Return bmp.GetHbitmap().ToInt64
+        End Using
 
     End Function ' HBitmap
 
