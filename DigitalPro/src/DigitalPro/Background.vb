@@ -1488,6 +1488,8 @@ LCreateLT1:
                                 DP.dpLog("After Meta Load in LoadImages", "", False)
                                 sTarget = System.IO.Path.Combine(TargetDirectory, fbInfo.Name)
                             End If
+                            ' An empty rename pattern keeps the card's file name.
+                            If System.IO.Path.GetFileNameWithoutExtension(sTarget) = "" Then sTarget = System.IO.Path.Combine(TargetDirectory, fbInfo.Name)
                             If System.IO.File.Exists(sTarget) Then
                                 If Not bAutoRename Then
                                     iCount = CInt(DevExpress.XtraEditors.XtraMessageBox.Show("The image: " & System.IO.Path.GetFileName(sTarget) & " already exists in your target folder. Do you want " + DP.SPLicense.AppName + " to rename this and any other conflicting images?", "Image Rename?", MessageBoxButtons.YesNo))
