@@ -67,6 +67,11 @@ Namespace DigitalPro
         FocusNode(t, "Birds" & sId)
         AnswerInput(Sub() BarItemOf(t, "btnAddNode").PerformClick(), "New Keyword Name", "Owl" & sId)
         Assert.Equal(1, New SqliteProbe().Count("select count(*) from Keywords where KeywordName = @p and KeywordGroup = @p1", "Owl" & sId, "Birds" & sId))
+        ' A name that is also a collection's full path still makes the keyword.
+        AnswerInput(Sub() BarItemOf(Tree(False), "btnAddFolder").PerformClick(), "New Category Name", "Trips" & sId)
+        FocusNode(t, "Birds" & sId)
+        AnswerInput(Sub() BarItemOf(t, "btnAddNode").PerformClick(), "New Keyword Name", "Trips" & sId)
+        Assert.Equal(1, New SqliteProbe().Count("select count(*) from Keywords where KeywordName = @p and KeywordGroup = @p1", "Trips" & sId, "Birds" & sId))
         ' A group that holds keywords stays.
         TestApp.Messages.Clear()
         FocusNode(t, "Birds" & sId)

@@ -36,6 +36,18 @@ Namespace DigitalPro
                              stats.btnUpdate.PerformClick()
                              Assert.True(CInt(stats.lblNShoots.Text) >= 1)
                          End Sub)
+            ' Two more shoots of 2 and 3 images add their 5 images to the unfiled count.
+            Dim nUnfiled As Integer = TestApp.OnUI(Function() CInt(stats.lblNUnfiled.Text))
+            Dim sId As String = Guid.NewGuid.ToString("N").Substring(0, 6)
+            For i As Integer = 1 To 5
+                Dim sShoot As String = Path.Combine(DP.dpSettings_Renamed.sShootDir, "Stats shoot " & If(i <= 2, "A", "B") & sId)
+                Directory.CreateDirectory(sShoot)
+                Samples.MakeJpeg(Path.Combine(sShoot, "img" & i & ".jpg"), 32, 24, Color.Gray, New Date(2006, 6, 1, 9, i, 0))
+            Next
+            TestApp.OnUI(Sub()
+                             stats.btnUpdate.PerformClick()
+                             Assert.Equal(nUnfiled + 5, CInt(stats.lblNUnfiled.Text))
+                         End Sub)
             TestApp.MessageAnswer = DialogResult.Yes
             TestApp.OnUI(Sub() stats.btnReset.PerformClick())
             TestApp.OnUI(Sub()
