@@ -99,6 +99,9 @@ Namespace DigitalPro
 
     <Fact()> Public Sub QuickFileCopiesRenamedByPattern()
         Dim sSource As String = Source("quick-source", 2)
+        ' The first image is captioned in the light table; moving on saves it.
+        UI.SelectFiles("DSC_0011.jpg")
+        TestApp.OnUI(Sub() fMain.cLightTable.editCaption.EditValue = "Dawn")
         Dim sTarget As String = CabinetFolder("Quick")
         TestApp.OnUI(Sub()
                          fMain.listRecentFolders.Strings.Add(sTarget)
@@ -122,6 +125,14 @@ Namespace DigitalPro
         Assert.Equal(sCopy, UI.Cataloged(sCopy).FullPath)
         Assert.Equal(2, Names(sSource).Length)
         Assert.Equal(2, UI.Shown().Length)
+
+        ' Each keeps a caption row of its own: recaptioning the original leaves the copy's alone.
+        UI.SelectFiles("DSC_0011.jpg")
+        TestApp.OnUI(Sub() fMain.cLightTable.editCaption.EditValue = "Dusk")
+        UI.SelectFiles("DSC_0012.jpg")
+        Dim sql As String = "select count(*) from Images i join Image_IPTC_Data p on i.IPTC = p.OID where i.FullPath = @p and p.Caption = @p1"
+        Assert.Equal(1, New SqliteProbe().Count(sql, Path.Combine(sSource, "DSC_0011.jpg"), "Dusk"))
+        Assert.Equal(1, New SqliteProbe().Count(sql, sCopy, "Dawn"))
     End Sub
 
     <Fact()> Public Sub PatternNamesThatClashAreNumberedAfterAsking()
@@ -183,6 +194,21 @@ Namespace DigitalPro
         Assert.True(File.Exists(sMoved))
         Assert.False(Directory.Exists(sShoot))
         Assert.Equal(2, UI.Cataloged(sMoved).Priority)
+
+        ' A second folder of that name can't go there: it stays, and so do its catalog rows.
+        Source("Shoot Drop", 2)
+        UI.SelectFiles("DSC_0012.jpg")
+        UI.Click(fMain, "btnPriority3")
+        TestApp.MessageAnswer = DialogResult.Yes
+        Try
+            TestApp.OnUI(Sub() Drop(sTarget, sShoot))
+        Finally
+            TestApp.MessageAnswer = DialogResult.OK
+        End Try
+        Dim kept As imageDB.ImageMetaData = UI.Cataloged(Path.Combine(sShoot, "DSC_0012.jpg"))
+        Assert.True(File.Exists(Path.Combine(sShoot, "DSC_0012.jpg")))
+        Assert.NotNull(kept)
+        Assert.Equal(3, kept.Priority)
     End Sub
 
     <Fact()> Public Sub NewFilingFolderAndCabinetMenuMakeFolders()
