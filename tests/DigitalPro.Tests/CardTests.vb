@@ -135,7 +135,9 @@ Namespace DigitalPro
         TestApp.OnUI(Sub()
                          wiz.ctlShootCombo.SelectedIndex = wiz.ctlShootCombo.Items.IndexOf(sShootName)
                          Assert.True(wiz._optAddToShoot_0.Checked)
-                         wiz.chkImageRename.Checked = False
+                         ' Renaming on with an empty pattern: the files keep their card names.
+                         wiz.chkImageRename.Checked = True
+                         wiz.txtImageRename.Text = ""
                          PressWizard(wiz, "&Next >")
                      End Sub)
         Transfer(wiz)

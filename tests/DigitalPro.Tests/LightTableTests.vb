@@ -157,6 +157,22 @@ End Module
         UiClick(fMain, "btnViewRefresh")
         WaitForThumbnails()
         Assert.Equal(New String() {"dune.jpg", "map.tif", "surf.jpg"}, CellTitles())
+
+        ' With a subfolder cataloged too, the folder shown again still finds its own images in the
+        ' catalog: the cells show their catalog data at once, before the thumbnails come.
+        Dim sSub As String = Path.Combine(sDir, "zone")
+        Directory.CreateDirectory(sSub)
+        Samples.MakeJpeg(Path.Combine(sSub, "cove.jpg"), 60, 40, Color.Green, New Date(2021, 5, 3, 10, 0, 0))
+        OpenInCabinet(sSub)
+        Dim sFirstCaption As String = TestApp.OnUI(Function()
+                                                        Dim folders As SkySoftware.FolderViewControl.FolderView = fMain.ctlFileImages.folderTree
+                                                        Assert.True(folders.SelectNode(sDir, Nothing, True))
+                                                        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(folders.Controls(0), New Object() {EventArgs.Empty})
+                                                        Return CellCaption(0)
+                                                    End Function)
+        WaitForThumbnails()
+        Assert.Equal(New String() {"dune.jpg", "map.tif", "surf.jpg"}, CellTitles())
+        Assert.Contains("NIKON D2X", sFirstCaption)
     End Sub
 
     ' The cabinet's History list shows an earlier folder again.
