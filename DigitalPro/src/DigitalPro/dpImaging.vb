@@ -729,7 +729,7 @@ Friend Class dpImaging
         ' the darkest color is black and the lightest color is composed of
         ' the average darkest shades of each channel        
 
-        Dim x%, y%, bluk%, grug%
+        Dim x%, y%, iDarkAreaCount%, iBrightAreaCount%
         Dim iH As Histogram = New Histogram(tImage)
         Dim bBrite() As Integer
         Try
@@ -777,18 +777,18 @@ Friend Class dpImaging
                     ' Sums are kept in B, G, R order at indexes 0, 1, 2, so FromArgb below reads
                     ' index 2 first, for red.
                     iDarkAreaAvg(0) += pColor.B : iDarkAreaAvg(1) += pColor.G : iDarkAreaAvg(2) += pColor.R
-                    bluk += 1
+                    iDarkAreaCount += 1
                 End If
                 If iBri = iHighClip Then
                     iBrightAreaAvg(0) += pColor.B : iBrightAreaAvg(1) += pColor.G : iBrightAreaAvg(2) += pColor.R
-                    grug += 1
+                    iBrightAreaCount += 1
                 End If
             Next
         Next
 
         'get the avg color
-        Dim lDarkest As Color = Color.FromArgb(CInt(iDarkAreaAvg(2) \ bluk), CInt(iDarkAreaAvg(1) \ bluk), CInt(iDarkAreaAvg(0) \ bluk))
-        Dim lBrightest As Color = Color.FromArgb(CInt(iBrightAreaAvg(2) \ grug), CInt(iBrightAreaAvg(1) \ grug), CInt(iBrightAreaAvg(0) \ grug))
+        Dim lDarkest As Color = Color.FromArgb(CInt(iDarkAreaAvg(2) \ iDarkAreaCount), CInt(iDarkAreaAvg(1) \ iDarkAreaCount), CInt(iDarkAreaAvg(0) \ iDarkAreaCount))
+        Dim lBrightest As Color = Color.FromArgb(CInt(iBrightAreaAvg(2) \ iBrightAreaCount), CInt(iBrightAreaAvg(1) \ iBrightAreaCount), CInt(iBrightAreaAvg(0) \ iBrightAreaCount))
 
         Dim lutData(3)() As Byte
         Dim tHist(3)() As Integer

@@ -360,12 +360,12 @@ L0:
             If sFullPath <> "" Then sShortName = System.IO.Path.GetFileNameWithoutExtension(sFullPath) Else sShortName = ""
 
             sOut = Trim(sPattern)
-            Dim foo As String
+            Dim sSequenceSource As String
             ' %P and %# take the first four and the next four characters of the file name, so
             ' "DSC_0042" gives "DSC_" and "0042". A name shorter than four or eight characters
             ' gives "".
             If Len(sShortName) >= 4 Then sPrefixSource = sShortName.Substring(0, 4) Else sPrefixSource = ""
-            If Len(sShortName) >= 8 Then foo = sShortName.Substring(4, 4) Else foo = ""
+            If Len(sShortName) >= 8 Then sSequenceSource = sShortName.Substring(4, 4) Else sSequenceSource = ""
 
             ' Colons go first because Windows file names cannot contain them; this also catches
             ' colons typed into the pattern.
@@ -374,7 +374,7 @@ L0:
             ' sequence text go in before the date tokens are expanded, so a "%" in the first eight
             ' characters of the file name can be expanded again.
             sTemp = Replace(sTemp, DP_FILE_PREFIX, sPrefixSource)
-            sTemp = Replace(sTemp, DP_FILE_SEQUENCE_NUMBER, foo)
+            sTemp = Replace(sTemp, DP_FILE_SEQUENCE_NUMBER, sSequenceSource)
             If sYear <> "" Then sTemp = Replace(sTemp, DP_FILE_YEAR, sYear)
             If sTwoYear <> "" Then sTemp = Replace(sTemp, DP_FILE_TWO_YEAR, sTwoYear)
             If sMonth <> "" Then sTemp = Replace(sTemp, DP_FILE_MONTH, sMonth)
