@@ -2967,19 +2967,19 @@ errHandler:
                 ' as Val("") = 0, so the dialog is shown.
                 skipConfirm = Val(GetSetting(DP.SPLicense.RegName, "Settings", "no_delete_confirm", ""))
 
-                Dim bCatalogFile As String
+                Dim sRawOnlyText As String
 
                 Select Case bRawOnly
                     Case True
-                        bCatalogFile = " the raw images for "
+                        sRawOnlyText = " the raw images for "
                     Case Else
-                        bCatalogFile = ""
+                        sRawOnlyText = ""
                 End Select
 
                 If bRecycle Then
 
                     If skipConfirm = 0 Then
-                        confirmAns = XtraMessageBox.Show("Do you want to move " & bCatalogFile & Str(cTmpImages.Count) & " images to the Recycle Bin?  They are: " & sFilesToDelete, "Confirm Delete", MessageBoxButtons.YesNo)
+                        confirmAns = XtraMessageBox.Show("Do you want to move " & sRawOnlyText & Str(cTmpImages.Count) & " images to the Recycle Bin?  They are: " & sFilesToDelete, "Confirm Delete", MessageBoxButtons.YesNo)
                     Else
                         confirmAns = DialogResult.Yes
                     End If
@@ -2989,7 +2989,7 @@ errHandler:
                 Else
 
                     If skipConfirm = 0 Then
-                        confirmAns = XtraMessageBox.Show("Do you wish to delete " & bCatalogFile & Str(cTmpImages.Count) & " images? They are: " & sFilesToDelete, "Confirm Delete", MessageBoxButtons.YesNo)
+                        confirmAns = XtraMessageBox.Show("Do you wish to delete " & sRawOnlyText & Str(cTmpImages.Count) & " images? They are: " & sFilesToDelete, "Confirm Delete", MessageBoxButtons.YesNo)
                     Else
                         confirmAns = DialogResult.Yes
                     End If

@@ -1477,7 +1477,7 @@ got_paint:
     btnEditEditor1.ItemClick
         '-------------------------------------------------------------------------------
         'Purpose: Opens selected external editor
-        Dim iEditor As Boolean
+        Dim bRaw As Boolean
         Dim btnTmp As DevExpress.XtraBars.BarLargeButtonItem
         Dim sLaunch As String
         Try
@@ -1499,15 +1499,15 @@ got_paint:
                 Case Else
             End Select
 
-            ' iEditor is True for raw editors.
+            ' Tags of 10 and above are the raw editors.
             If CInt(btnTmp.Tag) >= 10 Then
-                iEditor = True
+                bRaw = True
             Else
-                iEditor = False
+                bRaw = False
             End If
 
             ' Invoke the proper editor based on the button's sub-key setting
-            frmMain.pubImages.EditSelected(sLaunch, False, iEditor)
+            frmMain.pubImages.EditSelected(sLaunch, False, bRaw)
 
         Catch ex As Exception
             dpEx(ex, "Failed to launch editor")

@@ -90,16 +90,14 @@ Partial Friend Class frmLoadCardWiz
             End If
         Else
             Dim m_DriveLetter As String = Nothing
-            Dim bFirstTime As Boolean = False
+            Dim bAdditionalReader As Boolean = False
             Dim bImagesLoaded As Boolean
             ' This loop runs at least once, for the first drive. It repeats only while additional
             ' readers are wanted and drive letters remain.
             Do
                 m_DriveLetter = DriveLetterFirst()
                 SyncLock cfFileList
-                    ' bFirstTime is passed as False for the first drive and True for every later
-                    ' one.
-                    bImagesLoaded = CreateImageList(cfFileList, sThumbsDir, bSuppressImportCompleteMessage, True, m_DriveLetter, Nothing, bFirstTime)
+                    bImagesLoaded = CreateImageList(cfFileList, sThumbsDir, bSuppressImportCompleteMessage, True, m_DriveLetter, Nothing, bAdditionalReader)
                 End SyncLock
                 If bImagesLoaded AndAlso cfFileList.Count > 0 Then
                     If Not LoadImages(cfFileList, sThumbsDir, bSuppressImportCompleteMessage) Then
@@ -109,7 +107,7 @@ Partial Friend Class frmLoadCardWiz
                 ' The loop ends when DriveLetterListCount reaches zero, so the drive just handled
                 ' has to be removed before the condition is tested.
                 RemoveDriveLetter(m_DriveLetter)
-                bFirstTime = True
+                bAdditionalReader = True
             Loop While chkLoadAdditionalReaders.Checked = True AndAlso DriveLetterListCount() > 0
         End If
         ' Cancelling keeps the wizard on the transfer page while the load reports progress. Next
