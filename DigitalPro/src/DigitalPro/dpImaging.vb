@@ -787,8 +787,8 @@ Friend Class dpImaging
         Next
 
         'get the avg color
-        Dim lDarkest As Color = Color.FromArgb(CInt(iDarkAreaAvg(2) \ iDarkAreaCount), CInt(iDarkAreaAvg(1) \ iDarkAreaCount), CInt(iDarkAreaAvg(0) \ iDarkAreaCount))
-        Dim lBrightest As Color = Color.FromArgb(CInt(iBrightAreaAvg(2) \ iBrightAreaCount), CInt(iBrightAreaAvg(1) \ iBrightAreaCount), CInt(iBrightAreaAvg(0) \ iBrightAreaCount))
+        Dim lDarkest As Color = Color.FromArgb(iDarkAreaAvg(2) \ iDarkAreaCount, iDarkAreaAvg(1) \ iDarkAreaCount, iDarkAreaAvg(0) \ iDarkAreaCount)
+        Dim lBrightest As Color = Color.FromArgb(iBrightAreaAvg(2) \ iBrightAreaCount, iBrightAreaAvg(1) \ iBrightAreaCount, iBrightAreaAvg(0) \ iBrightAreaCount)
 
         Dim lutData(3)() As Byte
         Dim tHist(3)() As Integer

@@ -81,7 +81,7 @@ Friend Class dpMeta
                 ctlexif = New DPEXIFLib.DPEXIFCtrlClass
             End If
 
-            i = DirectCast(ctlexif, DPEXIFLib.IDPEXIFCtrl).Open(FileName)
+            i = ctlexif.Open(FileName)
             Return i
 
         Catch ex As Exception
@@ -493,12 +493,12 @@ Friend Class dpMeta
                 If tFound Is Nothing Then
                     ' Missing resolution tags are created in the Primary IFD, but the search above
                     ' tries the Exif IFD first.
-                    tFound = New ExifTag(ExifTagID.XResolution, ExifTagIfd.Primary, CType(newDPI_R, Object), TiffTagDataType.Rational)
+                    tFound = New ExifTag(ExifTagID.XResolution, ExifTagIfd.Primary, newDPI_R, TiffTagDataType.Rational)
                     EXIFTags.Add(tFound)
                     blnChanged = True
                 Else
                     Try
-                        tFound.Data = CType(newDPI_R, Object)
+                        tFound.Data = newDPI_R
                         blnChanged = True
                     Catch ex As Exception
                         DP.dpEx(ex, "Unable to update DPI tag!", False)
@@ -507,14 +507,14 @@ Friend Class dpMeta
                 End If
 
                 If tFound1 Is Nothing Then
-                    tFound1 = New ExifTag(ExifTagID.YResolution, ExifTagIfd.Primary, CType(newDPI_R, Object), TiffTagDataType.Rational)
+                    tFound1 = New ExifTag(ExifTagID.YResolution, ExifTagIfd.Primary, newDPI_R, TiffTagDataType.Rational)
                     EXIFTags.Add(tFound1)
                     blnChanged = True
                 Else
                     ' If this Y update fails, the method returns False even though XResolution may
                     ' already hold the new value.
                     Try
-                        tFound1.Data = CType(newDPI_R, Object)
+                        tFound1.Data = newDPI_R
                         blnChanged = True
                     Catch ex As Exception
                         DP.dpEx(ex, "Unable to update DPI tag!", False)

@@ -453,7 +453,7 @@ NoFile:
     End Sub
 
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
-        dpUtil.dpHelp.ShowTopic(CType(Me, Form), "Delivery Memo")
+        dpUtil.dpHelp.ShowTopic(Me, "Delivery Memo")
     End Sub
 End Class
 End Namespace

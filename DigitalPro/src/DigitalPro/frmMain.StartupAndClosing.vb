@@ -7,7 +7,7 @@ Partial Friend Class frmMain
 
         ' Tagging keys act only while the light table image list has focus. S tags selected images
         ' with 5 and C clears them with 0; other keys are left unhandled.
-        If CType(cLightTable.ImgList, Control).Focused Then
+        If cLightTable.ImgList.Focused Then
             Select Case KeyCode
                 Case Keys.S
                     Call pubImages.TagSelected(5, "")

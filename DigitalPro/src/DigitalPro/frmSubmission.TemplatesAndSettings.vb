@@ -160,14 +160,14 @@ Partial Friend Class frmSubmission
 				txtSharpenThreshhold.Text = Format(.lSharpenThreshhold)
 			End If
 			If .bSharpenAdaptive Then
-				chkSharpenAdaptive.Checked = CBool(True)
+				chkSharpenAdaptive.Checked = True
 			Else
-				chkSharpenAdaptive.Checked = CBool(False)
+				chkSharpenAdaptive.Checked = False
 			End If
 			If .bInterpolateLanczos Then
-				chkInterpolateLanczos.Checked = CBool(True)
+				chkInterpolateLanczos.Checked = True
 			Else
-				chkInterpolateLanczos.Checked = CBool(False)
+				chkInterpolateLanczos.Checked = False
 			End If
 			' Photo info is only ticked with a Pro license, so without one GetSubmission always
 			' saves iEXIF as 0 whatever the template held.
