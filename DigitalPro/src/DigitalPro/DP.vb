@@ -587,13 +587,11 @@ Partial Module DP
         If sSuffix = "" Then
             Return sTemp
         End If
-        Dim sJunk As String
         Try
             If System.IO.File.Exists(sTemp) Then System.IO.File.Delete(sTemp)
         Catch ex As Exception
         End Try
-        sJunk = Left(Trim(sTemp), Len(Trim(sTemp)) - 3) & sSuffix
-        Return sJunk
+        Return Left(Trim(sTemp), Len(Trim(sTemp)) - 3) & sSuffix
     End Function
     ''' <summary>
     ''' Builds a name only and creates nothing. "photo.jpg" gives "photo-dptemp.jpg", then
@@ -1131,10 +1129,7 @@ L0:
         DevExpress.XtraEditors.XtraMessageBox.Show(sText)
     End Sub
     Public Function dpColor(ByVal iRed As Short, ByVal iGreen As Short, ByVal iBlue As Short) As UInteger
-        Dim sColor As System.Drawing.Color
-        sColor = New System.Drawing.Color
-        sColor = System.Drawing.Color.FromArgb(0, iRed, iGreen, iBlue)
-        Return System.Convert.ToUInt32(sColor.ToArgb)
+        Return System.Convert.ToUInt32(System.Drawing.Color.FromArgb(0, iRed, iGreen, iBlue).ToArgb)
     End Function
     ''' <summary>
     ''' Creates every missing level of the path. Failure shows a dialog and returns False; an

@@ -268,7 +268,6 @@ Friend Class clICache
 
     <MethodImpl(MethodImplOptions.Synchronized)> _
     Private Function StoreImage(ByVal ctlImage As dpWorkspace, ByVal sPath As String, ByVal iImageType As dpImaging.imageFileType, ByRef iQuality As dpImaging.imageType) As Integer
-        Dim iError As Integer
         If Not bInit Then Return Nothing
         Dim ele As New CacheElement
         ele.CachedPath = cachePath(sPath)
@@ -296,8 +295,7 @@ Friend Class clICache
 
         Catch ex As Exception
             DP.dpEx(ex, "Error in Cache Background Store routine", False)
-            iError = -102
-            Return iError
+            Return -102
         End Try
 
         Try

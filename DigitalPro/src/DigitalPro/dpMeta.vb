@@ -74,15 +74,13 @@ Friend Class dpMeta
 
 #Region "dpMeta Subs and Functions"
     Friend Shared Function Open(ByRef ctlexif As DPEXIFLib.DPEXIFCtrl, ByVal FileName As String) As Integer
-        Dim i As Integer
         Try
             'Open the EXIF parser: 
             If ctlexif Is Nothing Then
                 ctlexif = New DPEXIFLib.DPEXIFCtrlClass
             End If
 
-            i = ctlexif.Open(FileName)
-            Return i
+            Return ctlexif.Open(FileName)
 
         Catch ex As Exception
             DP.dpEx(ex, "Failed to open image for metadata: " + FileName)
