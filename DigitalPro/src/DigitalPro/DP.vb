@@ -292,15 +292,13 @@ Partial Module DP
     Friend Function RunFolder(ByVal Path As String) As Integer
         Dim tHandle As Integer
         tHandle = fMain.cLightTable.Handle.ToInt32
-        Dim ret As Integer
         Dim tEmpty As String
         Dim tEdit As String
         Dim tOpen As String = Nothing
         tEdit = Nothing
         tEmpty = Nothing
         ' A null verb selects the default action, and show command 1 is a normal window.
-        ret = ShellExecute(tHandle, tOpen, Path, tEdit, tEmpty, 1)
-        Return ret
+        Return ShellExecute(tHandle, tOpen, Path, tEdit, tEmpty, 1)
     End Function
 
     ''' <summary>
@@ -332,9 +330,7 @@ Partial Module DP
                 ' launch orner of default app for file type.
 
                 If Verb = "Open" Then
-                    Dim tResult As System.Diagnostics.Process
-                    tResult = System.Diagnostics.Process.Start(FileName)
-                    Return tResult
+                    Return System.Diagnostics.Process.Start(FileName)
                 Else
                     ' Here we use the shell execute to do more complex commands such as verb="Edit, or "print" etc.
                     ' This uses the shell system to figure out what to do and how to do it.

@@ -772,9 +772,7 @@ Module PSUtil
             ' The factor is not capped at 1, so smaller images are enlarged: 800x600 with MaxW
             ' 1600, MaxH 0 gives factor 2 and 1600x1200. The Double products become Integer
             ' through VB rounding, not truncation.
-            Dim size As Size = New Size(iWidth * factor, iHeight * factor)
-
-            Return size
+            Return New Size(iWidth * factor, iHeight * factor)
         End Function
         Private Shared Sub ActivatePS()
             Dim handle As Integer

@@ -158,8 +158,7 @@ Friend Class clDB
             ' "C:\Pics" matches both "C:\Pics\Trips\a.jpg" and "C:\Pics2\b.jpg". Returns Nothing
             ' on failure.
             Dim bo As New BinaryOperator("FullPath", sFolder + "%", BinaryOperatorType.Like)
-            Dim xc As New XPCollection(DPDB.dbSession, GetType(ImageMetaData), bo)
-            Return xc
+            Return New XPCollection(DPDB.dbSession, GetType(ImageMetaData), bo)
         Catch ex As Exception
             dpEx(ex, "Unable to find all images in folder: " + sFolder, False)
             Return Nothing

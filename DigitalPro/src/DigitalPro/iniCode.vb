@@ -192,15 +192,13 @@ Public Module iniCode
     End Sub
 
     Public Function iniGet(ByRef sFile As String, ByRef sKey As String, ByRef sDefault As String) As String
-        Dim sResult As String
         ' The section name is cached on the first call, so later changes to AppName are not seen.
         ' DigitalPro3 and DigitalPro4 both read the DigitalPro section.
         If sAPP = "" Then sAPP = SPLicense.AppName
         ' 1/23/03 convert to digitalpro
         If LCase(sAPP) = "digitalpro3" Then sAPP = "DigitalPro"
         If LCase(sAPP) = "digitalpro4" Then sAPP = "DigitalPro"
-        sResult = iniKeyGet(sFile, sAPP, sKey, sDefault)
-        Return sResult
+        Return iniKeyGet(sFile, sAPP, sKey, sDefault)
     End Function
 
     Public Function iniKeyGet(ByRef sFile As String, ByRef sSection As String, ByRef sKey As String, ByRef sDefault As String) As String

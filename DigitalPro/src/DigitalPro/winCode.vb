@@ -502,10 +502,8 @@ Public Module winCode
     ''' parameters are never modified.
     ''' </summary>
     Public Function RunShellExecute(ByRef sTopic As String, ByRef sFile As String, ByRef sParams As String, ByRef sDirectory As String, ByRef nShowCmd As Integer) As Integer
-        Dim lngReturnVal As Integer
         Try
-            lngReturnVal = ShellExecute(GetDesktopWindow(), sTopic, sFile, sParams, sDirectory, nShowCmd)
-            Return lngReturnVal
+            Return ShellExecute(GetDesktopWindow(), sTopic, sFile, sParams, sDirectory, nShowCmd)
         Catch ex As Exception
             DP.dpEx(ex, "Failed to execute file: " & sFile & " with: " & sParams, False)
             Return -1000
