@@ -757,8 +757,6 @@ Error_Handler:
 
     ' Purpose   : Get profiles from the current image to see if it is ICC tagged.
     Public Function iccJPEGProfile(ByRef estruct As imageDB.ImageMetaData) As String
-        Dim iLength As Integer = 0
-
         Dim sProfile As New System.Text.StringBuilder(12000)
 
         Try

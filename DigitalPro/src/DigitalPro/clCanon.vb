@@ -426,12 +426,9 @@ Friend Class clCanon
     Friend Shared Function MakeSingle(ByVal pBuf() As Byte) As Single
         If Not dpIsGALNORIA() Then Return 0
         Try
-            Dim fStr As String
             Dim fValue As Single
 
             XtraEditors.XtraMessageBox.Show("Got Single of: " + pBuf(0).ToString + pBuf(1).ToString + pBuf(2).ToString + pBuf(3).ToString)
-
-            fStr = pBuf(0) & pBuf(1) & pBuf(2) & pBuf(3)
 
 
             fValue = System.BitConverter.ToSingle(pBuf, 0)

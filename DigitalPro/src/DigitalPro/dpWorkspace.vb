@@ -1731,7 +1731,6 @@ Friend Class dpWorkspace
     Private Sub SetNEFMap(ByVal ctlExif As DPEXIFLib.DPEXIFCtrl, ByVal maptype As NEFMapType)
 
         Dim s As String = Nothing
-        Dim foo As IntPtr
         Try
 
 

@@ -227,14 +227,12 @@ Partial Module exifCode
 
     Function swapEXIFShortBytes(ByRef sIn As Short) As Short
 
-        Dim MSB As Short
         Dim LSB As Short
         Dim ovr As Short
         Dim sLower As Short
         ovr = sIn And &H1FFS '511
         LSB = sIn And &H2FFS '767
         sLower = ovr And LSB
-        MSB = &HFF00S '-256
         Return ((sIn And sLower) << 8) Or ((sIn >> 8) And &HFFS)
 
     End Function

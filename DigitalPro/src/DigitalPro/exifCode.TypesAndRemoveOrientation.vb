@@ -154,13 +154,10 @@ Partial Module exifCode
                     If (iTagCode = EXIF_TAG_ORIENTATION) Then
                         Dim StringView As String
                         Dim dwRead As Integer
-                        Dim lpBuff As System.IntPtr
                         Dim lChar(256) As Char
                         dwRead = 256
                         StringView = New [String]("0"c, 256)
                         iRet = exifShort(Exifctrl, IFD_Type.IFD_IMAGE, pnImg, 0)
-                        lpBuff = System.Runtime.InteropServices.Marshal.AllocCoTaskMem(256)
-                        System.Runtime.InteropServices.Marshal.FreeCoTaskMem(lpBuff)
                         iRet = Exifctrl.GetTagDataShort(0, 1) ' Size in bytes is returned in iRet
                         ' The file is saved only when the read returns more than 1 and the modify
                         ' succeeds. Otherwise the file on disk is left as it was.
