@@ -297,8 +297,8 @@ Partial Module DP
         Dim tOpen As String = Nothing
         tEdit = Nothing
         tEmpty = Nothing
-        ' A null verb selects the default action, and show command 1 is a normal window.
-        Return ShellExecute(tHandle, tOpen, Path, tEdit, tEmpty, 1)
+        ' A null verb selects the default action, shown in a normal window.
+        Return ShellExecute(tHandle, tOpen, Path, tEdit, tEmpty, SW_SHOWNORMAL)
     End Function
 
     ''' <summary>

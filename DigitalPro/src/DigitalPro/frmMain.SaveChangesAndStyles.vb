@@ -570,7 +570,7 @@ Partial Friend Class frmMain
             If sl.Count > 0 Then
                 ' Only the first entry of the sorted selection is opened.
                 Dim Img As clImage = CType(sl.GetByIndex(0), clImage)
-                RunShellExecute("openwith", Img.sFullPath, "0", dpSettings_Renamed.sWorkingDir, 1)
+                RunShellExecute("openwith", Img.sFullPath, "0", dpSettings_Renamed.sWorkingDir, SW_SHOWNORMAL)
 
             End If
 
