@@ -40,7 +40,7 @@ Module drawCode
             ' For these two formats all three channel reads use index 0. Otherwise offsets 2, 1
             ' and 0 feed RData, GData and BlueData.
             Select Case cWPF
-                Case CType(1052676, PixelFormat), CType(397442, PixelFormat)
+                Case PixelFormat.Pixel16bppGrayscale, PixelFormat.Pixel8bppGrayscale
                     iRedOffset = 0
                     iGreenOffset = 0
                     iBlueOffset = 0
@@ -67,7 +67,7 @@ Module drawCode
 
             ' Replaced on every call and sized to the viewer, so nothing from the previous plot
             ' remains.
-            ctlImage.Image = New AtalaImage(ctlImage.Width, ctlImage.Height, CType(137224, PixelFormat), Color.Black)
+            ctlImage.Image = New AtalaImage(ctlImage.Width, ctlImage.Height, PixelFormat.Pixel24bppBgr, Color.Black)
             If dpImaging.IsValid(ctlImage.Image) Then
                 cBlackCanvas = New Canvas(ctlImage.Image)
                 lMax = 0

@@ -297,7 +297,7 @@ Friend Class frmReport
     End Sub
 
     Private Sub rPictureBox_BeforePrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles rPictureBox.BeforePrint
-        Static resizeCmd As New Atalasoft.Imaging.ImageProcessing.ResampleCommand(New Size(rPictureBox.Width, rPictureBox.Height), CType(3, Atalasoft.Imaging.ImageProcessing.ResampleMethod))
+        Static resizeCmd As New Atalasoft.Imaging.ImageProcessing.ResampleCommand(New Size(rPictureBox.Width, rPictureBox.Height), Atalasoft.Imaging.ImageProcessing.ResampleMethod.BiCubic)
         Dim sSource As String
         sSource = Me.GetCurrentColumnValue("FullPath")
         ' The control is reused for every row, so the failing branch must still set a blank image;

@@ -555,7 +555,7 @@ Public Module winCode
         di.outputType = "Monitor"
         Dim imgWrk As New clImage
         imgWrk.Init(FileName, True)
-        lngReturnVal = imgWrk.LoadFile(WS, 0, 0, di, False, False, Nothing, False)
+        lngReturnVal = imgWrk.LoadFile(WS, 0, dpImaging.imageType.dp_image_full, di, False, False, Nothing, False)
         ' A nonzero LoadFile result means the load failed. The error handler is not reached on
         ' this path, so the cursor is reset here before leaving.
         If lngReturnVal <> 0 Then
