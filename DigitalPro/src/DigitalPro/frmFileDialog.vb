@@ -395,9 +395,8 @@ DoneCreate:
                                 imgPreview.Meta.EXIF.DateTime = DateTimeFile.CreationTime
                             End If
                             sRename = fileCode.fileNamePattern(txtImageRename.Text, imgPreview.Meta, imgPreview.sFullPath)
-                            If sRename <> "" Then sRename = sRename & "." & DP.dpExt(imgPreview.sFullPath)
                             If sRename <> "" Then
-                                sDestFile = Path.Combine(twDestFolder, sRename)
+                                sDestFile = Path.Combine(twDestFolder, sRename & "." & DP.dpExt(imgPreview.sFullPath))
                             Else
                                 sDestFile = Path.Combine(twDestFolder, Path.GetFileName(imgPreview.sFullPath))
                             End If
