@@ -180,6 +180,9 @@ Namespace DigitalPro
     End Sub
 
     <Fact()> Public Sub DroppingAFolderOnAnotherMovesItAndTheCatalogFollows()
+        ' A catalogued folder whose name starts with the moved one's stays where it is.
+        Dim sSibling As String = Path.Combine(Source("Shoot Drop 2", 1), "DSC_0011.jpg")
+        Assert.True(WaitFor(Function() UI.Cataloged(sSibling) IsNot Nothing))
         Dim sShoot As String = Source("Shoot Drop", 1)
         UI.SelectFiles("DSC_0011.jpg")
         UI.Click(fMain, "btnPriority2")
@@ -194,6 +197,7 @@ Namespace DigitalPro
         Assert.True(File.Exists(sMoved))
         Assert.False(Directory.Exists(sShoot))
         Assert.Equal(2, UI.Cataloged(sMoved).Priority)
+        Assert.NotNull(UI.Cataloged(sSibling))
 
         ' A second folder of that name can't go there: it stays, and so do its catalog rows.
         Source("Shoot Drop", 2)
@@ -324,6 +328,19 @@ Namespace DigitalPro
         Dim sRecent As String = Path.Combine(sArchives, "Card Recent")
         Directory.CreateDirectory(sOld)
         Directory.CreateDirectory(sRecent)
+        ' The old backup's two images are catalogued, and so is one in a recent backup whose name
+        ' starts with the old one's.
+        Dim sSibling As String = Path.Combine(sArchives, "Card 2020b")
+        Directory.CreateDirectory(sSibling)
+        For Each sFile As String In New String() {Path.Combine(sOld, "a.jpg"), Path.Combine(sOld, "b.jpg"), Path.Combine(sSibling, "c.jpg")}
+            Samples.MakeJpeg(sFile, 64, 48, Color.Red, New Date(2020, 5, 1))
+            TestApp.OnUI(Sub()
+                             Dim img As New clImage
+                             img.Init(sFile, True)
+                             img.MetaLoad(DPDB.dbSession, False, True, False, True)
+                             img.MetaSave(True)
+                         End Sub)
+        Next
         Directory.SetLastWriteTime(sOld, Now.AddDays(-40))
         SaveSetting(SPLicense.RegName, "Settings", "image_backup_folder", sArchives)
         SaveSetting(SPLicense.RegName, "Settings", "BackupDays", "30")
@@ -337,6 +354,10 @@ Namespace DigitalPro
         End Try
         Assert.False(Directory.Exists(sOld))
         Assert.True(Directory.Exists(sRecent))
+        ' The deleted backup's images leave the catalog; the other backup's image stays.
+        Dim sql As String = "select count(*) from Images where FullPath like @p and GCRecord is null"
+        Assert.Equal(0, New SqliteProbe().Count(sql, Path.Combine(sOld, "%")))
+        Assert.Equal(1, New SqliteProbe().Count(sql, Path.Combine(sSibling, "%")))
         Dim links As String() = TestApp.OnUI(Function() fMain.cProjects.Groups(fMain.DP_GROUP_ARCHIVES).ItemLinks.Select(Function(l) l.Caption).ToArray())
         Assert.Contains("Card Recent", links)
         Assert.DoesNotContain("Card 2020", links)

@@ -312,7 +312,7 @@ Namespace DigitalPro
         Dim sDir As String = TestApp.TestFolder("findcat" & sId)
         Dim a As String = Samples.MakeJpeg(Path.Combine(sDir, "a.jpg"), 64, 48, Color.Red, New Date(2003, 3, 3, 9, 0, 0))
         Dim b As String = Samples.MakeJpeg(Path.Combine(sDir, "b.jpg"), 64, 48, Color.Green, New Date(2003, 3, 5, 9, 0, 0))
-        Dim c As String = Samples.MakeJpeg(Path.Combine(TestApp.TestFolder("findcatother" & sId), "c.jpg"), 64, 48, Color.Blue, New Date(2003, 3, 3, 9, 0, 0))
+        Dim c As String = Samples.MakeJpeg(Path.Combine(TestApp.TestFolder("findcat" & sId & "other"), "c.jpg"), 64, 48, Color.Blue, New Date(2003, 3, 3, 9, 0, 0))
         TestApp.OnUI(Sub()
                          For Each f As String In New String() {a, b, c}
                              Dim img As New clImage
@@ -320,6 +320,7 @@ Namespace DigitalPro
                              img.MetaLoad(DPDB.dbSession, False, True, False, True)
                              img.Meta.AddCategoryByName("Coast" & sId, "Coast" & sId, False, True)
                              If f <> b Then img.Meta.AddCategoryByName("Birds" & sId, "Birds" & sId, False, True)
+                             If f = b Then img.Meta.AddCategoryByName("Birds" & sId & "s", "Birds" & sId & "s", False, True)
                              If img.Meta.IPTC Is Nothing Then img.Meta.IPTC = New IPTCData(DPDB.dbSession)
                              img.Meta.IPTC.City = "Lamu" & sId
                              img.MetaSave(True)

@@ -356,6 +356,29 @@ Namespace DigitalPro
         Dim expected As New List(Of String)(New String() {a, other})
         expected.Sort()
         Assert.Equal(expected, shown)
+
+        ' With sub-categories shown, a category shows its own and its sub-categories' images, not
+        ' those of a sibling whose name starts the same.
+        TestApp.OnUI(Sub()
+                         For Each p As KeyValuePair(Of String, String) In {New KeyValuePair(Of String, String)(a, "Bb" & sId), New KeyValuePair(Of String, String)(b, "Bb" & sId & "s"), New KeyValuePair(Of String, String)(other, "Bb" & sId & "\Heron")}
+                             Dim img As New clImage
+                             img.Init(p.Key, True)
+                             img.MetaLoad(DPDB.dbSession, False, True, False, True)
+                             img.Meta.AddCategoryByName(p.Value.Substring(p.Value.LastIndexOf("\") + 1), p.Value, False, True)
+                             img.MetaSave(True)
+                         Next
+                         dpSettings_Renamed.bDisplaySubCategories = True
+                     End Sub)
+        Try
+            Dim c As cSmartTree = Tree(False)
+            TestApp.OnUI(Sub() c.TreeControl.RefreshTree(True))
+            FocusNode(c, "Bb" & sId)
+            TestApp.OnUI(Sub() CallHandler(c.TreeControl, "OnDoubleClick", EventArgs.Empty))
+            TestApp.Settle(500)
+            Assert.Equal(expected, TestApp.OnUI(Function() frmMain.pubImages.ImgCollection.Values.Cast(Of clImage)().Select(Function(i) i.sFullPath).OrderBy(Function(s) s).ToList()))
+        Finally
+            TestApp.OnUI(Sub() dpSettings_Renamed.bDisplaySubCategories = False)
+        End Try
     End Sub
 
     <Fact()> Public Sub DraggingAKeywordOntoAnotherRegroupsIt()

@@ -617,12 +617,14 @@ Partial Friend Class cTree
                         End Select
                         If tDispType = "Categories" AndAlso dpSettings_Renamed.bDisplaySubCategories Then
                             With CType(oTarget, Category)
-                                ' The Like pattern matches every image whose category FullPath
-                                ' starts with this category's path, so sub-categories are
-                                ' included.
+                                ' Matches every image in this category or in a category whose
+                                ' FullPath lies under this category's path, so sub-categories are
+                                ' included and siblings that only share the name's start are not.
                                 Dim sWhere As New DevExpress.Data.Filtering.ContainsOperator("Categories",
-                                    New DevExpress.Data.Filtering.BinaryOperator("FullPath", String.Concat(.FullPath, "%"),
-                                        DevExpress.Data.Filtering.BinaryOperatorType.Like))
+                                    New DevExpress.Data.Filtering.GroupOperator(DevExpress.Data.Filtering.GroupOperatorType.Or,
+                                        New DevExpress.Data.Filtering.BinaryOperator("FullPath", .FullPath),
+                                        New DevExpress.Data.Filtering.BinaryOperator("FullPath", String.Concat(.FullPath, "\%"),
+                                            DevExpress.Data.Filtering.BinaryOperatorType.Like)))
                                 Dim coll As New DevExpress.Xpo.XPCollection(GetType(ImageMetaData), sWhere)
                                 frmMain.pubImages.DisplayImages(coll, "Displaying Category", .CategoryName)
                             End With

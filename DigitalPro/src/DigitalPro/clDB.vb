@@ -154,10 +154,10 @@ Friend Class clDB
     ' Return a collection of ImageMetaData objects for a particular folder
     Friend Function ListFolder(ByVal sFolder As String) As XPCollection
         Try
-            ' LIKE with a trailing % matches every path that begins with sFolder. For example,
-            ' "C:\Pics" matches both "C:\Pics\Trips\a.jpg" and "C:\Pics2\b.jpg". Returns Nothing
-            ' on failure.
-            Dim bo As New BinaryOperator("FullPath", sFolder + "%", BinaryOperatorType.Like)
+            ' LIKE with a trailing % after the separator matches every path inside sFolder. For
+            ' example, "C:\Pics" matches "C:\Pics\Trips\a.jpg" but not "C:\Pics2\b.jpg". Returns
+            ' Nothing on failure.
+            Dim bo As New BinaryOperator("FullPath", Path.Combine(sFolder, "%"), BinaryOperatorType.Like)
             Return New XPCollection(DPDB.dbSession, GetType(ImageMetaData), bo)
         Catch ex As Exception
             dpEx(ex, "Unable to find all images in folder: " + sFolder, False)
@@ -165,16 +165,17 @@ Friend Class clDB
         End Try
     End Function
     ''' <summary>
-    ''' Uses the same prefix match as ListFolder, so entries in subfolders are deleted too. Each
+    ''' Matches every path inside sFolder, so entries in subfolders are deleted too. Each
     ''' deletion is saved at once.
     ''' </summary>
     Friend Sub DeleteFolder(ByVal sFolder As String)
         Try
-            Dim bo As New BinaryOperator("FullPath", sFolder + "%", BinaryOperatorType.Like)
+            Dim bo As New BinaryOperator("FullPath", Path.Combine(sFolder, "%"), BinaryOperatorType.Like)
             Dim xc As New XPCollection(DPDB.dbSession, GetType(ImageMetaData), bo)
             Dim img As ImageMetaData
             If xc.Count > 0 Then
-                For Each img In xc
+                ' A copy is walked, as each delete takes the image out of xc.
+                For Each img In New ArrayList(xc)
                     img.Delete()
                     img.Save()
                 Next

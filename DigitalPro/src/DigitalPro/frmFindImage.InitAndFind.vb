@@ -347,9 +347,9 @@ Partial Friend Class frmFindImage
             For Each c As Category In categories
                 Dim s As String = c.FullPath
                 If c.Selected Then
-                    ' Categories are matched by FullPath prefix, so checking a parent category
-                    ' also finds images filed under any of its subcategories.
-                    EachCat = New ContainsOperator("Categories", New BinaryOperator("FullPath", s & "%", BinaryOperatorType.Like))
+                    ' Categories are matched by FullPath or the path under it, so checking a parent
+                    ' category also finds images filed under any of its subcategories.
+                    EachCat = New ContainsOperator("Categories", New GroupOperator(GroupOperatorType.Or, New BinaryOperator("FullPath", s), New BinaryOperator("FullPath", s & "\%", BinaryOperatorType.Like)))
                     ReDim Preserve groupCatstrings(selC)
                     groupCatstrings(selC) = EachCat
                     selC += 1
@@ -372,9 +372,9 @@ Partial Friend Class frmFindImage
                 ' If the folder no longer exists, the folder filter is dropped silently and the
                 ' search runs across all folders.
                 If Directory.Exists(searchFolderPath) Then
-                    ' The trailing % makes this a prefix match on the stored path, so images in
-                    ' subfolders of the chosen folder are included too.
-                    gopSearchFolder = New BinaryOperator("FullPath", searchFolderPath & "%", BinaryOperatorType.Like)
+                    ' The % after the separator matches every path inside the chosen folder, so
+                    ' images in its subfolders are included too.
+                    gopSearchFolder = New BinaryOperator("FullPath", Path.Combine(searchFolderPath, "%"), BinaryOperatorType.Like)
                 End If
             End If
 
