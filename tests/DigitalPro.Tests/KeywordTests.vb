@@ -236,6 +236,7 @@ Namespace DigitalPro
         AssignInEditor(props.ctlIPTC.btnKeywords, "Glacier" & sId)
         TestApp.OnUI(Sub() props.btnOK.PerformClick())
         Assert.True(WaitFor(Function() Not FileHolds(a, "Glacier" & sId)))
+        Assert.False(FileHolds(Path.ChangeExtension(a, ".xmp"), "Glacier" & sId))
         Assert.False(FileHolds(a, "Mombasa" & sId))
         Assert.Equal(0, New SqliteProbe().Count(sql, a, "Mombasa" & sId))
     End Sub
@@ -261,6 +262,47 @@ Namespace DigitalPro
     ''' A second run on one image, with a keyword it holds and a new one, writes each keyword once and
     ''' keeps the first run's values in its sidecar.
     ''' </summary>
+    ''' <summary>
+    ''' An image whose sidecar another program wrote, in the standard forms: caption and byline
+    ''' given in Properties › IPTC land in the sidecar in those forms, next to the credit, scene
+    ''' and subject code it held.
+    ''' </summary>
+    <Fact()> Public Sub PropertiesIPTCTabKeepsTheFormsOfAnotherProgramsSidecar()
+        Dim sId As String = Guid.NewGuid.ToString("N").Substring(0, 6)
+        Dim a As String = Samples.MakeJpeg(Path.Combine(TestApp.TestFolder("sidecar" & sId), "a.jpg"), 64, 48, Color.Red, New Date(2006, 5, 1, 10, 30, 0))
+        Dim sSidecar As String = Path.ChangeExtension(a, ".xmp")
+        File.WriteAllText(sSidecar, "<x:xmpmeta xmlns:x=""adobe:ns:meta/""><rdf:RDF xmlns:rdf=""http://www.w3.org/1999/02/22-rdf-syntax-ns#"">" &
+            "<rdf:Description rdf:about="""" xmlns:dc=""http://purl.org/dc/elements/1.1/"" xmlns:photoshop=""http://ns.adobe.com/photoshop/1.0/"" xmlns:Iptc4xmpCore=""http://iptc.org/std/Iptc4xmpCore/1.0/xmlns/"">" &
+            "<dc:description><rdf:Alt><rdf:li xml:lang=""x-default"">Old" & sId & "</rdf:li></rdf:Alt></dc:description>" &
+            "<photoshop:Credit>Agency" & sId & "</photoshop:Credit>" &
+            "<Iptc4xmpCore:Scene><rdf:Bag><rdf:li>S" & sId & "</rdf:li></rdf:Bag></Iptc4xmpCore:Scene>" &
+            "<Iptc4xmpCore:SubjectCode><rdf:Bag><rdf:li>C" & sId & "</rdf:li></rdf:Bag></Iptc4xmpCore:SubjectCode>" &
+            "</rdf:Description></rdf:RDF></x:xmpmeta>")
+        ShowFolder(Path.GetDirectoryName(a))
+        SelectFiles(a)
+        Dim props As frmImageProperties = CType(OpenModal(Sub() ClickItem("btnImagePropertiesIPTC"), Function(f) TypeOf f Is frmImageProperties), frmImageProperties)
+        TestApp.OnUI(Sub()
+                         props.ctlIPTC.txtIPTCCaption.Focus()
+                         props.ctlIPTC.txtIPTCCaption.Text = "New" & sId
+                         props.ctlIPTC.lblIPTCByline.Focus()
+                         props.ctlIPTC.lblIPTCByline.Text = "Ann" & sId
+                         props.btnOK.PerformClick()
+                     End Sub)
+        Assert.True(WaitFor(Function() FileHolds(sSidecar, "New" & sId)))
+        Dim doc As New Xml.XmlDocument
+        doc.Load(sSidecar)
+        Dim ns As New Xml.XmlNamespaceManager(doc.NameTable)
+        ns.AddNamespace("rdf", "http://www.w3.org/1999/02/22-rdf-syntax-ns#")
+        ns.AddNamespace("dc", "http://purl.org/dc/elements/1.1/")
+        ns.AddNamespace("photoshop", "http://ns.adobe.com/photoshop/1.0/")
+        ns.AddNamespace("Iptc4xmpCore", "http://iptc.org/std/Iptc4xmpCore/1.0/xmlns/")
+        Assert.Equal("New" & sId, doc.SelectSingleNode("//dc:description/rdf:Alt/rdf:li", ns).InnerText)
+        Assert.Equal("Ann" & sId, doc.SelectSingleNode("//dc:creator", ns).InnerText)
+        Assert.Equal("Agency" & sId, doc.SelectSingleNode("//photoshop:Credit", ns).InnerText)
+        Assert.Equal("S" & sId, doc.SelectSingleNode("//Iptc4xmpCore:Scene/rdf:Bag/rdf:li", ns).InnerText)
+        Assert.Equal("C" & sId, doc.SelectSingleNode("//Iptc4xmpCore:SubjectCode/rdf:Bag/rdf:li", ns).InnerText)
+    End Sub
+
     <Fact()> Public Sub BatchCaptionWritesTheSelectedImagesAndSavesATemplate()
         Dim sId As String = Guid.NewGuid.ToString("N").Substring(0, 6)
         Dim sDir As String = TestApp.TestFolder("batch" & sId)

@@ -60,7 +60,7 @@ Public Class clXMP
     ReadOnly XMP_Location_Scheme As New XMP_Tag_Scheme(New String() {"Iptc4xmpCore:Location"}, "", "")
 
     '  Creator
-    ReadOnly XMP_Creator_Scheme As New XMP_Tag_Scheme(New String() {"dc:creator/*[1]", "dc:creator", "photoshop:Credit"}, "dc:creator", "")
+    ReadOnly XMP_Creator_Scheme As New XMP_Tag_Scheme(New String() {"dc:creator/*[1]", "dc:creator"}, "dc:creator", "")
     '  Creator Job title     Photograper/Editor/................(somewhere)
     ReadOnly XMP_CreatorJobTitle_Scheme As New XMP_Tag_Scheme(New String() {"photoshop:AuthorsPosition"}, "", "")
     'Creator City/State/country/Address     (somewhere)
@@ -256,9 +256,9 @@ Public Class clXMP
                 Stash(xmlDoc, XMP_Country_Scheme, .Country_0)
                 Stash(xmlDoc, XMP_CountryCode_Scheme, .Country_1)
                 Stash(xmlDoc, XMP_Rights_Scheme, .Copyright)
-                ' When no dc:creator element exists the creator scheme falls through to
-                ' photoshop:Credit, so Byline can load the same text that Credit loads below.
-                Stash(xmlDoc, XMP_Creator_Scheme, .Byline)
+                ' When no dc:creator element exists Byline falls back to photoshop:Credit, so it
+                ' can load the same text that Credit loads below.
+                If Not Stash(xmlDoc, XMP_Creator_Scheme, .Byline) Then Stash(xmlDoc, XMP_Provider_Scheme, .Byline)
                 Stash(xmlDoc, XMP_CreatorJobTitle_Scheme, .ByTitle)
                 Stash(xmlDoc, XMP_Description_Scheme, .Caption)
                 Stash(xmlDoc, XMP_CaptionWriter_Scheme, .Caption_Writer)
@@ -323,9 +323,6 @@ Public Class clXMP
                 PutBack(xmlDoc, XMP_CaptionWriter_Scheme, .Caption_Writer)
                 PutBack(xmlDoc, XMP_Headline_Scheme, .Headline)
                 PutBack(xmlDoc, XMP_Instructions_Scheme, .Special_Instructions)
-                ' photoshop:Credit is also a fallback name in the creator scheme, so the Byline
-                ' write above overwrites every photoshop:Credit element and attribute; this write
-                ' must stay after it so that tag ends up holding Credit.
                 PutBack(xmlDoc, XMP_Provider_Scheme, .Credit)
                 PutBack(xmlDoc, XMP_Source_Scheme, .Source)
                 PutBack(xmlDoc, XMP_Title_Scheme, .Object_Name)
@@ -478,10 +475,13 @@ proc_exit:
         UsedTagElement = Nothing
         TagElementAttribute = Nothing
 
-        ' An empty collection returns before any search, so an existing bag in the packet keeps
-        ' its old items and no empty tag is created.
+        ' An empty collection clears an existing bag in the packet and returns before a new
+        ' tag could be created, so no empty tag is added.
         If (TypeOf sDataValue Is Collection Or TypeOf sDataValue Is Xpo.XPCollection) AndAlso sDataValue.count = 0 Then
             'It is a collection with no value so don't add into XMP 
+            For Each scheme As String In xmpTags.FoundAt
+                For Each TagElement In xmlDoc.GetElementsByTagName(scheme) : TagElement.RemoveAll() : Next
+            Next
             Exit Sub
         End If
         Try
@@ -501,7 +501,10 @@ proc_exit:
                             End If
                         End If
                     Else
-                        TagElement.InnerText = sDataValue
+                        ' A value held in an rdf:Alt or rdf:Seq goes into its first item, so the
+                        ' container stays.
+                        Dim FirstItem As XmlNode = TagElement.GetElementsByTagName("rdf:li").Item(0)
+                        If FirstItem IsNot Nothing AndAlso sDataValue <> "" Then FirstItem.InnerText = sDataValue Else TagElement.InnerText = sDataValue
                         ' An emptied field is an empty element; an empty text node would be saved
                         ' as indenting whitespace and read back as the value.
                         If TagElement.InnerText = "" Then TagElement.IsEmpty = True
@@ -683,7 +686,7 @@ proc_exit:
             Dim Rooting As XmlNode
             ' Items are built on a detached rdf:Bag attached last, so a failure part way leaves
             ' ToNode without a partial bag. Keywords write their name, categories their full path,
-            ' and every list is written as an rdf:Bag.
+            ' scenes and subject codes their code, and every list is written as an rdf:Bag.
             Rooting = xmldoc.CreateNode(XmlNodeType.Element, "rdf", "Bag", RDF_URI)
 
             For Each oElement As Object In DataValues
@@ -693,6 +696,10 @@ proc_exit:
                     sElement = oElement.Keywordname
                 ElseIf TypeOf oElement Is imageDB.Category Then
                     sElement = DirectCast(oElement, imageDB.Category).FullPath
+                ElseIf TypeOf oElement Is imageDB.Scene Then
+                    sElement = DirectCast(oElement, imageDB.Scene).SceneName
+                ElseIf TypeOf oElement Is imageDB.SubjectCode Then
+                    sElement = DirectCast(oElement, imageDB.SubjectCode).SubjectCodeName
                 ElseIf TypeOf oElement Is String Then
                     sElement = oElement
                 End If
