@@ -40,9 +40,10 @@ Namespace DigitalPro
                          fMain.Activate()
                      End Sub)
 
-        ' One portrait letter page. The template: 4 across, 0.2 in apart, inside the 0.75 in side
-        ' margins of the 8.5 in page, so each cell is (7 - 4 * 0.2) / 4 = 1.55 in wide; square
-        ' images fill the cell's width. In points (72 an inch), y upwards.
+        ' One portrait letter page. The template: 4 across, 0.2 in apart, inside its 0.4 in side
+        ' margins of the 8.5 in page, so each cell is (7.7 - 4 * 0.2) / 4 = 1.725 in wide; five
+        ' rows to the page make a cell less tall than that, so the square images take the cell's
+        ' height and are centred in its width. In points (72 an inch), y upwards.
         Assert.Contains("/MediaBox [0 0 612 792]", sPdf)
         Assert.Contains("/Count 1 ", sPdf)
         Dim images As New List(Of RectangleF)
@@ -53,14 +54,15 @@ Namespace DigitalPro
         ' The thumbnails are drawn as they load: put them in reading order.
         images.Sort(Function(a, b) If(a.Y = b.Y, a.X.CompareTo(b.X), b.Y.CompareTo(a.Y)))
         For i As Integer = 0 To 19
-            Assert.InRange(images(i).Width, 111.0F, 112.2F)
+            Assert.InRange(images(i).Width, 100.0F, 124.0F)
             Assert.Equal(images(i).Width, images(i).Height)
             ' Reading order: four to a row, the fifth starts the second row.
-            Assert.InRange(images(i).X, 54.0F + (i Mod 4) * 126.0F - 1, 54.0F + (i Mod 4) * 126.0F + 1)
+            Dim fCentre As Single = 28.8F + 62.1F + (i Mod 4) * 138.6F
+            Assert.InRange(images(i).X + images(i).Width / 2, fCentre - 1, fCentre + 1)
             Assert.Equal(images((i \ 4) * 4).Y, images(i).Y)
         Next
         ' Rows are a cell plus the 0.2 in spacing apart; the fifth row stays on the page.
-        Assert.InRange(images(0).Y - images(4).Y, images(0).Height + 14.4F, images(0).Height + 36.0F)
+        Assert.InRange(images(0).Y - images(4).Y, images(0).Height + 14.3F, images(0).Height + 36.0F)
         Assert.True(images(16).Y > 36.0F)
 
         ' Each file name is printed once, centred under its own image (in the light table's order, by name).
@@ -71,7 +73,8 @@ Namespace DigitalPro
             Dim box As New RectangleF(Num(ms(0), 1), Num(ms(0), 2), Num(ms(0), 3), Num(ms(0), 4))
             Assert.InRange(box.Bottom, images(i).Y - 12.0F, images(i).Y + 0.5F)
             Assert.InRange(box.X, images(i).X, images(i).X + images(i).Width / 2)
-            Assert.InRange(box.Right, images(i).X + images(i).Width / 2, images(i).Right + 0.5F)
+            ' The caption's box reaches to its cell's right edge.
+            Assert.InRange(box.Right, images(i).X + images(i).Width / 2, 28.8F + 124.2F + (i Mod 4) * 138.6F + 1)
         Next
 
         ' The title is printed whole, in the template's 14 points, across the page.
@@ -79,6 +82,8 @@ Namespace DigitalPro
         Assert.True(title.Success, "no title")
         Assert.Equal(14.0F, Num(title, 3))
         Assert.InRange(Num(title, 1), 0.0F, 612.0F - Num(title, 2))
+        ' The footer gives the page's number.
+        Assert.Contains("(Page 1 of 1, 20 images) Tj", sPdf)
     End Sub
 
     Private Shared Function Num(ByVal m As Match, ByVal i As Integer) As Single

@@ -148,6 +148,10 @@ Friend Class clContactSheet
 				Else
 					ps.PageSettings.Landscape = True
 				End If
+				If tPrintTemplate.SideMargin > 0 Then
+					.LeftMargin = CInt(tPrintTemplate.SideMargin * 100)
+					.RightMargin = CInt(tPrintTemplate.SideMargin * 100)
+				End If
 				If tPrintTemplate.BottomMargin > 0 Then
                     ' Template margins are in inches, so 0.75 becomes 75 hundredths.
                     .BottomMargin = CInt(tPrintTemplate.BottomMargin * 100)
@@ -398,7 +402,7 @@ Friend Class clContactSheet
         Dim w As Single = gr.MeasureString(sFooter).Width
         Dim h As Single = gr.MeasureString(sFooter).Height
         Dim r As New RectangleF(X, Y, w, h)
-        Dim brick As DevExpress.XtraPrinting.PageInfoBrick = gr.DrawPageInfo(DevExpress.XtraPrinting.PageInfo.None, sFooter, Color.Blue, r, outline)
+        Dim brick As DevExpress.XtraPrinting.PageInfoBrick = gr.DrawPageInfo(DevExpress.XtraPrinting.PageInfo.Number, sFooter, Color.Blue, r, outline)
         brick.Alignment = DevExpress.XtraPrinting.BrickAlignment.Center
         brick.LineAlignment = DevExpress.XtraPrinting.BrickAlignment.Center
         brick.AutoWidth = True
@@ -430,8 +434,8 @@ Friend Class clContactSheet
 		Dim s1 As String = Replace(tString, "#DATE#", Format(Date.Now, "D"))
 		Dim s2 As String = Replace(s1, "#USER#", dp.SPLicense.UserName)
 
-		'Replace "#PAGE# with the Page number.
-		Dim s3 As String = Replace(s2, "#PAGE#", Format(iPageNumber, ""))
+		'Replace "#PAGE# with the page number's place, which the page info brick fills on each page.
+		Dim s3 As String = Replace(Replace(Replace(s2, "{", "{{"), "}", "}}"), "#PAGE#", "{0}")
 
 		' Replace "#PAGETOTAL# with the page total.
 		Dim s5 As String = Replace(s3, "#PAGETOTAL#", Format(iPageTotal, ""))
@@ -449,7 +453,7 @@ Friend Class clContactSheet
         ' Zero width works because AutoWidth sizes the brick to the text.
         Dim r As New RectangleF(0, 0, 0, gr.Font.Height)
         gr.Modifier = DevExpress.XtraPrinting.BrickModifier.InnerPageHeader
-        Dim brick As DevExpress.XtraPrinting.PageInfoBrick = gr.DrawPageInfo(DevExpress.XtraPrinting.PageInfo.None, pageTitle, Color.Black, r, outline)
+        Dim brick As DevExpress.XtraPrinting.PageInfoBrick = gr.DrawPageInfo(DevExpress.XtraPrinting.PageInfo.Number, pageTitle, Color.Black, r, outline)
         brick.Alignment = DevExpress.XtraPrinting.BrickAlignment.Center
         brick.AutoWidth = True
     End Sub
