@@ -291,6 +291,15 @@ Namespace DigitalPro
                          End Sub)
             TestApp.Settle(500)
             Assert.Equal(New String() {b}, TestApp.OnUI(Function() frmMain.pubImages.ImgCollection.Values.Cast(Of clImage)().Select(Function(i) i.sFullPath).ToArray()))
+            ' A Priority typed in the filtered grid's one row is saved to that row's image.
+            TestApp.OnUI(Sub()
+                             Dim grid As DataGridView = f.gridImagesControl.Controls.OfType(Of DataGridView)().First()
+                             Dim col As DataGridViewColumn = grid.Columns.Cast(Of DataGridViewColumn)().First(Function(c) CType(c.Tag, DevExpress.XtraGrid.Columns.GridColumn).FieldName = "Priority")
+                             grid.Rows(0).Cells(col.Index).Value = 3
+                         End Sub)
+            Dim sql As String = "select count(*) from Images where FullPath = @p and Priority = 3"
+            Assert.Equal(1, New SqliteProbe().Count(sql, b))
+            Assert.Equal(0, New SqliteProbe().Count(sql, a))
         Finally
             TestApp.OnUI(Sub() f.Close())
         End Try

@@ -63,13 +63,13 @@ Partial Friend Class frmFindImage
             Try
                 bSaving = True
 
-                ' Negative row handles, which are not data rows, are skipped; the handle is then
-                ' used directly as an index into cImages.
+                ' Negative row handles, which are not data rows, are skipped; the view gives the
+                ' handle's row, as sorting and filtering reorder the rows of cImages.
                 If rowI >= 0 And rowI <= cImages.Count Then
 
                     Dim newImage As imageDB.ImageMetaData
 
-                    newImage = cImages(rowI)
+                    newImage = gridImages.GetRow(rowI)
 
                     If Not newImage Is Nothing Then
                         ' Commits the pending editor value to the row object first, so the save
