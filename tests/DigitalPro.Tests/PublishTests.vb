@@ -39,6 +39,7 @@ Namespace DigitalPro
                          f.lstFileFormats.SelectedIndex = 1
                          f.chkZIPFile.Checked = True
                          f.txtPassword.Text = "secret"
+                         f.chkRemoveWhenZipped.Checked = True
                          f.chkWebPages.Checked = True
                          f.chkPreview.Checked = False
                          f.OKButton.PerformClick()

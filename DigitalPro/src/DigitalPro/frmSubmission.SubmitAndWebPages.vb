@@ -215,8 +215,8 @@ CONTINUE_LOOP:
                         oEntry.DateTime = Now
                         zOutStream.PutNextEntry(oEntry)
                         zOutStream.Write(btContents, 0, oFile.Length)
-                        'remove the file, now that the copy is made
-                        If chkRemoveWhenZipped.CheckState = CheckState.Checked Then
+                        'remove the file, now that the copy is made, unless the web pages are still made from it
+                        If chkRemoveWhenZipped.CheckState = CheckState.Checked AndAlso chkWebPages.CheckState = CheckState.Unchecked Then
                             System.IO.File.Delete(dest)
                         End If
 
