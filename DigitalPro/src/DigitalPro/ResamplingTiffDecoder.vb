@@ -180,7 +180,9 @@ Namespace DigitalPro
                         ' Retry the band once after a forced collection; a second failure abandons
                         ' the whole image.
                         Try
-                            atalimg_Region.Dispose()
+                            If Not atalimg_Region Is Nothing Then
+                                atalimg_Region.Dispose()
+                            End If
                             GC.Collect()
 
                             DP.dpLog("Before GC ReadRegion Memory: " & GC.GetTotalMemory(False).ToString, "", False)

@@ -205,6 +205,7 @@ Friend Class clCanon
                     itemImageProperty.DataSize = DP_CANON_BUFFER_SIZE
                     itemImageProperty.PicPropID = 0
                 End While
+                CDSDK.RC_VB_EnumImageItemPropertyRelease(enumProperties)
 
             Catch ex As Exception
                 dpEx(ex, "Failed to open raw file: " & sFileName, False)

@@ -432,6 +432,7 @@ Friend Class dpImaging
                 End If
             Else
                 RunFileEditor(UseEditor, FileName, False, "Edit", AppWinStyle.NormalFocus)
+                Return True
             End If
 
         Catch exp As Exception
@@ -1035,7 +1036,7 @@ Friend Class dpImaging
         If IsCRW(sImagename) Then Return True
 
         sExt = dpExt(sImagename)
-        ' Unlike IsCRW, this Select does not lowercase the extension. tif counts as raw here,
+        ' dpExt gives the extension in lower case. tif counts as raw here,
         ' while IsImageFile treats it as an ordinary image.
         Select Case sExt
             Case "nef", "raf", "orf", "mrw", "dcr", "mos", "cr2", "dng", "erf"
@@ -1932,8 +1933,8 @@ HandleErr:
                 Case 270, -90
                     pribImgCtrl.Rotate(270)
             End Select
-            ' The file is always written back with a default JpegEncoder, whatever its extension.
-            pribImgCtrl.Save(sFileName, New JpegEncoder)
+            ' The file is written back with the encoder given, the preview format for a preview.
+            pribImgCtrl.Save(sFileName, gPreviewFormat)
 
             ' Get the new fix date for the file and save it  
             Dim fNewFile As New System.IO.FileInfo(sFileName)

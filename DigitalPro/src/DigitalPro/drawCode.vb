@@ -91,9 +91,9 @@ Module drawCode
                     iBlue = Math.Min(BlueData(i), lMax)
                     ' Weighted sums for the averages: 3 pixels at level 100 and 1 at level 200
                     ' give (300 + 200) / 4 = 125.
-                    lRedSum += RData(i) * i
-                    lGreenSum += GData(i) * i
-                    lBlueSum += BlueData(i) * i
+                    lRedSum += CLng(RData(i)) * i
+                    lGreenSum += CLng(GData(i)) * i
+                    lBlueSum += CLng(BlueData(i)) * i
                     'Need to scale lMax to the scale of the height of the pictureBox.
                     DrawHistogramLine(ctlImage, cBlackCanvas, lBright, Color.White, i, lMax)
                     DrawHistogramLine(ctlImage, cBlackCanvas, iRed, Color.Red, i, lMax)

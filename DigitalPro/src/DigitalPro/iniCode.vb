@@ -157,7 +157,7 @@ Public Module iniCode
 
             ' get jpeg qty also
             dpSettings_Renamed.JPEGQuality = Val(GetSetting(SPLicense.RegName, "Performance", "JPEGQuality", "80"))
-            dpSettings_Renamed.JPEGQualityWeb = Val(GetSetting(SPLicense.RegName, "Performance", "JPEGQuality", "40"))
+            dpSettings_Renamed.JPEGQualityWeb = Val(GetSetting(SPLicense.RegName, "Performance", "JPEGQualityWeb", "40"))
 
             FormState.stFileDialog.iRenameOption = -1
             FormState.stFileDialog.iMoveCopyOption = -1

@@ -138,7 +138,10 @@ Friend Class LoadCard
                                 Const WM_LOADCARD As Integer = 32868
                                 ' Both message parameters carry the character code of the drive's
                                 ' first letter. For example, "E:" sends 69.
-                                winCode.SendMessage(TargetHandle, WM_LOADCARD, Asc(args(1)(0)), Asc(args(1)(0)))
+                                ' Without a drive argument 0 is sent, which names no drive.
+                                Dim iDrive As Integer = 0
+                                If CurrLoadCardArg <> "" Then iDrive = Asc(CurrLoadCardArg(0))
+                                winCode.SendMessage(TargetHandle, WM_LOADCARD, iDrive, iDrive)
                             Else
                                 If TraceLoadCard Then
                                     MsgBox("Got no window handle for running instance of DigitalPro")

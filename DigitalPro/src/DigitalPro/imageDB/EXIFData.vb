@@ -343,7 +343,7 @@ Namespace DigitalPro.imageDB
 
         End Function
 
-        Public Function Copy() As IPTCData
+        Public Function Copy() As EXIFData
             Return Me.MemberwiseClone
         End Function
 
