@@ -333,13 +333,7 @@ Namespace DigitalPro
         Dim sSibling As String = Path.Combine(sArchives, "Card 2020b")
         Directory.CreateDirectory(sSibling)
         For Each sFile As String In New String() {Path.Combine(sOld, "a.jpg"), Path.Combine(sOld, "b.jpg"), Path.Combine(sSibling, "c.jpg")}
-            Samples.MakeJpeg(sFile, 64, 48, Color.Red, New Date(2020, 5, 1))
-            TestApp.OnUI(Sub()
-                             Dim img As New clImage
-                             img.Init(sFile, True)
-                             img.MetaLoad(DPDB.dbSession, False, True, False, True)
-                             img.MetaSave(True)
-                         End Sub)
+            FindTests.Catalog(Samples.MakeJpeg(sFile, 64, 48, Color.Red, New Date(2020, 5, 1)), "")
         Next
         Directory.SetLastWriteTime(sOld, Now.AddDays(-40))
         SaveSetting(SPLicense.RegName, "Settings", "image_backup_folder", sArchives)

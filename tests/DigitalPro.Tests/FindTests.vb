@@ -10,7 +10,7 @@ Namespace DigitalPro
 ''' </summary>
 <Collection("Program")> Public Class FindTests
     ''' <summary>Catalogs a file as the catalog thread does, with keywords and a caption.</summary>
-    Private Shared Sub Catalog(ByVal sFile As String, ByVal sCaption As String, ByVal ParamArray keys() As String)
+    Friend Shared Sub Catalog(ByVal sFile As String, ByVal sCaption As String, ByVal ParamArray keys() As String)
         TestApp.OnUI(Sub()
                          Dim img As New clImage
                          img.Init(sFile, True)

@@ -54,7 +54,7 @@ Namespace DigitalPro
         ' The thumbnails are drawn as they load: put them in reading order.
         images.Sort(Function(a, b) If(a.Y = b.Y, a.X.CompareTo(b.X), b.Y.CompareTo(a.Y)))
         For i As Integer = 0 To 19
-            Assert.InRange(images(i).Width, 100.0F, 124.0F)
+            Assert.InRange(images(i).Width, 117.5F, 118.5F)
             Assert.Equal(images(i).Width, images(i).Height)
             ' Reading order: four to a row, the fifth starts the second row.
             Dim fCentre As Single = 28.8F + 62.1F + (i Mod 4) * 138.6F

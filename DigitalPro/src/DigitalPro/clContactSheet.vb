@@ -99,7 +99,6 @@ Friend Class clContactSheet
 		Dim CurrentPrintImage As Integer '' Current image for this particular page
 		Dim CurrentRow As Integer	' Current vertical position
 		Dim CurrentCol As Integer	' Current horiz position
-		Dim iPageNumber As Integer	' Current page number
 		Dim iPageTotal As Integer	' Total Pages
 		Dim sCaption As String
 
@@ -350,7 +349,7 @@ Friend Class clContactSheet
 			If tPrintTemplate.bHeader = True Then
 				If tPrintTemplate.PageTitle <> "" Then
 					Dim s As String
-					s = TextReplace(tPrintTemplate.PageTitle, iPageNumber, iPageTotal, printImages.Count)
+					s = TextReplace(tPrintTemplate.PageTitle, iPageTotal, printImages.Count)
 					PrintPageTitle(gr, font100, s)
 				End If
 			End If
@@ -359,7 +358,7 @@ Friend Class clContactSheet
 			If tPrintTemplate.bHeader = True Then
 				If tPrintTemplate.PageFooter <> "" Then
 					Dim s As String
-					s = TextReplace(tPrintTemplate.PageFooter, iPageNumber, iPageTotal, printImages.Count)
+					s = TextReplace(tPrintTemplate.PageFooter, iPageTotal, printImages.Count)
 					PrintPageFooter(gr, Font, s)
 				End If
 			End If
@@ -430,7 +429,7 @@ Friend Class clContactSheet
 	''' inside it either, so the replacement order is safe. #DATE# uses the current culture's long
 	''' date format.
 	''' </summary>
-	Private Function TextReplace(ByVal tString As String, ByVal iPageNumber As Integer, ByVal iPageTotal As Integer, ByVal iCount As Integer) As String
+	Private Function TextReplace(ByVal tString As String, ByVal iPageTotal As Integer, ByVal iCount As Integer) As String
 		Dim s1 As String = Replace(tString, "#DATE#", Format(Date.Now, "D"))
 		Dim s2 As String = Replace(s1, "#USER#", dp.SPLicense.UserName)
 

@@ -165,13 +165,12 @@ Friend Class clDB
         End Try
     End Function
     ''' <summary>
-    ''' Matches every path inside sFolder, so entries in subfolders are deleted too. Each
+    ''' Deletes what ListFolder finds, so entries in subfolders are deleted too. Each
     ''' deletion is saved at once.
     ''' </summary>
     Friend Sub DeleteFolder(ByVal sFolder As String)
         Try
-            Dim bo As New BinaryOperator("FullPath", Path.Combine(sFolder, "%"), BinaryOperatorType.Like)
-            Dim xc As New XPCollection(DPDB.dbSession, GetType(ImageMetaData), bo)
+            Dim xc As XPCollection = ListFolder(sFolder)
             Dim img As ImageMetaData
             If xc.Count > 0 Then
                 ' A copy is walked, as each delete takes the image out of xc.
