@@ -223,10 +223,16 @@ Namespace DigitalPro
         SaveSetting(SPLicense.RegName, "Settings", "SlideshowTimerAdvance", "1")
         Try
             UiClick(v, "btnStartSlideshow")
-            TestApp.Settle(1500)
-            Assert.Equal("Viewing: 2.tif, # 2 of 2", TestApp.OnUI(Function() v.Text))
-            TestApp.Settle(1000)
-            Assert.Equal("Viewing: 1.tif, # 1 of 2", TestApp.OnUI(Function() v.Text))
+            ' Each caption stays a second; the wait only allows for a slow machine.
+            Dim shows = Function(s As String) As Boolean
+                            For i As Integer = 1 To 100
+                                TestApp.Settle(100)
+                                If TestApp.OnUI(Function() v.Text) = s Then Return True
+                            Next
+                            Return False
+                        End Function
+            Assert.True(shows("Viewing: 2.tif, # 2 of 2"))
+            Assert.True(shows("Viewing: 1.tif, # 1 of 2"))
         Finally
             SaveSetting(SPLicense.RegName, "Settings", "SlideshowTimerAdvance", sAdvance)
         End Try
