@@ -256,13 +256,6 @@ Namespace DigitalPro
     End Sub
 
     ''' <summary>
-    ''' The batch caption dialog (beyond the Pro gate of its menu item, opened as that item opens it):
-    ''' a field typed in its IPTC editor, and a keyword and an IPTC category ticked through its Assign...
-    ''' buttons, go into each selected image and its catalog row; a template saved from it holds the field.
-    ''' A second run on one image, with a keyword it holds and a new one, writes each keyword once and
-    ''' keeps the first run's values in its sidecar.
-    ''' </summary>
-    ''' <summary>
     ''' An image whose sidecar another program wrote, in the standard forms: caption and byline
     ''' given in Properties › IPTC land in the sidecar in those forms, next to the credit, scene
     ''' and subject code it held.
@@ -303,6 +296,13 @@ Namespace DigitalPro
         Assert.Equal("C" & sId, doc.SelectSingleNode("//Iptc4xmpCore:SubjectCode/rdf:Bag/rdf:li", ns).InnerText)
     End Sub
 
+    ''' <summary>
+    ''' The batch caption dialog (beyond the Pro gate of its menu item, opened as that item opens it):
+    ''' a field typed in its IPTC editor, and a keyword and an IPTC category ticked through its Assign...
+    ''' buttons, go into each selected image and its catalog row; a template saved from it holds the field.
+    ''' A second run on one image, with a keyword it holds and a new one, writes each keyword once and
+    ''' keeps the first run's values in its sidecar.
+    ''' </summary>
     <Fact()> Public Sub BatchCaptionWritesTheSelectedImagesAndSavesATemplate()
         Dim sId As String = Guid.NewGuid.ToString("N").Substring(0, 6)
         Dim sDir As String = TestApp.TestFolder("batch" & sId)

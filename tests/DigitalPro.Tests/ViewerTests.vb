@@ -224,15 +224,8 @@ Namespace DigitalPro
         Try
             UiClick(v, "btnStartSlideshow")
             ' Each caption stays a second; the wait only allows for a slow machine.
-            Dim shows = Function(s As String) As Boolean
-                            For i As Integer = 1 To 100
-                                TestApp.Settle(100)
-                                If TestApp.OnUI(Function() v.Text) = s Then Return True
-                            Next
-                            Return False
-                        End Function
-            Assert.True(shows("Viewing: 2.tif, # 2 of 2"))
-            Assert.True(shows("Viewing: 1.tif, # 1 of 2"))
+            Assert.True(WaitFor(Function() TestApp.OnUI(Function() v.Text) = "Viewing: 2.tif, # 2 of 2"))
+            Assert.True(WaitFor(Function() TestApp.OnUI(Function() v.Text) = "Viewing: 1.tif, # 1 of 2"))
         Finally
             SaveSetting(SPLicense.RegName, "Settings", "SlideshowTimerAdvance", sAdvance)
         End Try
